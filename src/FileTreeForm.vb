@@ -1,0 +1,773 @@
+Imports System.IO
+Imports e
+Imports uz
+
+Partial Friend NotInheritable Class FileTreeForm
+    Inherits System.Windows.Forms.Form
+
+    Private _pendingStatus As String
+    Private _startedAt As Date
+    Private _wasRunning As Boolean
+    Friend _warningShown As Boolean
+    Private _operationStart As Date
+    Private _exportCompleted As Boolean
+
+    'Required by the Windows Form Designer
+
+    Private Sub DispatchLoad()
+        If ab.cm Then
+            If ab.cm Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started") : End If
+
+            'Initialize
+
+            qa.bqx()
+
+            Me.Text = yz.bwb
+            Me.MinimumSize = New Size(600, 480)
+            Me.Icon = qk.fco(k.fbu)
+            glc()
+
+            If ab.cm Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done") : End If
+        End If
+
+    End Sub
+
+    Private Function IsItemVisibleInFilter(ByVal litem As ListViewItem) As Boolean
+        Dim lnode As LayoutItem
+        lnode = CType(litem.Tag, LayoutItem)
+
+        Dim lbResult As Boolean
+
+        If Not TypeOf (lnode) Is LayoutParser.ItemCollection Then
+            lbResult = False
+
+        ElseIf litem.SubItems.Count < 2 Then
+            lbResult = False
+
+        ElseIf Not litem.SubItems(1).Text.ToLower.Contains(StringTable.dbz(-1496897938).ToLower) Then
+            lbResult = False
+
+        ElseIf TypeOf (lnode) Is LayoutParser.ImageItem Then
+            If DirectCast(lnode, LayoutParser.dv).boq > 0 Then
+                lbResult = False
+            Else
+                lbResult = True
+            End If
+        Else
+            Dim lfolder As LayoutParser.ItemCollection
+            lfolder = CType(lnode, LayoutParser.ItemCollection)
+            lbResult = False
+            Do While lfolder.boo.Count > 0
+                If TypeOf lfolder.boo(0) Is LayoutParser.ImageItem Then
+                    lbResult = (DirectCast(lfolder.boo(0), LayoutParser.ImageItem).boq = 0 AndAlso lfolder.boo(0).btu = e.u.FolderWith)
+                    Exit Do
+                End If
+                If Not TypeOf (lfolder.boo(0)) Is LayoutParser.ItemCollection Then
+                    lbResult = False
+                    Exit Do
+                End If
+                lfolder = CType(lfolder.boo(0), LayoutParser.ItemCollection)
+            Loop
+        End If
+
+        Return lbResult
+
+    End Function
+
+    Private Function IsExcludedPath(ByVal fsName As String) As Boolean
+
+        Return fsName.ToLower.Contains(StringTable.dbz(-1496898019)) Or fsName.ToLower.Contains(StringTable.dbz(-1496898025))
+    End Function
+
+    Friend Sub RaiseEntrySelected(ByVal device As LayoutItem)
+
+        If ab.cm Then
+            If ab.cm Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started  Device:" & device.bto & " " & device.btq) : End If
+            If True Then
+                Dim lfrmFailed As fd
+                lfrmFailed = New fd(device)
+                lfrmFailed.co()
+            End If
+
+            If ab.cm Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done    Device:" & device.bto & " " & device.btq) : End If
+        End If
+
+    End Sub
+
+    Private Sub HandleTreeMouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+
+    End Sub
+
+    Private Sub HandleTreeAfterSelect(ByVal sender As System.Object, ByVal e As TreeViewEventArgs)
+
+    End Sub
+
+    Private Sub SelectTab(ByVal tp As TabPage)
+
+    End Sub
+
+    Private Sub NotifyStateReset()
+        If ab.cm Then
+            Dim llroption As MsgBoxStyle
+            Dim llrReply As MsgBoxResult
+            Dim llrMsg As String
+
+            llroption = MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton1 + MsgBoxStyle.Exclamation
+
+            llrMsg = oz.eqr(StringTable.dbz(-1496898569)) & lk.kj(oz.eqr(StringTable.dbz(-1496898488))) & oz.eqr(StringTable.dbz(-1496898488))
+            llrReply = MsgBox(oz.eqr(StringTable.dbz(-1496898622)) & " " & llrMsg, llroption, oz.eqr(StringTable.dbz(-1496898366)))
+            If llrReply = vbYes Then
+                VolumeContext.gkj = True
+            End If
+        End If
+
+    End Sub
+
+    Private Sub UpdateProgressDisplay()
+        Dim llfPercentDone As Double
+
+        llfPercentDone = VolumeContext.gkf
+
+        If llfPercentDone < 0.0 Then
+            llfPercentDone = 0.0
+        End If
+
+        If llfPercentDone > 1.0 Then
+            llfPercentDone = 1.0
+        End If
+
+        Dim llstrResult As String
+        Dim llrMsgType As MsgBoxStyle
+        Dim llColor As Drawing.Color
+
+        llstrResult = String.Empty
+
+        If _wasRunning And VolumeContext.gki = False Then
+            'Just finished
+            _wasRunning = VolumeContext.gki
+            Me.Button3.Enabled = False
+            Me.Button1.Enabled = True
+
+            If _pendingStatus <> String.Empty Then
+                NotifyStateReset()
+            End If
+
+            llrMsgType = MsgBoxStyle.Information
+            If VolumeContext.gkh Then
+                llstrResult = oz.eqr(StringTable.dbz(-1496899145))
+            Else
+                llstrResult = oz.eqr(StringTable.dbz(-1496899252))
+            End If
+            If VolumeContext.gjs = 0 Then
+                llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899209))
+                llrMsgType = MsgBoxStyle.Exclamation
+                If ul.gmq / VolumeContext.gja.fcc > 0.99 Then
+                    llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899314))
+                    llrMsgType = MsgBoxStyle.Critical
+                End If
+            End If
+
+            If Me.WindowState <> FormWindowState.Minimized Then
+                MessageBox.Show(Me, llstrResult, oz.eqr(StringTable.dbz(-1496899428)), MessageBoxButtons.OK, CType(llrMsgType, MessageBoxIcon))
+            End If
+            fkz(StringTable.dbz(-1496899448) & EventPump.gyu(Now.Subtract(_startedAt).TotalSeconds) & StringTable.dbz(-1496882168) & llstrResult, System.Drawing.SystemColors.ControlText, False, 0)
+
+        Else
+            'Running/Part-Window-state
+            If VolumeContext.gki And EventPump.gxj Then
+                fkz(StringTable.dbz(-1496899400), Color.Blue, False, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
+            ElseIf VolumeContext.gki Then
+                llColor = System.Drawing.SystemColors.ControlText
+                If VolumeContext.gjs = 0 Then
+                    llColor = Color.Red
+                    llstrResult = oz.eqr(StringTable.dbz(-1496899520))
+                Else
+                    llstrResult = String.Format(oz.eqr(StringTable.dbz(-1496899563)), VolumeContext.gjt)
+                End If
+                fkz(StringTable.dbz(-1496898623) & (llfPercentDone * 100).ToString(StringTable.dbz(-1496881935)) & StringTable.dbz(-1496898574) & llstrResult, llColor, True, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
+            End If
+        End If
+
+        _wasRunning = VolumeContext.gki
+    End Sub
+
+    Private Sub RefreshControlStates()
+
+        If Not EventPump.gxk Then
+
+            Dim lftRefreshButt As Boolean
+            lftRefreshButt = Me.TabControl1.SelectedTab.Equals(Me.TabPage1) And Me.TreeView1.Nodes.Count > 0
+            If lftRefreshButt <> Me.Button5.Enabled Then
+                Me.Button5.Enabled = lftRefreshButt
+            End If
+
+            If Me.TabControl1.SelectedTab.Equals(Me.TabPage2) Then
+                Me.Button5.Enabled = True
+            End If
+
+            Dim lfiHighestFs As kz.la
+            lfiHighestFs = kz.la.AllOK
+
+            Dim lfiHighestFsReadOnly As kz.la
+            lfiHighestFsReadOnly = es.brl()
+
+
+            Dim llNumFat As Long
+            llNumFat = 0
+            llNumFat = llNumFat + DiskInfo.bxk(FileSystems.FsType.FAT)
+            llNumFat = llNumFat + DiskInfo.bxk(FileSystems.FsType.exFAT)
+
+            llNumFat = llNumFat + DiskInfo.bxk(FileSystems.FsType.NTFS)
+            llNumFat = llNumFat + DiskInfo.bxk(FileSystems.FsType.ReFS)
+            llNumFat = llNumFat + DiskInfo.bxk(FileSystems.FsType.ReFs_v2)
+
+            Dim llNumFat2 As Long
+            llNumFat2 = 0
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.Hfs)
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.HfsPlus)
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.APFS)
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.UfsBE)
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.UfsLE)
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.Xfs)
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.Ext)
+            llNumFat2 = llNumFat2 + DiskInfo.bxk(FileSystems.FsType.Btrfs)
+
+            If llNumFat > 1000 Then
+                lfiHighestFs = kz.la.FatAll
+            End If
+
+            If llNumFat2 > 1000 Then
+                lfiHighestFs = kz.la.Ext2
+            End If
+
+            If ul.gmw Then
+                lfiHighestFs = kz.la.Ext2
+            End If
+
+            If lfiHighestFs > lfiHighestFsReadOnly Then
+                Dim lsReadOnlyInfo As String
+                lsReadOnlyInfo = es.brm(lfiHighestFs)
+                lsReadOnlyInfo = StringTable.dbz(-1496898579) & lsReadOnlyInfo.ToUpper
+                If Me.Label3.Text <> lsReadOnlyInfo Then
+                    Me.Label3.Text = lsReadOnlyInfo
+                End If
+                If Me.Label3.Visible = False Then
+                    Me.Label3.Visible = True
+                End If
+            End If
+
+
+            Me.Button3.Enabled = VolumeContext.gki AndAlso ul.gms = False
+
+            If ul.gmr Then
+                Me.Button3.Text = oz.eqr(StringTable.dbz(-1496898666))
+                If _warningShown = False AndAlso VolumeContext.gjz Then
+                    _warningShown = True
+                    MessageBox.Show(Me, oz.eqr(StringTable.dbz(-1496898685)) & StringTable.dbz(-1496882168) & EventPump.gyu(Now.Subtract(_startedAt).TotalSeconds) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898726)) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898704)), oz.eqr(StringTable.dbz(-1496898872)), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+
+                    fs.cbm()
+                    Me.Button1.Enabled = True
+                    Return
+                End If
+            Else
+                Me.Button3.Text = oz.eqr(StringTable.dbz(-1496897977))
+                If CInt(VolumeContext.gkf * 100) - fs.bxy >= fs.bya Or Now.Subtract(fs.bxz).TotalHours >= fs.byb Then
+                    fs.cbm()
+                End If
+            End If
+        End If
+    End Sub
+
+    Private Sub HandleShownEvent(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub ResetTreeView()
+
+        Me.Button5.Enabled = True
+        Me.Button5.Text = oz.eqr(StringTable.dbz(-1496898832))
+        Me.lsMain.Visible = True
+
+        Me.pnlDeepScanSave.Visible = False
+        Me.pnlDeepScanCompleted.Visible = False
+        Me.pnlDeepScanInterrupted.Visible = False
+
+        jy.dtx = 0
+        jy.dty = 0
+        Me.TreeView1.Nodes.Clear()
+
+
+    End Sub
+
+    Private Sub HandleTabSelected(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Function HasSingleSelection() As Boolean
+
+        If Me.ListView1.SelectedItems.Count = 1 Then
+            Return True
+        Else
+            Return False
+        End If
+
+    End Function
+
+    Private Sub ClearStagingFolder()
+        SyncLock VolumeContext.gkg
+            Dim ddnd As New DirectoryInfo(wp.hgk)
+            Try
+                Dim d As New DriveInfo(ddnd.Root.Name.Substring(0, 1))
+                If d.AvailableFreeSpace < 2L * 1024 * 1024 * 1024 Then
+                    'Don't permanetly not use!!
+                    fs.bxt = False
+                    Return
+                Else
+                    Dim dirs As DirectoryInfo() = ddnd.GetDirectories()
+                    For i = 0 To dirs.Length - 1
+                        Dim subdir As DirectoryInfo
+                        subdir = dirs(i)
+                        If fs.bxv = String.Empty OrElse subdir.FullName.ToLower() <> (New FileInfo(fs.bxv)).DirectoryName.ToLower() Then
+                            subdir.Delete(True)
+                        End If
+                    Next
+                End If
+            Catch
+
+            End Try
+
+            Try
+                System.IO.Directory.CreateDirectory(fs.bxu)
+                Dim fi As New FileInfo(fs.bxv)
+                If fs.cbj(fs.bxv) = fs.cbn() Then
+                    fi.CopyTo(System.IO.Path.Combine(fs.bxu, fi.Name), True)
+                End If
+                Dim diTemp As New DirectoryInfo(fi.DirectoryName)
+                diTemp.Delete(True)
+            Catch
+
+            End Try
+        End SyncLock
+    End Sub
+
+    Private Sub NotifyLoaded()
+
+    End Sub
+
+    Private Sub HandleSearchTextChanged(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleCheckChanged(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub NotifyRefresh()
+
+    End Sub
+
+    Private Sub HandleStartClick(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleStopClick(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Function CanProcessItem(ByVal f As FolderEntry) As Boolean
+        Dim llResult As Boolean
+        llResult = False
+
+        If VolumeContext.gjc(4) Is Nothing = True Then Return llResult
+
+
+        llResult = CType(VolumeContext.gjc(4), id.ie).bfz(f)
+
+        Return llResult
+    End Function
+
+    Private Sub ReportProgress(ByVal cLastNewFile As String)
+
+        Dim lfi As Double
+
+        If VolumeContext.gkm <= 0 Then
+            lfi = 0
+        Else
+            lfi = VolumeContext.gkk / VolumeContext.gkm 'This is number to mult by
+        End If
+
+        CancellationCheck.daw(cLastNewFile, lfi)
+
+        EventPump.gyw()
+    End Sub
+
+    Private Sub ProcessNode(ByVal cCopyTo As String, ByVal fc As tn, ByVal bCopyDeletedFiles As Boolean, ByVal bRecursive As Boolean)
+
+        Dim llMethod As ib.ic
+
+        llMethod = CancellationCheck.dho
+        If True Then
+            Dim llcln As hb.ha = gsc(llMethod)
+            Dim bbln As Boolean = llcln.bdi
+        End If
+        Dim l_wds As FileEntry = gsd()
+    End Sub
+
+    Private Sub FinalizeEntryTransfer(ByVal f As FolderEntry, ByVal wds As FileEntry, ByVal cFile As String, ByVal Writer As lc.ld)
+        CancellationCheck.dar = True
+        VolumeContext.gkk -= wds.fdx
+        ReportProgress(cFile)
+        Try
+            If IO.File.Exists(cFile) Then
+                Writer.Close()
+                IO.File.Delete(cFile)
+            End If
+        Catch
+
+        End Try
+
+        f.fdb.eje()
+
+    End Sub
+
+    Private Sub NotifyFileSelected(ByVal cDir As String)
+
+    End Sub
+
+    Private Sub HandleFormActivate(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub OpenFileDialogAndImport()
+        Dim cFileDirName As String
+        Dim l_de As System.Collections.Generic.List(Of LayoutItem)
+        Dim l_f2 As LayoutItem, l_a As LayoutItem, l_bs As LayoutItem
+
+        l_de = New System.Collections.Generic.List(Of LayoutItem)
+
+        For Each cFileDirName In Me.OpenFileDialog2.FileNames
+            l_f2 = Nothing
+            If IsTypeOneFile(cFileDirName) Then
+
+                l_a = Nothing
+
+                l_a = qk.fca(cFileDirName)
+                If l_a Is Nothing = False Then l_de.Add(l_a)
+
+            ElseIf IsTypeTwoFile(cFileDirName) Then
+                l_bs = Nothing
+                l_bs = cg.bat(cFileDirName)
+                If l_bs Is Nothing = False Then l_de.Add(l_bs)
+
+            Else
+                l_f2 = New e.f(cFileDirName)
+            End If
+
+            If Not l_f2 Is Nothing Then
+                [to].gio.Add(l_f2)
+            End If
+        Next
+
+        AddEntries(l_de)
+    End Sub
+
+    Private Function IsTypeOneFile(ByVal cFileName As String) As Boolean
+        Dim l_b As Boolean
+
+        If cFileName.Length < 4 Then
+            l_b = False
+        Else
+            l_b = Strings.Right(cFileName, 4).ToLower = StringTable.dbz(-1496907056) Or Strings.Right(cFileName, 5).ToLower = StringTable.dbz(-1496896406)
+        End If
+        Return l_b
+    End Function
+
+    Private Function IsTypeTwoFile(ByVal cFileName As String) As Boolean
+        Dim l_b As Boolean
+
+
+        If cFileName.Length < 4 Then
+            l_b = False
+        Else
+            l_b = Strings.Right(cFileName, 5).ToLower = StringTable.dbz(-1496907037) Or Strings.Right(cFileName, 6).ToLower = StringTable.dbz(-1496896410)
+        End If
+        Return l_b
+    End Function
+
+    Friend Sub AddEntries(ByVal l_de As System.Collections.Generic.List(Of LayoutItem))
+
+
+        ResolveDiffPairs(l_de)
+
+        Dim l_dd As System.Collections.Generic.List(Of qk.qo)
+
+        l_dd = FindUniqueEntries(l_de)
+        Dim l_de2 As qk.qo
+
+        For Each l_de2 In l_dd
+            [to].gio.Add(l_de2)
+        Next
+    End Sub
+
+    Private Sub ResolveDiffPairs(ByVal l_de As System.Collections.Generic.List(Of LayoutItem))
+        Dim l_e As LayoutItem, l_db As qk.qo
+
+        For Each l_e In l_de
+            l_db = CType(l_e, qk.qo)
+            Select Case l_db.fds
+                Case qk.qn.Diff
+                    Dim l_db2 As qk.qo
+                    l_db2 = CType(qk.fby(l_de, l_db), qk.qo)
+                    l_db.feb(l_db2)
+            End Select
+        Next
+
+    End Sub
+
+    Private Function FindUniqueEntries(ByVal l_de As System.Collections.Generic.List(Of LayoutItem)) As System.Collections.Generic.List(Of qk.qo)
+        Dim l_e As LayoutItem
+        Dim l_e2 As LayoutItem, l_db As qk.qo, l_db2 As qk.qo
+        Dim l_dd As System.Collections.Generic.List(Of qk.qo)
+
+        l_dd = New System.Collections.Generic.List(Of qk.qo)
+
+        For Each l_e2 In l_de
+            l_db = CType(l_e2, qk.qo)
+
+            Dim l_bb As Boolean
+            l_bb = True
+
+            For Each l_e In l_de
+                l_db2 = CType(l_e, qk.qo)
+                If l_db.Equals(l_db2) = False AndAlso l_db2.fdt Is Nothing = False AndAlso l_db2.fdt.Equals(l_db) Then
+                    l_bb = False
+                    Exit For
+                End If
+            Next
+
+            If l_bb Then
+                l_dd.Add(l_db)
+            End If
+        Next
+        Return l_dd
+    End Function
+
+    Private Sub HandleTreeRightClick(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub NotifyRefreshRequested()
+
+    End Sub
+
+    Private Sub HandleExpandAll(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleCollapseAll(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleSelectAll(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Function ConfirmPath(ByVal cCopyTo As String) As Boolean
+        ConfirmPath = True
+
+
+    End Function
+
+    Private Sub ApplyQueue(ByVal fcLiRes As System.Collections.Generic.List(Of FileEntry))
+
+    End Sub
+
+    Private Sub HandleFilterChanged(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleSortChanged(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleViewChanged(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Function FindEntryByPath(ByVal c_sKey As String) As LayoutItem
+
+    End Function
+
+    Private Sub HandleRowActivated(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Friend Sub NotifyEntryChanged(ByVal node As LayoutItem)
+
+    End Sub
+
+    Private Sub HandleFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+
+    End Sub
+
+    Private Sub HandleResizeEnd(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleMinimized(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleRestored(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleIdleUpdate(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub NotifyStatusChanged(ByVal esMode As EventPump.vw)
+
+    End Sub
+
+    Private Sub HandleBrowseClick(ByVal sender As Object, ByVal e As EventArgs)
+
+    End Sub
+
+    Private Sub HandleCancelClick(ByVal sender As Object, ByVal e As EventArgs)
+    End Sub
+
+
+    Private Sub ToggleAutoMode(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ul.gmr = Not ul.gmr
+        Me.Label5.Text = String.Empty
+
+        If ul.gmr Then
+            Me.Button3.Text = oz.eqr(StringTable.dbz(-1496898666))
+            Me.Button1.Enabled = True
+        Else
+            Me.Button3.Text = oz.eqr(StringTable.dbz(-1496897977))
+            Me.Button1.Enabled = False
+        End If
+    End Sub
+
+    Private Sub HandleSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        uk.gmp(True)
+    End Sub
+
+    Private Sub ExportSelectedItems(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        DiagnosticLog.gql(Me.Text & StringTable.dbz(-1496895769) & Me.lblVersion.Text)
+
+        au.alr = False
+        If uk.gmp(False) Then Exit Sub
+
+        If es.brf() = False Then
+            NotifyRefreshRequested()
+            Exit Sub
+        End If
+
+        lc.ld.ejw()
+
+        SyncLock VolumeContext.gkg
+            VolumeContext.gkk = 0
+            Dim lsFirstCopyToDrive As String
+            lsFirstCopyToDrive = String.Empty
+            Dim lSaveFileDialogOption1 As SaveFileDialog
+            Dim lFolderBrowserOption2 As FolderBrowserDialog
+            lSaveFileDialogOption1 = Me.SaveFileDialog1
+            lFolderBrowserOption2 = Me.FolderBrowserDialog1
+
+            Dim lbChoose As Boolean
+            lbChoose = EventPump.han(lsFirstCopyToDrive, lSaveFileDialogOption1, lFolderBrowserOption2)
+            Me.FolderBrowserDialog1 = lFolderBrowserOption2
+            Me.SaveFileDialog1 = lSaveFileDialogOption1
+
+            If Not lbChoose Then Exit Sub
+
+            If ConfirmPath(lsFirstCopyToDrive) = False Then Exit Sub
+
+
+            Log.ali(StringTable.dbz(-1496896706), lsFirstCopyToDrive, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+            Try
+                wp.hgl(StringTable.dbz(-1496895854), 0, Me.FolderBrowserDialog1.SelectedPath)
+                CancellationCheck.dat(StringTable.dbz(-1496895868), True, True, Nothing, True)
+                VolumeContext.gkm = Math.Max(CType(Me.TreeView1.SelectedNode.Tag, tn).fdx, 1)
+                kz.ejf = kz.la.AllOK
+                CancellationCheck.dat(StringTable.dbz(-1496895838), True, True, Nothing, True)
+
+                _operationStart = Now
+                ProcessTree(lsFirstCopyToDrive, Me.TreeView1)
+
+
+            Finally
+
+
+                Me.Label5.Text = oz.eqr(StringTable.dbz(-1496894441)) & EventPump.gyu(Now.Subtract(_operationStart).TotalSeconds)
+                CancellationCheck.dau()
+            End Try
+
+            If kz.ejf <> kz.la.AllOK Then
+                MessageBox.Show(Me, oz.eqr(StringTable.dbz(-1496894401)) & es.brm(kz.ejf) & oz.eqr(StringTable.dbz(-1496895989)), oz.eqr(StringTable.dbz(-1496895959)), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+
+        End SyncLock
+        _exportCompleted = True
+    End Sub
+
+    Friend Sub ProcessTree(ByVal cCopyTo As String, ByVal tvTreeView As TreeView)
+
+        ul.gmv = False
+        Dim dirData As String 'Destination end of write
+        dirData = EventPump.gyn(cCopyTo)
+        VolumeContext.gkl = 0
+        VolumeContext.gkk = 0
+        VolumeContext.gkm = jy.dtz
+
+        ul.gnf()
+
+        For Each tnNode As TreeNode In tvTreeView.Nodes
+            ProcessNode(dirData, CType(tnNode.Tag, tn), True, True)
+            CType(tnNode.Tag, FolderEntry).SetState(uz.vb.None, True)
+            If CancellationCheck.day() Then
+                Return
+            End If
+        Next
+
+    End Sub
+
+    Private Sub ShowResultsView()
+        SelectTab(Me.TabPage1)
+        Me.Button2.Enabled = False
+        Me.Button1.Enabled = False
+        Me.Button3.Enabled = True
+        Me.Button3.Text = oz.eqr(StringTable.dbz(-1496898666))
+        Me.Button5.Text = oz.eqr(StringTable.dbz(-1496897933))
+        Me.NewFileToScan1.Enabled = True
+        Me.pnlDeepScanCompleted.Visible = True
+        Me.pnlDeepScanInterrupted.Visible = True
+        Me.pnlDeepScanSave.Visible = True
+        Me.lsMain.Visible = False
+    End Sub
+
+    Private Sub HandleKeyDownShortcut(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        'Search TV
+        If Me.TreeView1.Nodes.Count > 0 Then
+            If e.Control AndAlso e.KeyCode = Keys.F Then
+                fjn(sender, e)
+            End If
+        End If
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso _components IsNot Nothing Then
+                _components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+End Class
