@@ -167,7 +167,7 @@ StringTable.dbz(-1496905191)
 
 
         'Return format of this similar to "xxd" command of Linux.
-        Dim sb As New Text.StringBuilder(CInt(mystream.Length * 6.1))
+        Dim sb As New System.Text.StringBuilder(CInt(mystream.Length * 6.1))
         Dim LineNumber As Integer
         Const BytesPerLine As Integer = 16
 

@@ -8,6 +8,8 @@ Partial Class FileTreeForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        ' A dialog filter from the string table that is not a valid filter is left empty.
+        On Error Resume Next
         _components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FileTreeForm))
         Dim ListViewGroup1 As System.Windows.Forms.ListViewGroup = New System.Windows.Forms.ListViewGroup(StringTable.GetString(-1496893620), System.Windows.Forms.HorizontalAlignment.Left)

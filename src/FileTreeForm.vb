@@ -99,11 +99,13 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     Private Sub HandleTreeAfterSelect(ByVal sender As System.Object, ByVal e As TreeViewEventArgs)
-
+        If TypeOf e.Node.Tag Is FolderEntry Then
+            ShowFiles(CType(e.Node.Tag, FolderEntry).__n84ba479adf95a5e15d9e507a.Where(Function(entry) Not TypeOf entry Is FolderEntry).ToList())
+        End If
     End Sub
 
     Private Sub SelectTab(ByVal tp As TabPage)
-
+        Me.TabControl1.SelectedTab = tp
     End Sub
 
     Private Sub NotifyStateReset()
@@ -367,7 +369,18 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     Private Sub HandleStartClick(ByVal sender As Object, ByVal e As EventArgs)
-
+        If Not HasSingleSelection() Then Return
+        Dim source As LayoutItem = CType(Me.ListView1.SelectedItems(0).Tag, LayoutItem)
+        If Not source.ReadSector(0, DiskModel.EmptySector, False) Then
+            RaiseEntrySelected(source)
+            Return
+        End If
+        ResetTreeView()
+        ShowResultsView()
+        _startedAt = Now
+        _wasRunning = True
+        VolumeContext.Scan(source, Sub(root) Me.TreeView1.Nodes.Add(NewNode(root)))
+        Me.Button2.Enabled = True
     End Sub
 
     Private Sub HandleStopClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -411,6 +424,36 @@ Partial Friend NotInheritable Class FileTreeForm
             Dim bbln As Boolean = llcln.bdi
         End If
         Dim l_wds As FileEntry = gsd()
+        Dim folder As FolderEntry = TryCast(fc, FolderEntry)
+        If folder Is Nothing Then Return
+        Dim cDir As String = cCopyTo
+        If gsc(llMethod).bdi Then cDir = IO.Path.Combine(cCopyTo, folder.__nae538b7355117840bb55ac80)
+        IO.Directory.CreateDirectory(cDir)
+        For Each l_wds In folder.__n84ba479adf95a5e15d9e507a
+            If CancellationCheck.day() Then Return
+            If TypeOf l_wds Is FolderEntry Then
+                If bRecursive Then ProcessNode(cDir, l_wds, bCopyDeletedFiles, bRecursive)
+                Continue For
+            End If
+            Dim cFile As String = IO.Path.Combine(cDir, l_wds.__nae538b7355117840bb55ac80)
+            Dim Writer As New lc.ld(cFile)
+            VolumeContext.gkk += l_wds.fdx
+            Dim done As Long = 0
+            Do While done < l_wds.fdx
+                EventPump.gyw()
+                If CancellationCheck.day() Then
+                    FinalizeEntryTransfer(folder, l_wds, cFile, Writer)
+                    Return
+                End If
+                Dim data As Byte() = VolumeContext.gjc(l_wds.bhn).__ncebc031c79f42794552831f7(l_wds.bgl + done, Math.Min(1048576, l_wds.fdx - done), False)
+                If data.Length = 0 Then Exit Do
+                Writer.Write(data, 0, data.Length)
+                done += data.Length
+            Loop
+            Writer.Close()
+            VolumeContext.gkl += 1
+            ReportProgress(cFile)
+        Next
     End Sub
 
     Private Sub FinalizeEntryTransfer(ByVal f As FolderEntry, ByVal wds As FileEntry, ByVal cFile As String, ByVal Writer As lc.ld)
@@ -599,7 +642,8 @@ Partial Friend NotInheritable Class FileTreeForm
     End Function
 
     Private Sub HandleRowActivated(ByVal sender As Object, ByVal e As EventArgs)
-
+        Dim entry As FileEntry = gsd()
+        If entry IsNot Nothing Then Preview(entry)
     End Sub
 
     Friend Sub NotifyEntryChanged(ByVal node As LayoutItem)
@@ -607,7 +651,7 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     Private Sub HandleFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
-
+        BoxedAppBridge.ShutdownSdk()
     End Sub
 
     Private Sub HandleResizeEnd(ByVal sender As Object, ByVal e As EventArgs)

@@ -266,7 +266,7 @@ Module PartitionScanner
         Dim first As e.SectorBuffer = Nothing
         Dim header As New GptEntry
 
-        For Each partition In partitions
+        For Each partition As e.LayoutItem In partitions
             Trace.Assert(partition IsNot Nothing)
 
             Dim subpartitions As New List(Of LayoutParser.LinkItem)
@@ -647,7 +647,7 @@ Module PartitionScanner
         Dim first As e.SectorBuffer = Nothing
 
         Dim result As New List(Of e.LayoutItem)
-        For Each partition In partitions
+        For Each partition As e.LayoutItem In partitions
 
             For i As Integer = 0 To 1000
                 EventPump.gyw()

@@ -1,0 +1,175 @@
+Partial Friend NotInheritable Class FileTreeForm
+
+    ' The designer's controls under the names that FileTreeForm.vb gives them.
+    Friend Button1 As ToolStripButton
+    Friend Button2 As ToolStripSplitButton
+    Friend Button3 As ToolStripButton
+    Friend Button5 As ToolStripDropDownButton
+    Friend ProgressBar1 As ToolStripProgressBar
+    Friend TreeView1 As TreeView
+    Friend FolderTree As TreeView
+    Friend ListView1 As ListView
+    Friend TabControl1 As FileExplorerControl
+    Friend TabPage1 As TabPage
+    Friend TabPage2 As TabPage
+    Friend Label3 As ToolStripLabel
+    Friend Label5 As ToolStripStatusLabel
+    Friend lblVersion As ToolStripStatusLabel
+    Friend lsMain As Label
+    Friend NewFileToScan1 As ToolStripMenuItem
+    ''' <summary>Shown when the join dialog is not to ask again; it opens that dialog.</summary>
+    Friend __n34358c747d3556bb2e308ffb As ToolStripButton
+    ''' <summary>The panels of a scan's results view.</summary>
+    Friend ReadOnly pnlDeepScanSave, pnlDeepScanCompleted, pnlDeepScanInterrupted As New Panel
+    ''' <summary>The media player of the preview, Nothing where there is none.</summary>
+    Friend ffz As Object
+    ''' <summary>The files shown in FileList.</summary>
+    Private _listed As New List(Of FileEntry)
+    Private _search As SearchFilterForm
+
+    Friend Sub New()
+        InitializeComponent()
+        Button1 = ToolStripButton1
+        Button2 = ToolStripSplitButton1
+        Button3 = ToolStripButton2
+        Button5 = ToolStripDropDownButton1
+        ProgressBar1 = ToolStripProgressBar1
+        TreeView1 = FolderTreeView
+        FolderTree = FolderTreeView
+        ListView1 = SourceListView
+        TabControl1 = ExplorerTabs
+        TabPage1 = FilesTabPage
+        TabPage2 = SourceTabPage
+        Label3 = ToolStripLabel2
+        Label5 = ToolStripStatusLabel2
+        lblVersion = ToolStripStatusLabel1
+        lsMain = SourceLinkLabel
+        NewFileToScan1 = ToolStripMenuItem1
+        __n34358c747d3556bb2e308ffb = ToolStripButton5
+        AddHandler Load, Sub() DispatchLoad()
+        AddHandler FormClosing, AddressOf HandleFormClosing
+        AddHandler KeyDown, AddressOf HandleKeyDownShortcut
+        AddHandler Timer1.Tick, AddressOf HandleTimerTick
+        AddHandler ToolStripButton1.Click, AddressOf HandleStartClick
+        AddHandler ToolStripButton2.Click, AddressOf ToggleAutoMode
+        AddHandler ToolStripButton5.Click, AddressOf HandleSettingsClick
+        AddHandler ToolStripMenuItem12.Click, AddressOf ExportSelectedItems
+        AddHandler ToolStripMenuItem1.Click, AddressOf HandleOpenClick
+        AddHandler ToolStripMenuItem3.Click, AddressOf HandleOpenLayoutClick
+        AddHandler ToolStripMenuItem4.Click, AddressOf HandleSaveImageClick
+        AddHandler ToolStripMenuItem6.Click, AddressOf HandleAboutClick
+        AddHandler FolderTreeView.AfterSelect, AddressOf HandleTreeAfterSelect
+        AddHandler FileList.RetrieveVirtualItem, AddressOf HandleRetrieveFileItem
+        AddHandler FileList.SelectedIndexChanged, AddressOf HandleRowActivated
+    End Sub
+
+    Private Sub HandleTimerTick(ByVal sender As Object, ByVal e As EventArgs)
+        UpdateProgressDisplay()
+        RefreshControlStates()
+    End Sub
+
+    ''' <summary>Shows the sources in the sources tab.</summary>
+    Private Sub glc()
+        SourceListView.Items.Clear()
+        For Each source As LayoutItem In [to].gio
+            SourceListView.Items.Add(New ListViewItem(New String() {source.ToString(), EventPump.gzl(source.Capacity)}) With {.Tag = source})
+        Next
+    End Sub
+
+    ''' <summary>Shows the status text in its colour, and the progress bar while busy.</summary>
+    Private Sub fkz(ByVal statusText As String, ByVal color As Color, ByVal busy As Boolean, ByVal progressValue As Integer)
+        Label5.Text = statusText
+        Label5.ForeColor = color
+        ProgressBar1.Visible = busy
+        ProgressBar1.Value = Math.Max(0, Math.Min(ProgressBar1.Maximum, progressValue))
+    End Sub
+
+    Private Function gsc(ByVal method As ib.ic) As hb.ha
+        Return New hb.ha With {.bdi = (method = ib.ic.KeepFolders)}
+    End Function
+
+    ''' <summary>The file selected in the file list, or Nothing.</summary>
+    Private Function gsd() As FileEntry
+        If FileList.SelectedIndices.Count <> 1 Then Return Nothing
+        Return _listed(FileList.SelectedIndices(0))
+    End Function
+
+    ''' <summary>Searches the found files and lists the matches.</summary>
+    Private Sub fjn(ByVal sender As Object, ByVal e As EventArgs)
+        If _search Is Nothing OrElse _search.IsDisposed OrElse Not SearchFilterForm.RememberSearch Then _search = New SearchFilterForm()
+        _search._outcome = DialogOutcome.None
+        _search.ShowDialog(Me)
+        If _search._outcome <> DialogOutcome.Search OrElse _search._result Is Nothing Then Return
+        ShowFiles(_search._result.Apply(From node As TreeNode In TreeView1.Nodes Select CType(node.Tag, FolderEntry)))
+        TabControl1.SelectedTab = FilesTabPage
+    End Sub
+
+    Private Sub ShowFiles(ByVal files As List(Of FileEntry))
+        _listed = files
+        FileList.VirtualListSize = files.Count
+        FileList.Invalidate()
+    End Sub
+
+    Private Sub HandleRetrieveFileItem(ByVal sender As Object, ByVal e As RetrieveVirtualItemEventArgs)
+        Dim entry As FileEntry = _listed(e.ItemIndex)
+        e.Item = New ListViewItem(New String() {entry.__nae538b7355117840bb55ac80, EventPump.gzl(entry.fdx), entry.Modified.ToString(), entry.bhp()})
+    End Sub
+
+    Private Function NewNode(ByVal folder As FolderEntry) As TreeNode
+        Dim node As New TreeNode(folder.__nae538b7355117840bb55ac80) With {.Tag = folder}
+        For Each child As FileEntry In folder.__n84ba479adf95a5e15d9e507a
+            If TypeOf child Is FolderEntry Then node.Nodes.Add(NewNode(CType(child, FolderEntry)))
+        Next
+        Return node
+    End Function
+
+    ''' <summary>The hex dump of a file's start; images and media in their own tabs where they can be shown.</summary>
+    Private Sub Preview(ByVal entry As FileEntry)
+        Dim data As Byte() = VolumeContext.gjc(entry.bhn).__ncebc031c79f42794552831f7(entry.bgl, Math.Min(entry.fdx, 4194304), False)
+        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(data, 0, Math.Min(data.Length, 65536)))
+        PreviewTabControl.SelectedTab = PreviewTabPage4
+        Select Case BoxedAppBridge.ClassifyExtension(IO.Path.GetExtension(entry.__nae538b7355117840bb55ac80))
+            Case BoxedAppBridge.FileKind.Image
+                Try
+                    PreviewPictureBox.Image = Image.FromStream(New IO.MemoryStream(data))
+                    PreviewTabControl.SelectedTab = PreviewTabPage1
+                Catch ex As ArgumentException
+                    Log.ali(ex.Message)
+                End Try
+            Case BoxedAppBridge.FileKind.Audio, BoxedAppBridge.FileKind.Video
+                If ffz Is Nothing Then BoxedAppBridge.EmbedMediaPlayer(ffz, Me, PreviewTabPage5)
+                If BoxedAppBridge.MountStreamAsVirtualFile(New IO.MemoryStream(data), IO.Path.Combine(wp.hgk, entry.__nae538b7355117840bb55ac80)) Then PreviewTabControl.SelectedTab = PreviewTabPage5
+        End Select
+    End Sub
+
+    Private Sub HandleOpenClick(ByVal sender As Object, ByVal e As EventArgs)
+        If OpenFileDialog2.ShowDialog(Me) <> DialogResult.OK Then Return
+        Try
+            OpenFileDialogAndImport()
+        Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        glc()
+    End Sub
+
+    Private Sub HandleOpenLayoutClick(ByVal sender As Object, ByVal e As EventArgs)
+        If OpenFileDialog3.ShowDialog(Me) <> DialogResult.OK Then Return
+        Try
+            Dim layout As LayoutItem = LayoutParser.LoadLayout(OpenFileDialog3.FileName)
+            If layout IsNot Nothing Then [to].gio.Add(layout)
+        Catch ex As Exception
+            MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        glc()
+    End Sub
+
+    Private Sub HandleSaveImageClick(ByVal sender As Object, ByVal e As EventArgs)
+        If HasSingleSelection() Then FileExporter.SaveFile(SaveFileDialog2, CType(ListView1.SelectedItems(0).Tag, LayoutItem), Me)
+    End Sub
+
+    Private Sub HandleAboutClick(ByVal sender As Object, ByVal e As EventArgs)
+        Using about As New AboutDialog()
+            about.ShowDialog(Me)
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,422 @@
+Imports System.IO
+
+''' <summary>Trace output: a message and the values it reports.</summary>
+Friend Module Log
+    Friend Sub ali(ByVal message As String, ByVal ParamArray values() As Object)
+        Trace.WriteLine(Compose(message, values))
+    End Sub
+
+    Friend Sub Info(ByVal message As String, ByVal ParamArray values() As Object)
+        ali(message, values)
+    End Sub
+
+    Friend Function Compose(ByVal message As String, ByVal values() As Object) As String
+        Dim parts As New List(Of String) From {message}
+        For Each value As Object In values
+            If value IsNot Nothing Then parts.Add(value.ToString())
+        Next
+        Return String.Join(" ", parts)
+    End Function
+End Module
+
+''' <summary>The diagnostic trace, kept apart from the ordinary one by its category.</summary>
+Friend Module DiagnosticLog
+    Friend Sub gql(ByVal message As String, ByVal ParamArray values() As Object)
+        Trace.WriteLine(Log.Compose(message, values), "diagnostic")
+    End Sub
+End Module
+
+Friend Module ab
+    ''' <summary>Trace switch; the start's initialisation runs under it.</summary>
+    Friend cm As Boolean = True
+End Module
+
+Friend Module qa
+    ''' <summary>Initialisation at the start.</summary>
+    Friend Sub bqx()
+        BoxedAppBridge.InitializeSdk()
+    End Sub
+End Module
+
+Friend Module yz
+    ''' <summary>The window title.</summary>
+    Friend ReadOnly Property bwb As String
+        Get
+            Return String.Concat(Application.ProductName, " ", Application.ProductVersion)
+        End Get
+    End Property
+End Module
+
+Friend Module k
+    ''' <summary>The program icon (a blank placeholder) as the bytes of an .ico file.</summary>
+    Friend ReadOnly Property fbu As Byte()
+        Get
+            Using icon As Stream = GetType(k).Assembly.GetManifestResourceStream("App.ico"), copy As New MemoryStream()
+                icon.CopyTo(copy)
+                Return copy.ToArray()
+            End Using
+        End Get
+    End Property
+End Module
+
+''' <summary>Virtual disk images as sources.</summary>
+Friend Module qk
+    Friend Enum qn
+        Whole
+        Diff
+    End Enum
+
+    ''' <summary>A virtual disk; a differencing one (Diff) is paired with its parent in fdt.</summary>
+    Friend Class qo
+        Inherits LayoutItem
+        Friend fds As qn
+        Friend fdt As qo
+        Private ReadOnly _disk As DiscUtils.VirtualDisk
+        Friend ReadOnly ParentPaths As New List(Of String)
+
+        Friend Sub New(ByVal disk As DiscUtils.VirtualDisk, ByVal fileName As String)
+            _disk = disk
+            _name = Path.GetFileName(fileName)
+            _key = Path.GetFullPath(fileName)
+            _length = disk.Capacity
+            For Each layer As DiscUtils.VirtualDiskLayer In disk.Layers
+                If layer.NeedsParent Then
+                    fds = qn.Diff
+                    For Each location As String In layer.GetParentLocations()
+                        ParentPaths.Add(Path.GetFullPath(Path.Combine(Path.GetDirectoryName(_key), location)))
+                    Next
+                End If
+                Exit For
+            Next
+        End Sub
+
+        Friend Sub feb(ByVal other As qo)
+            fdt = other
+        End Sub
+
+        Friend Overrides Function ReadAt(ByVal position As Long, ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer) As Integer
+            SyncLock _disk
+                _disk.Content.Position = position
+                Return _disk.Content.Read(buffer, offset, count)
+            End SyncLock
+        End Function
+    End Class
+
+    Friend Function fco(ByVal data As Byte()) As Icon
+        Return New Icon(New MemoryStream(data))
+    End Function
+
+    Friend Function fca(ByVal fileName As String) As LayoutItem
+        Return New qo(New DiscUtils.Vhd.Disk(fileName, FileAccess.Read), fileName)
+    End Function
+
+    ''' <summary>The item in the list that is item's parent disk.</summary>
+    Friend Function fby(ByVal items As List(Of LayoutItem), ByVal item As qo) As LayoutItem
+        For Each other As LayoutItem In items
+            If other IsNot item AndAlso item.ParentPaths.Contains(other.__n8ae5bfdc554b19380eb061cd()) Then Return other
+        Next
+        Return Nothing
+    End Function
+End Module
+
+Friend Module cg
+    ''' <summary>A virtual disk of any format that DiscUtils opens, Nothing for an unknown one.</summary>
+    Friend Function bat(ByVal fileName As String) As LayoutItem
+        Dim disk As DiscUtils.VirtualDisk = DiscUtils.VirtualDisk.OpenDisk(fileName, FileAccess.Read)
+        If disk Is Nothing Then Return Nothing
+        Return New qk.qo(disk, fileName)
+    End Function
+End Module
+
+''' <summary>Text to show for a string of the table.</summary>
+Friend Module oz
+    Friend Function eqr(ByVal text As String) As String
+        Return text
+    End Function
+End Module
+
+Friend Module lk
+    Friend Function kj(ByVal text As String) As String
+        Return text
+    End Function
+End Module
+
+''' <summary>The sources.</summary>
+Friend Module [to]
+    Friend gio As New List(Of LayoutItem)
+End Module
+
+''' <summary>The UI pump and the formatting of values.</summary>
+Friend Module EventPump
+    ''' <summary>The scan waits; its progress shows in blue.</summary>
+    Friend gxj As Boolean
+    ''' <summary>Control states are held as they are.</summary>
+    Friend gxk As Boolean
+    Friend gxl As New CursorState
+
+    Friend Enum vw
+        Normal
+    End Enum
+
+    Friend Class UniqueSet(Of T)
+        Inherits HashSet(Of T)
+
+        Friend Sub hby(ByVal item As T)
+            Add(item)
+        End Sub
+
+        Friend Function hbx(ByVal item As T) As Boolean
+            Return Contains(item)
+        End Function
+    End Class
+
+    Friend Class CursorState
+        Friend Sub fli(ByVal busy As Boolean)
+            Application.UseWaitCursor = busy
+        End Sub
+    End Class
+
+    Friend Sub gyw()
+        Application.DoEvents()
+    End Sub
+
+    Friend Sub DoEvents()
+        gyw()
+    End Sub
+
+    Friend Function gyu(ByVal seconds As Double) As String
+        Return TimeSpan.FromSeconds(Math.Round(seconds)).ToString()
+    End Function
+
+    Friend Function gzl(ByVal bytes As Long) As String
+        Dim units() As String = {"B", "KB", "MB", "GB", "TB"}
+        Dim value As Double = bytes
+        Dim unit As Integer = 0
+        Do While value >= 1024 AndAlso unit < units.Length - 1
+            value /= 1024
+            unit += 1
+        Loop
+        Return String.Concat(Math.Round(value, 1), " ", units(unit))
+    End Function
+
+    ''' <summary>A big-endian 32-bit value, as the APM map stores it, in machine order.</summary>
+    Friend Function gzg(ByVal value As UInteger) As UInteger
+        Return (value << 24) Or ((value And &HFF00UI) << 8) Or ((value >> 8) And &HFF00UI) Or (value >> 24)
+    End Function
+
+    ''' <summary>The destination folder, made if missing.</summary>
+    Friend Function gyn(ByVal path As String) As String
+        Return Directory.CreateDirectory(path).FullName
+    End Function
+
+    ''' <summary>Asks for the folder files are recovered into.</summary>
+    Friend Function han(ByRef destination As String, ByRef saveDialog As SaveFileDialog, ByRef folderDialog As FolderBrowserDialog) As Boolean
+        If folderDialog.ShowDialog() <> DialogResult.OK Then Return False
+        destination = folderDialog.SelectedPath
+        Return destination <> String.Empty
+    End Function
+End Module
+
+''' <summary>The run state of a scan.</summary>
+Friend Module ul
+    ''' <summary>Sectors of the source the scan has read.</summary>
+    Friend gmq As Long
+    ''' <summary>The scan needs the highest edition.</summary>
+    Friend gmw As Boolean
+    ''' <summary>A stop is under way.</summary>
+    Friend gms As Boolean
+    ''' <summary>A stop was asked for.</summary>
+    Friend gmr As Boolean
+    ''' <summary>Files were held back from the last recovery.</summary>
+    Friend gmv As Boolean
+
+    ''' <summary>A new run: no stop asked for.</summary>
+    Friend Sub gnf()
+        gmr = False
+        gms = False
+    End Sub
+End Module
+
+Friend Module kz
+    Friend Enum la
+        AllOK
+        FatAll
+        Ext2
+    End Enum
+
+    ''' <summary>The highest edition the last recovery needed.</summary>
+    Friend ejf As la
+End Module
+
+Friend Module FileSystems
+    Friend Enum FsType
+        FAT
+        exFAT
+        NTFS
+        ReFS
+        ReFs_v2
+        Hfs
+        HfsPlus
+        APFS
+        UfsBE
+        UfsLE
+        Xfs
+        Ext
+        Btrfs
+    End Enum
+End Module
+
+''' <summary>The file systems found, counted by type.</summary>
+Friend Module DiskInfo
+    Private ReadOnly _counts As New Dictionary(Of FileSystems.FsType, Long)
+
+    Friend Sub Add(ByVal type As FileSystems.FsType)
+        _counts(type) = bxk(type) + 1
+    End Sub
+
+    Friend Sub Clear()
+        _counts.Clear()
+    End Sub
+
+    Friend Function bxk(ByVal type As FileSystems.FsType) As Long
+        Dim count As Long = 0
+        _counts.TryGetValue(type, count)
+        Return count
+    End Function
+
+    Friend Function GetFsCount(ByVal type As FileSystems.FsType) As Long
+        Return bxk(type)
+    End Function
+End Module
+
+''' <summary>Scan checkpoints, and the stream a joined file is written to.</summary>
+Friend Module fs
+    Friend bxs As FileStream
+    ''' <summary>Checkpoints are written.</summary>
+    Friend bxt As Boolean = True
+    ''' <summary>The folder the last checkpoint is kept in.</summary>
+    Friend bxu As String = Path.Combine(wp.hgk, "saved")
+    ''' <summary>The checkpoint file.</summary>
+    Friend bxv As String = String.Empty
+    ''' <summary>Percent done, and time, at the last checkpoint.</summary>
+    Friend bxy As Integer
+    Friend bxz As Date = Now
+    ''' <summary>Percent, and hours, between checkpoints.</summary>
+    Friend bya As Integer = 10
+    Friend byb As Double = 1
+
+    Friend Sub cbm()
+        bxy = CInt(VolumeContext.gkf * 100)
+        bxz = Now
+        If Not bxt Then Return
+        Try
+            bxv = Path.Combine(wp.hgk, "scan", "checkpoint.txt")
+            Directory.CreateDirectory(Path.GetDirectoryName(bxv))
+            File.WriteAllText(bxv, CheckpointText())
+        Catch ex As IOException
+            bxt = False
+        End Try
+    End Sub
+
+    Private Function CheckpointText() As String
+        Dim source As String = If(VolumeContext.gja Is Nothing, String.Empty, VolumeContext.gja.__n8ae5bfdc554b19380eb061cd())
+        Return String.Join(vbLf, source, bxy, VolumeContext.gjs)
+    End Function
+
+    ''' <summary>The hash of a checkpoint file.</summary>
+    Friend Function cbj(ByVal path As String) As String
+        Return Hash(File.ReadAllBytes(path))
+    End Function
+
+    ''' <summary>The hash of the current checkpoint.</summary>
+    Friend Function cbn() As String
+        Return Hash(System.Text.Encoding.UTF8.GetBytes(CheckpointText()))
+    End Function
+
+    Private Function Hash(ByVal data As Byte()) As String
+        Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create()
+            Return BitConverter.ToString(md5.ComputeHash(data))
+        End Using
+    End Function
+End Module
+
+''' <summary>Totals of the files found.</summary>
+Friend Module jy
+    Friend dtx As Long
+    Friend dty As Long
+    Friend dtz As Long
+End Module
+
+''' <summary>Settings.</summary>
+Friend Module wp
+    ''' <summary>The program's working folder.</summary>
+    Friend hgk As String = Path.Combine(Path.GetTempPath(), Application.ProductName)
+
+    Friend Sub hgl(ByVal key As String, ByVal index As Integer, ByVal value As String)
+        SaveSetting(Application.ProductName, "Settings", key & index, value)
+    End Sub
+End Module
+
+Friend Module au
+    Friend alr As Boolean
+End Module
+
+''' <summary>Tells that a source can't be read.</summary>
+Friend Class fd
+    Private ReadOnly _device As LayoutItem
+
+    Friend Sub New(ByVal device As LayoutItem)
+        _device = device
+    End Sub
+
+    Friend Sub co()
+        MessageBox.Show(AppHost.ehl().eih, _device.__n46f191aa659f1e0925e6e8fb(), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+End Class
+
+Namespace id
+    ''' <summary>A volume that tells whether a folder lies on it.</summary>
+    Friend Class ie
+        Inherits LayoutItem
+
+        Friend Function bfz(ByVal folder As FolderEntry) As Boolean
+            Return VolumeContext.gjc.IndexOf(Me) = folder.bhn
+        End Function
+    End Class
+End Namespace
+
+Namespace ib
+    ''' <summary>How recovered folders are laid out.</summary>
+    Friend Enum ic
+        KeepFolders
+        Flat
+    End Enum
+End Namespace
+
+Namespace hb
+    ''' <summary>The recovery settings of a layout: bdi makes each folder a folder.</summary>
+    Friend Class ha
+        Friend bdi As Boolean
+    End Class
+End Namespace
+
+Namespace lc
+    ''' <summary>Writes one recovered file, counting what all writers wrote since ejw.</summary>
+    Friend Class ld
+        Inherits FileStream
+        Friend Shared Written As Long
+
+        Friend Sub New(ByVal path As String)
+            MyBase.New(path, FileMode.Create, FileAccess.Write)
+        End Sub
+
+        Public Overrides Sub Write(ByVal array() As Byte, ByVal offset As Integer, ByVal count As Integer)
+            MyBase.Write(array, offset, count)
+            Written += count
+        End Sub
+
+        Friend Shared Sub ejw()
+            Written = 0
+        End Sub
+    End Class
+End Namespace
