@@ -126,8 +126,8 @@ Partial Friend NotInheritable Class FileTreeForm
     ''' <summary>The hex dump of a file's start; images and media in their own tabs where they can be shown.</summary>
     Private Sub Preview(ByVal entry As FileEntry)
         Dim data As Byte() = VolumeContext.gjc(entry.bhn).__ncebc031c79f42794552831f7(entry.bgl, Math.Min(entry.fdx, 4194304), False)
-        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(data, 0, Math.Min(data.Length, 65536)))
         PreviewTabControl.SelectedTab = PreviewTabPage4
+        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(data, 0, Math.Min(data.Length, 4096)))
         Select Case BoxedAppBridge.ClassifyExtension(IO.Path.GetExtension(entry.__nae538b7355117840bb55ac80))
             Case BoxedAppBridge.FileKind.Image
                 Try

@@ -152,7 +152,22 @@ Namespace e
             Try
                 Marshal.Copy(New Byte(size - 1) {}, 0, ptr, size)
                 Marshal.Copy(Data, offset, ptr, length)
-                Marshal.PtrToStructure(ptr, target)
+                Try
+                    Marshal.PtrToStructure(ptr, target)
+                Catch ex As ArgumentException
+                    ' Mono reads ANSI text as UTF-8 and refuses bytes that Windows would map; in
+                    ' the ANSI text fields those bytes are read as "?".
+                    If target.GetType().StructLayoutAttribute.CharSet = CharSet.Unicode Then Throw
+                    For Each field As Reflection.FieldInfo In target.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
+                        Dim text As MarshalAsAttribute = CType(Attribute.GetCustomAttribute(field, GetType(MarshalAsAttribute)), MarshalAsAttribute)
+                        If text Is Nothing OrElse text.Value <> UnmanagedType.ByValTStr Then Continue For
+                        Dim start As Integer = CType(Attribute.GetCustomAttribute(field, GetType(FieldOffsetAttribute)), FieldOffsetAttribute).Value
+                        For i As Integer = start To start + text.SizeConst - 1
+                            If Marshal.ReadByte(ptr, i) >= &H80 Then Marshal.WriteByte(ptr, i, &H3F)
+                        Next
+                    Next
+                    Marshal.PtrToStructure(ptr, target)
+                End Try
             Finally
                 Marshal.FreeHGlobal(ptr)
             End Try
