@@ -4,6 +4,7 @@ Partial Friend NotInheritable Class AboutDialog
     End Sub
 
     Private Sub ConfirmButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConfirmButton.Click
+        Me.Close()
     End Sub
 
     Private Sub WebsiteLink_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WebsiteLink.Click

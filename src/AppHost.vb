@@ -108,7 +108,9 @@ Friend Module CancellationCheck
         daw(Nothing, fraction)
     End Sub
 
+    ''' <summary>Ends the operation: the window closes and a Cancel no longer counts.</summary>
     Friend Sub dau()
+        _cancelled = False
         AppHost.ehl().eif.Hide()
     End Sub
 
