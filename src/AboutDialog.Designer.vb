@@ -152,7 +152,7 @@ Partial Class AboutDialog
         Me.LayoutPanel.Controls.Add(Me.WebsiteLink, 1, 1)
         Me.LayoutPanel.Controls.Add(Me.DescriptionLabel, 1, 0)
         Me.LayoutPanel.Controls.Add(Me.SubtitleLabel, 1, 2)
-        Me.LayoutPanel.Controls.Add(Me.ConfirmButton, 0, 8)
+        Me.LayoutPanel.Controls.Add(Me.ConfirmButton, 0, 9)
         Me.LayoutPanel.Controls.Add(Me.NoteLabel, 1, 7)
         Me.LayoutPanel.Controls.Add(Me.CopyrightLabel, 0, 7)
         Me.LayoutPanel.Controls.Add(Me.MaskedInput, 1, 5)
