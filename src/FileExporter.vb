@@ -67,7 +67,7 @@ Friend Module FileExporter
                             End If
                             CurrentSector += BuffSizeInSectors
                         Else
-                            For sectorindex As Int64 = 0 To BuffSizeInSectors - 1
+                            For sectorindex As Int64 = 0 To Math.Min(BuffSizeInSectors, disk.SectorCount - CurrentSector) - 1
                                 Dim sector As SectorBuffer = DiskModel.EmptySector
                                 disk.ReadSector(CurrentSector, sector, False)
                                 Marshal.Copy(sector.Data, 0, dump_ptr, 512)

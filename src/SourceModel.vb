@@ -193,9 +193,9 @@ Namespace e
             End SyncLock
         End Function
 
-        ''' <summary>128 sectors a read where the image is made of whole 64 KiB blocks, else one, so a dump never runs past its end.</summary>
+        ''' <summary>Sectors read at a time when the image is copied: 64 KiB, or the whole of a smaller one.</summary>
         Friend Function BufferSectorCount() As Long
-            Return If(SectorCount Mod 128 = 0 AndAlso Capacity Mod 512 = 0, 128, 1)
+            Return Math.Max(1, Math.Min(128, SectorCount))
         End Function
 
         ''' <summary>Keeps other programs from writing to the image while it is copied.</summary>

@@ -28,6 +28,7 @@ Friend NotInheritable Class Modal
             Dim dialogForm As Form = CType(GetType(FileDialog).GetField("form", Hidden).GetValue(Dialog), Form)
             If dialogForm IsNot Nothing AndAlso dialogForm.Visible Then
                 GetType(FileDialog).GetField("fileNames", Hidden).SetValue(Dialog, New String() {FileName})
+                GetType(FileDialog).GetField("disable_form_closed_event", Hidden).SetValue(Dialog, True)
                 dialogForm.DialogResult = DialogResult.OK
                 Return
             End If
