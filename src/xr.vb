@@ -60,7 +60,7 @@ Partial Public NotInheritable Class xr
                 partsTable.RowStyles.Add(New RowStyle(SizeType.Absolute))
                 partsTable.RowCount += 1
                 ' Groups are numbered from 1 in the order of uk.gmj.
-                Dim newGroupBox As New GroupBox With {.Text = String.Concat(StringTable.dbz(-1496947034), (rowIndex + 1), StringTable.dbz(-1496888215), EventPump.gzl(groupSizes(group.Key))),
+                Dim newGroupBox As New GroupBox With {.Text = String.Concat(StringTable.dbz(-1496947034), CStr(rowIndex + 1), StringTable.dbz(-1496888215), EventPump.gzl(groupSizes(group.Key))),
                     .Dock = DockStyle.Fill, .AutoSize = True
                 }
                 Dim groupBox As GroupBox = newGroupBox
@@ -187,7 +187,7 @@ Partial Public NotInheritable Class xr
                 For Each candidate As FileEntry In folder.__n84ba479adf95a5e15d9e507a
                     If TypeOf candidate Is uz.FolderEntry Then Continue For
                     If candidate.__nae538b7355117840bb55ac80.Length = clickedEntry.__nae538b7355117840bb55ac80.Length Then
-                        Log.ali(StringTable.dbz(-1496948341), candidate.__nae538b7355117840bb55ac80(candidate.__nae538b7355117840bb55ac80.Length - baseName.Length), candidate.__nae538b7355117840bb55ac80, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                        Log.ali(StringTable.dbz(-1496948341), candidate.__nae538b7355117840bb55ac80(baseName.Length), candidate.__nae538b7355117840bb55ac80, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                         Dim partNumber As Integer = 0
                         ' A name with this ending keeps part number 0; any other suffix must parse
                         ' as a number or CInt throws.

@@ -14,6 +14,7 @@ Friend NotInheritable Class Modal
     Friend Dialog As FileDialog
     Friend FileName As String
     Friend OnForm As Action(Of Form)
+    Private ReadOnly _answered As New HashSet(Of Form)
 
     Friend Sub New(Optional ByVal dialog As FileDialog = Nothing, Optional ByVal fileName As String = Nothing, Optional ByVal onForm As Action(Of Form) = Nothing)
         Me.Dialog = dialog
@@ -38,7 +39,7 @@ Friend NotInheritable Class Modal
             If form.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(CStr(form.GetType().GetField("msgbox_text", Hidden).GetValue(form)))
                 form.DialogResult = DialogResult.OK
-            ElseIf OnForm IsNot Nothing AndAlso form.GetType().Namespace <> GetType(Form).Namespace Then
+            ElseIf OnForm IsNot Nothing AndAlso form.GetType().Namespace <> GetType(Form).Namespace AndAlso _answered.Add(form) Then
                 OnForm(form)
             End If
         Next
