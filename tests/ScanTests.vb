@@ -45,7 +45,7 @@ Public Class ScanTests
         Scan(form)
         Dim found As Dictionary(Of String, FileEntry) = Files(CType(form.FolderTreeView.Nodes(0).Tag, FolderEntry))
         Assert.Equal(IO.File.ReadAllBytes(Path.Combine(Folder, "ntfs.dat")), Data(found("ntfs.dat")))
-        Assert.Equal(100L, found("note.bin").fdx)
+        Assert.Equal(IO.File.ReadAllBytes(Path.Combine(Folder, "note.bin")), Data(found("note.bin")))
         Assert.Equal(1L, DiskInfo.bxk(FileSystems.FsType.NTFS))
         form.Close()
     End Sub
