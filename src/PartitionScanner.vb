@@ -394,7 +394,7 @@ Module PartitionScanner
         Loop
     End Sub
 
-    Private Sub RemoveDuplicates(ByVal partitions As List(Of e.LayoutItem))
+    Friend Sub RemoveDuplicates(ByVal partitions As List(Of e.LayoutItem))
         Dim partitionKeys As New EventPump.UniqueSet(Of String)
 
         Dim i As Integer = 0

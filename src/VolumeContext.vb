@@ -45,13 +45,9 @@ Friend Class VolumeContext
         gki = True
         Try
             Dim sources As New List(Of LayoutItem) From {source}
-            Dim ranges As New List(Of LayoutItem)
-            Dim keys As New EventPump.UniqueSet(Of String)
-            For Each range As LayoutItem In PartitionScanner.ScanPartitionSectors(sources, New List(Of LayoutItem), False).Concat(
-                PartitionScanner.CollectGptEntries(sources, New List(Of LayoutItem))).Concat(PartitionScanner.ScanApmPartitions(sources))
-                If Not keys.hbx(range.__n8ae5bfdc554b19380eb061cd()) Then ranges.Add(range)
-                keys.hby(range.__n8ae5bfdc554b19380eb061cd())
-            Next
+            Dim ranges As List(Of LayoutItem) = PartitionScanner.ScanPartitionSectors(sources, New List(Of LayoutItem), False).Concat(
+                PartitionScanner.CollectGptEntries(sources, New List(Of LayoutItem))).Concat(PartitionScanner.ScanApmPartitions(sources)).ToList()
+            PartitionScanner.RemoveDuplicates(ranges)
             If ranges.Count = 0 Then ranges.Add(source)
             For i As Integer = 0 To ranges.Count - 1
                 If CancellationCheck.day() Then Exit For
