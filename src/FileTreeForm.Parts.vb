@@ -125,20 +125,21 @@ Partial Friend NotInheritable Class FileTreeForm
 
     ''' <summary>The hex dump of a file's start; images and media in their own tabs where they can be shown.</summary>
     Private Sub Preview(ByVal entry As FileEntry)
-        Dim data As Byte() = VolumeContext.gjc(entry.bhn).__ncebc031c79f42794552831f7(entry.bgl, Math.Min(entry.fdx, 4194304), False)
+        Dim volume As LayoutItem = VolumeContext.gjc(entry.bhn)
         PreviewTabControl.SelectedTab = PreviewTabPage4
-        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(data, 0, Math.Min(data.Length, 4096)))
+        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(volume.__ncebc031c79f42794552831f7(entry.bgl, Math.Min(entry.fdx, 4096), False)))
+        Dim data As Func(Of IO.MemoryStream) = Function() New IO.MemoryStream(volume.__ncebc031c79f42794552831f7(entry.bgl, Math.Min(entry.fdx, 4194304), False))
         Select Case BoxedAppBridge.ClassifyExtension(IO.Path.GetExtension(entry.__nae538b7355117840bb55ac80))
             Case BoxedAppBridge.FileKind.Image
                 Try
-                    PreviewPictureBox.Image = Image.FromStream(New IO.MemoryStream(data))
+                    PreviewPictureBox.Image = Image.FromStream(data())
                     PreviewTabControl.SelectedTab = PreviewTabPage1
                 Catch ex As ArgumentException
                     Log.ali(ex.Message)
                 End Try
             Case BoxedAppBridge.FileKind.Audio, BoxedAppBridge.FileKind.Video
                 If ffz Is Nothing Then BoxedAppBridge.EmbedMediaPlayer(ffz, Me, PreviewTabPage5)
-                If BoxedAppBridge.MountStreamAsVirtualFile(New IO.MemoryStream(data), IO.Path.Combine(wp.hgk, entry.__nae538b7355117840bb55ac80)) Then PreviewTabControl.SelectedTab = PreviewTabPage5
+                If BoxedAppBridge.MountStreamAsVirtualFile(data(), IO.Path.Combine(wp.hgk, entry.__nae538b7355117840bb55ac80)) Then PreviewTabControl.SelectedTab = PreviewTabPage5
         End Select
     End Sub
 
