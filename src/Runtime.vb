@@ -79,15 +79,13 @@ Friend Module qk
             _name = Path.GetFileName(fileName)
             _key = Path.GetFullPath(fileName)
             _length = disk.Capacity
-            For Each layer As DiscUtils.VirtualDiskLayer In disk.Layers
-                If layer.NeedsParent Then
-                    fds = qn.Diff
-                    For Each location As String In layer.GetParentLocations()
-                        ParentPaths.Add(Path.GetFullPath(Path.Combine(Path.GetDirectoryName(_key), location)))
-                    Next
-                End If
-                Exit For
-            Next
+            Dim layer As DiscUtils.VirtualDiskLayer = disk.Layers.First()
+            If layer.NeedsParent Then
+                fds = qn.Diff
+                For Each location As String In layer.GetParentLocations()
+                    ParentPaths.Add(Path.GetFullPath(Path.Combine(Path.GetDirectoryName(_key), location)))
+                Next
+            End If
         End Sub
 
         Friend Sub feb(ByVal other As qo)
