@@ -297,6 +297,7 @@ Partial Friend NotInheritable Class FileTreeForm
         jy.dtx = 0
         jy.dty = 0
         Me.TreeView1.Nodes.Clear()
+        ShowFiles(New List(Of FileEntry))
 
 
     End Sub

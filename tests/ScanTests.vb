@@ -65,13 +65,15 @@ Public Class ScanTests
     End Sub
 
     <Fact>
-    Public Sub ProgressShowsFinishedAndNothingFound()
+    Public Sub ProgressShowsFinishedAndNothingFoundAndANewScanEmptiesTheFileList()
         Dim zero As String = Path.Combine(Folder, "zero.img")
         IO.File.WriteAllBytes(zero, New Byte(512 * 2048 - 1) {})
         Dim form As FileTreeForm = StartMainForm(FatImage, zero)
         Using modal As New Modal()
             Scan(form)
             Pump(1500)
+            form.FolderTreeView.SelectedNode = form.FolderTreeView.Nodes(0)
+            Assert.Equal(2, form.FileList.VirtualListSize)
             form.SourceListView.Items(1).Selected = True
             form.Button1.PerformClick()
             Pump(1500)
@@ -82,6 +84,7 @@ Public Class ScanTests
             Assert.Contains(StringTable.dbz(-1496899314), modal.Messages(1))
             Assert.EndsWith(modal.Messages(1), form.ToolStripStatusLabel2.Text)
             Assert.Empty(form.FolderTreeView.Nodes)
+            Assert.Equal(0, form.FileList.VirtualListSize)
             Assert.True(form.ToolStripButton1.Enabled)
         End Using
         form.Close()
