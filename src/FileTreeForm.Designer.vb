@@ -819,6 +819,7 @@ Partial Class FileTreeForm
         'PreviewTextBox
         '
         Me.PreviewTextBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PreviewTextBox.Font = New System.Drawing.Font(System.Drawing.FontFamily.GenericMonospace, 8.25!)
         Me.PreviewTextBox.Location = New System.Drawing.Point(3, 3)
         Me.PreviewTextBox.MaxLength = 6291456
         Me.PreviewTextBox.Multiline = True
@@ -827,7 +828,7 @@ Partial Class FileTreeForm
         Me.PreviewTextBox.ScrollBars = System.Windows.Forms.ScrollBars.Both
         Me.PreviewTextBox.Size = New System.Drawing.Size(495, 146)
         Me.PreviewTextBox.TabIndex = 0
-        Me.PreviewTextBox.WordWrap = False
+        Me.PreviewTextBox.WordWrap = True
         '
         'PreviewTabPage5
         '

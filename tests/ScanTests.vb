@@ -123,6 +123,34 @@ Public Class ScanTests
         form.Close()
     End Sub
 
+    ''' <summary>Selects a folder, then the named file in it, and gives the time its preview took.</summary>
+    Private Shared Function PreviewTime(ByVal form As FileTreeForm, ByVal folder As TreeNode, ByVal name As String) As TimeSpan
+        form.FolderTreeView.SelectedNode = folder
+        Dim index As Integer = Enumerable.Range(0, form.FileList.VirtualListSize).First(Function(i) form.FileList.Items(i).Text = name)
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        form.FileList.SelectedIndices.Add(index)
+        Application.DoEvents()
+        Return watch.Elapsed
+    End Function
+
+    <Fact>
+    Public Sub PreviewingFilesOneAfterAnotherStaysFast()
+        ' As in a new program: once a line shows that its font kerns, Mono's text boxes measure every later line in that font
+        ' character by character with all the text before it, for the rest of the process.
+        CType(GetType(TextBox).Assembly.GetType("System.Windows.Forms.Line").GetField("kerning_fonts", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing), Hashtable).Clear()
+        Dim form As FileTreeForm = StartMainForm(FatImage)
+        Dim first, again As TimeSpan
+        Using New Modal()
+            Scan(form)
+            Dim root As TreeNode = form.FolderTreeView.Nodes(0)
+            first = PreviewTime(form, root.Nodes(1), "data.003")
+            PreviewTime(form, root, "hello.bin")
+            again = PreviewTime(form, root.Nodes(1), "data.003")
+        End Using
+        form.Close()
+        Assert.True(again.TotalMilliseconds < 20 * Math.Max(first.TotalMilliseconds, 50), first.ToString() & " then " & again.ToString())
+    End Sub
+
     ''' <summary>A disk in memory whose sectors are set by the test.</summary>
     Private Shared Function Disk(ByVal sectors As Integer, ByVal ParamArray writes() As Tuple(Of Integer, Integer, Byte())) As LayoutItem
         Dim bytes(sectors * 512 - 1) As Byte
