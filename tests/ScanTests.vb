@@ -112,11 +112,8 @@ Public Class ScanTests
     Public Sub SelectingAFolderListsItsFilesAndAFileShowsItsHexDump()
         Dim form As FileTreeForm = StartMainForm(FatImage)
         Scan(form)
-        form.FolderTreeView.SelectedNode = form.FolderTreeView.Nodes(0)
+        PreviewFile(form, form.FolderTreeView.Nodes(0), "hello.bin")
         Assert.Equal(2, form.FileList.VirtualListSize)
-        Dim index As Integer = If(form.FileList.Items(0).Text = "hello.bin", 0, 1)
-        form.FileList.SelectedIndices.Add(index)
-        Application.DoEvents()
         Dim bytes As Byte() = IO.File.ReadAllBytes(Path.Combine(Folder, "hello.bin"))
         Assert.Equal(BoxedAppBridge.BuildHexDump(New MemoryStream(bytes)), form.PreviewTextBox.Text)
         Assert.Same(form.PreviewTabPage4, form.PreviewTabControl.SelectedTab)
@@ -124,7 +121,7 @@ Public Class ScanTests
     End Sub
 
     ''' <summary>Selects a folder, then the named file in it, and gives the time its preview took.</summary>
-    Private Shared Function PreviewTime(ByVal form As FileTreeForm, ByVal folder As TreeNode, ByVal name As String) As TimeSpan
+    Private Shared Function PreviewFile(ByVal form As FileTreeForm, ByVal folder As TreeNode, ByVal name As String) As TimeSpan
         form.FolderTreeView.SelectedNode = folder
         Dim index As Integer = Enumerable.Range(0, form.FileList.VirtualListSize).First(Function(i) form.FileList.Items(i).Text = name)
         Dim watch As Stopwatch = Stopwatch.StartNew()
@@ -143,9 +140,9 @@ Public Class ScanTests
         Using New Modal()
             Scan(form)
             Dim root As TreeNode = form.FolderTreeView.Nodes(0)
-            first = PreviewTime(form, root.Nodes(1), "data.003")
-            PreviewTime(form, root, "hello.bin")
-            again = PreviewTime(form, root.Nodes(1), "data.003")
+            first = PreviewFile(form, root.Nodes(1), "data.003")
+            PreviewFile(form, root, "hello.bin")
+            again = PreviewFile(form, root.Nodes(1), "data.003")
         End Using
         form.Close()
         Assert.True(again.TotalMilliseconds < 20 * Math.Max(first.TotalMilliseconds, 50), first.ToString() & " then " & again.ToString())
