@@ -189,10 +189,10 @@ Partial Public NotInheritable Class xr
                     If candidate.__nae538b7355117840bb55ac80.Length = clickedEntry.__nae538b7355117840bb55ac80.Length Then
                         Log.ali(StringTable.dbz(-1496948341), candidate.__nae538b7355117840bb55ac80(baseName.Length), candidate.__nae538b7355117840bb55ac80, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                         Dim partNumber As Integer = 0
-                        ' A name with this ending keeps part number 0; any other suffix must parse
-                        ' as a number or CInt throws.
+                        ' A name with this ending keeps part number 0; a name whose other suffix is
+                        ' not a number is no part and is skipped.
                         If Not Microsoft.VisualBasic.Right(candidate.__nae538b7355117840bb55ac80.ToLower(), 4) = StringTable.dbz(-1496906955) Then
-                            partNumber = CInt(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength))
+                            If Not Integer.TryParse(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength), partNumber) Then Continue For
                         End If
                         Log.ali(StringTable.dbz(-1496948303), partNumber, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                         If Microsoft.VisualBasic.Left(candidate.__nae538b7355117840bb55ac80, baseName.Length).ToLower() = baseName.ToLower() Then
@@ -221,8 +221,8 @@ Partial Public NotInheritable Class xr
                 CancellationCheck.dau()
                 Log.ali(String.Concat(StringTable.dbz(-1496899946), outputPath))
                 DiagnosticLog.gql(StringTable.dbz(-1496948353), baseName, layout.__n8bcf139d7f2fca0bfd347d64, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
-                ' Starts a new instance of the tool with the joined file as its argument.
-                Diagnostics.Process.Start(Application.ExecutablePath, String.Concat(StringTable.dbz(-1496899946), outputPath))
+                ' Starts a new instance of the tool with the joined file as its one quoted argument.
+                Diagnostics.Process.Start(Application.ExecutablePath, String.Concat("""", StringTable.dbz(-1496899946), outputPath, """"))
 
                 ' Closes only when there was one group; with more it stays open for the rest.
                 If PartsLayout.RowStyles.Count = 1 Then
@@ -231,6 +231,7 @@ Partial Public NotInheritable Class xr
 
             Catch ex As Exception
                 If AppHost.ehl().eif.Visible Then CancellationCheck.dau()
+                If fs.bxs IsNot Nothing Then fs.bxs.Close()
                 Log.ali(StringTable.dbz(-1496948467), ex.Message, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 EventPump.gxl.fli(False)
             End Try

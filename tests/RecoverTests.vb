@@ -149,7 +149,11 @@ Public Class RecoverTests
 
     <Fact>
     Public Sub JoinWritesThePartsInOrderIntoOneFile()
-        Dim form As FileTreeForm = StartMainForm(FatImage)
+        ' Beside the parts lies a file of the same name length whose suffix is no number.
+        IO.File.Copy(FatImage, Path.Combine(Folder, "join.img"), True)
+        MakeFile("read.txt", 20, 9)
+        Run("mcopy -i join.img read.txt ::parts")
+        Dim form As FileTreeForm = StartMainForm(Path.Combine(Folder, "join.img"))
         Scan(form)
         Environment.CurrentDirectory = Directory.CreateDirectory(Path.Combine(Folder, "joined")).FullName
         Dim joined As Boolean = False
@@ -157,6 +161,7 @@ Public Class RecoverTests
                                              If joined Then Return
                                              joined = True
                                              CType(shown, xr).PartsLayout.Controls.OfType(Of Button)().Single().PerformClick()
+                                             shown.Close()
                                          End Sub)
             form.ToolStripButton5.PerformClick()
         End Using
