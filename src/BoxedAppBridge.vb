@@ -172,7 +172,7 @@ StringTable.dbz(-1496905191)
         Const BytesPerLine As Integer = 16
 
 
-        For LineNumber = 0 To bytes.Length \ BytesPerLine
+        For LineNumber = 0 To (bytes.Length - 1) \ BytesPerLine
 
 
             sb.Append((LineNumber * 16).ToString(StringTable.dbz(-1496881735)))
@@ -282,9 +282,9 @@ StringTable.dbz(-1496905191)
 
             Dim tp As Boolean = False
             Dim key As RegistryKey
-            ' The key is opened writable, so the call can throw without write rights. The Catch
-            ' then leaves the player Nothing.
-            key = Registry.LocalMachine.OpenSubKey(StringTable.dbz(-1496849744), True)
+            ' The key is opened read-only, as only its values are read. A missing key makes the
+            ' next line throw, and the Catch then leaves the player Nothing.
+            key = Registry.LocalMachine.OpenSubKey(StringTable.dbz(-1496849744), False)
 
             If key.OpenSubKey(StringTable.dbz(-1496849797)) IsNot Nothing Then
                 ' A missing value converts to 0 through CInt, which counts as not present.
