@@ -97,7 +97,7 @@ Friend Module FileExporter
                 MessageBox.Show(p, "Error dumping file system data: " & ex.Message, "KaDet - All Drives", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
-            Return True
+            Return CurrentSector >= disk.SectorCount
         End If
 
         Return False
