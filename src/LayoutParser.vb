@@ -86,8 +86,8 @@ Partial Module LayoutParser
                             If node.Attributes(i).Value.ToLower.Trim = "paraqueue" Then itemAnchor = Placement.Pbottom
                         End If
                         If node.Attributes(i).Name.ToLower = "grouptogether" Then
-                            If node.Attributes(i).Value.ToLower.Trim = "" Then itemSize = SizeMode.Wide
-                            If node.Attributes(i).Value.ToLower.Trim = "" Then itemSize = SizeMode.Normal
+                            If node.Attributes(i).Value.ToLower.Trim = "true" Then itemSize = SizeMode.Wide
+                            If node.Attributes(i).Value.ToLower.Trim = "false" Then itemSize = SizeMode.Normal
                         End If
                         If node.Attributes(i).Name.ToLower = "linesinsync" Then itemLines = node.Attributes(i).Value
                         If node.Attributes(i).Name.ToLower = "maxlines" Then itemMaxLines = node.Attributes(i).Value
