@@ -192,7 +192,8 @@ Partial Public NotInheritable Class xr
                         ' A name with this ending keeps part number 0; a name whose other suffix is
                         ' not a number is no part and is skipped.
                         If Not Microsoft.VisualBasic.Right(candidate.__nae538b7355117840bb55ac80.ToLower(), 4) = StringTable.dbz(-1496906955) Then
-                            If Not Integer.TryParse(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength), partNumber) Then Continue For
+                            If Not IsNumeric(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength)) Then Continue For
+                            partNumber = CInt(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength))
                         End If
                         Log.ali(StringTable.dbz(-1496948303), partNumber, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                         If Microsoft.VisualBasic.Left(candidate.__nae538b7355117840bb55ac80, baseName.Length).ToLower() = baseName.ToLower() Then
