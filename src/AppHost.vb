@@ -8,7 +8,7 @@ Friend NotInheritable Class AppHost
     Public Shared Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
-        Application.Run(ehl().CreateMainForm(args))
+        Application.Run(GetCurrent().CreateMainForm(args))
     End Sub
 
     ''' <summary>The main window, with each source given on the command line opened.</summary>
@@ -26,21 +26,13 @@ Friend NotInheritable Class AppHost
         Return _mainForm
     End Function
 
-    Friend Shared Function ehl() As AppHost
+    Friend Shared Function GetCurrent() As AppHost
         If _current Is Nothing Then _current = New AppHost()
         Return _current
     End Function
 
-    Friend Shared Function GetCurrent() As AppHost
-        Return ehl()
-    End Function
-
-    Friend Function eih() As FileTreeForm
-        Return _mainForm
-    End Function
-
     Friend Function GetMainForm() As FileTreeForm
-        Return eih()
+        Return _mainForm
     End Function
 
     ''' <summary>The progress window of CancellationCheck.</summary>
@@ -82,24 +74,20 @@ Friend Module CancellationCheck
     Private _cancelled As Boolean
 
     ''' <summary>Opens the progress window; canCancel shows its Cancel button.</summary>
-    Friend Sub dat(ByVal text As String, ByVal showBar As Boolean, ByVal canCancel As Boolean, ByVal owner As Object, ByVal keepOnTop As Boolean)
+    Friend Sub ReportStatus(ByVal text As String, ByVal showBar As Boolean, ByVal canCancel As Boolean, ByVal owner As Object, ByVal keepOnTop As Boolean)
         _cancelled = False
-        Dim window As ProgressWindow = AppHost.ehl().eif
+        Dim window As ProgressWindow = AppHost.GetCurrent().eif
         window.Text = text
         window.StatusLabel.Text = text
         window.Bar.Visible = showBar
         window.CancelButton1.Visible = canCancel
         window.TopMost = keepOnTop
-        If Not window.Visible Then window.Show(AppHost.ehl().eih)
-        EventPump.gyw()
-    End Sub
-
-    Friend Sub ReportStatus(ByVal text As String, ByVal showBar As Boolean, ByVal canCancel As Boolean, ByVal owner As Object, ByVal keepOnTop As Boolean)
-        dat(text, showBar, canCancel, owner, keepOnTop)
+        If Not window.Visible Then window.Show(AppHost.GetCurrent().GetMainForm)
+        EventPump.DoEvents()
     End Sub
 
     Friend Sub daw(ByVal fileName As String, ByVal fraction As Double)
-        Dim window As ProgressWindow = AppHost.ehl().eif
+        Dim window As ProgressWindow = AppHost.GetCurrent().eif
         If fileName IsNot Nothing Then window.StatusLabel.Text = fileName
         window.Bar.Value = CInt(Math.Max(0, Math.Min(1, fraction)) * window.Bar.Maximum)
     End Sub
@@ -109,22 +97,14 @@ Friend Module CancellationCheck
     End Sub
 
     ''' <summary>Ends the operation: the window closes and a Cancel no longer counts.</summary>
-    Friend Sub dau()
-        _cancelled = False
-        AppHost.ehl().eif.Hide()
-    End Sub
-
     Friend Sub Finish()
-        dau()
+        _cancelled = False
+        AppHost.GetCurrent().eif.Hide()
     End Sub
 
     ''' <summary>Cancel was pressed, or a stop was asked for while a scan runs.</summary>
-    Friend Function day() As Boolean
-        Return _cancelled OrElse (VolumeContext.gki AndAlso ul.gmr)
-    End Function
-
     Friend Function IsCancelled() As Boolean
-        Return day()
+        Return _cancelled OrElse (VolumeContext.gki AndAlso ul.gmr)
     End Function
 
     Friend Sub Cancel()

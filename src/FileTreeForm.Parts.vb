@@ -135,7 +135,7 @@ Partial Friend NotInheritable Class FileTreeForm
                     PreviewPictureBox.Image = Image.FromStream(data())
                     PreviewTabControl.SelectedTab = PreviewTabPage1
                 Catch ex As ArgumentException
-                    Log.ali(ex.Message)
+                    Log.Info(ex.Message)
                 End Try
             Case BoxedAppBridge.FileKind.Audio, BoxedAppBridge.FileKind.Video
                 If ffz Is Nothing Then BoxedAppBridge.EmbedMediaPlayer(ffz, Me, PreviewTabPage5)

@@ -163,7 +163,7 @@ Partial Friend NotInheritable Class FileTreeForm
             If VolumeContext.gjs = 0 Then
                 llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899209))
                 llrMsgType = MsgBoxStyle.Exclamation
-                If ul.gmq / VolumeContext.gja.fcc > 0.99 Then
+                If ul.gmq / VolumeContext.gja.SectorCount > 0.99 Then
                     llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899314))
                     llrMsgType = MsgBoxStyle.Critical
                 End If
@@ -412,7 +412,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
         CancellationCheck.daw(cLastNewFile, lfi)
 
-        EventPump.gyw()
+        EventPump.DoEvents()
     End Sub
 
     Private Sub ProcessNode(ByVal cCopyTo As String, ByVal fc As tn, ByVal bCopyDeletedFiles As Boolean, ByVal bRecursive As Boolean)
@@ -431,7 +431,7 @@ Partial Friend NotInheritable Class FileTreeForm
         If gsc(llMethod).bdi Then cDir = IO.Path.Combine(cCopyTo, folder.__nae538b7355117840bb55ac80)
         IO.Directory.CreateDirectory(cDir)
         For Each l_wds In folder.__n84ba479adf95a5e15d9e507a
-            If CancellationCheck.day() Then Return
+            If CancellationCheck.IsCancelled() Then Return
             If TypeOf l_wds Is FolderEntry Then
                 If bRecursive Then ProcessNode(cDir, l_wds, bCopyDeletedFiles, bRecursive)
                 Continue For
@@ -441,8 +441,8 @@ Partial Friend NotInheritable Class FileTreeForm
             VolumeContext.gkk += l_wds.fdx
             Dim done As Long = 0
             Do While done < l_wds.fdx
-                EventPump.gyw()
-                If CancellationCheck.day() Then
+                EventPump.DoEvents()
+                If CancellationCheck.IsCancelled() Then
                     FinalizeEntryTransfer(folder, l_wds, cFile, Writer)
                     Return
                 End If
@@ -732,13 +732,13 @@ Partial Friend NotInheritable Class FileTreeForm
             If ConfirmPath(lsFirstCopyToDrive) = False Then Exit Sub
 
 
-            Log.ali(StringTable.dbz(-1496896706), lsFirstCopyToDrive, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+            Log.Info(StringTable.dbz(-1496896706), lsFirstCopyToDrive, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
             Try
                 wp.hgl(StringTable.dbz(-1496895854), 0, Me.FolderBrowserDialog1.SelectedPath)
-                CancellationCheck.dat(StringTable.dbz(-1496895868), True, True, Nothing, True)
+                CancellationCheck.ReportStatus(StringTable.dbz(-1496895868), True, True, Nothing, True)
                 VolumeContext.gkm = Math.Max(CType(Me.TreeView1.SelectedNode.Tag, tn).fdx, 1)
                 kz.ejf = kz.la.AllOK
-                CancellationCheck.dat(StringTable.dbz(-1496895838), True, True, Nothing, True)
+                CancellationCheck.ReportStatus(StringTable.dbz(-1496895838), True, True, Nothing, True)
 
                 _operationStart = Now
                 ProcessTree(lsFirstCopyToDrive, Me.TreeView1)
@@ -748,7 +748,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
 
                 Me.Label5.Text = oz.eqr(StringTable.dbz(-1496894441)) & EventPump.gyu(Now.Subtract(_operationStart).TotalSeconds)
-                CancellationCheck.dau()
+                CancellationCheck.Finish()
             End Try
 
             If kz.ejf <> kz.la.AllOK Then
@@ -773,7 +773,7 @@ Partial Friend NotInheritable Class FileTreeForm
         For Each tnNode As TreeNode In tvTreeView.Nodes
             ProcessNode(dirData, CType(tnNode.Tag, tn), True, True)
             CType(tnNode.Tag, FolderEntry).SetState(uz.vb.None, True)
-            If CancellationCheck.day() Then
+            If CancellationCheck.IsCancelled() Then
                 Return
             End If
         Next

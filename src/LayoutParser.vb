@@ -11,8 +11,8 @@ Partial Module LayoutParser
     Private Function bli(ByVal node As XmlNode) As LayoutItem
         'Return Nothing if space, comment or whatnot
         Dim item As LayoutItem = Nothing
-        Log.ali(StringTable.dbz(-1496972559))
-        Log.ali(node.Name)
+        Log.Info(StringTable.dbz(-1496972559))
+        Log.Info(node.Name)
         ' Element names are matched without regard to case.
         Select Case node.Name.ToLower
             Case "margins" : item = New SeparatorItem()
@@ -218,12 +218,12 @@ Partial Module LayoutParser
                 End If
                 If Not position = String.Empty AndAlso Not (found.__n8ae5bfdc554b19380eb061cd() = position) Then
                     DiagnosticLog.gql("238", found.__n1be95aa8e1eb22fdb0bc6600(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
-                    Log.ali("238", found.__n1be95aa8e1eb22fdb0bc6600(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    Log.Info("238", found.__n1be95aa8e1eb22fdb0bc6600(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Throw New System.Exception("Error: depth " & layoutName)
                 End If
                 ' A zero or missing height is taken from the looked-up item.
                 If height = 0 Then
-                    height = found.__n7f2f6aa003dc46f8ae9093fa()
+                    height = found.SectorCount
                 End If
                 ' EmptyItem is compared by reference. When distance is zero and the item is not
                 ' EmptyItem, it is wrapped in a new LinkItem. Otherwise the looked-up instance is

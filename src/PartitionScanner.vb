@@ -34,33 +34,33 @@ Module PartitionScanner
             If endingOffset - FirstLba > 2199023255552D Then Return False
 
             Dim goodkinds As New EventPump.UniqueSet(Of String)
-            goodkinds.hby(StringTable.dbz(-1496854460))
-            goodkinds.hby(StringTable.dbz(-1496854497))
-            goodkinds.hby(StringTable.dbz(-1496854486))
-            goodkinds.hby(StringTable.dbz(-1496853563))
-            goodkinds.hby(StringTable.dbz(-1496853616))
-            goodkinds.hby(StringTable.dbz(-1496853589))
-            goodkinds.hby(StringTable.dbz(-1496853690))
-            goodkinds.hby(StringTable.dbz(-1496853743))
-            goodkinds.hby(StringTable.dbz(-1496853716))
-            goodkinds.hby(StringTable.dbz(-1496853817))
-            goodkinds.hby(StringTable.dbz(-1496853870))
-            goodkinds.hby(StringTable.dbz(-1496853843))
-            goodkinds.hby(StringTable.dbz(-1496853896))
-            goodkinds.hby(StringTable.dbz(-1496853997))
-            goodkinds.hby(StringTable.dbz(-1496853970))
-            goodkinds.hby(StringTable.dbz(-1496850951))
-            goodkinds.hby(StringTable.dbz(-1496851052))
-            goodkinds.hby(StringTable.dbz(-1496854486))
-            goodkinds.hby(StringTable.dbz(-1496851025))
-            goodkinds.hby(StringTable.dbz(-1496851078))
-            goodkinds.hby(StringTable.dbz(-1496851179))
+            goodkinds.Add(StringTable.dbz(-1496854460))
+            goodkinds.Add(StringTable.dbz(-1496854497))
+            goodkinds.Add(StringTable.dbz(-1496854486))
+            goodkinds.Add(StringTable.dbz(-1496853563))
+            goodkinds.Add(StringTable.dbz(-1496853616))
+            goodkinds.Add(StringTable.dbz(-1496853589))
+            goodkinds.Add(StringTable.dbz(-1496853690))
+            goodkinds.Add(StringTable.dbz(-1496853743))
+            goodkinds.Add(StringTable.dbz(-1496853716))
+            goodkinds.Add(StringTable.dbz(-1496853817))
+            goodkinds.Add(StringTable.dbz(-1496853870))
+            goodkinds.Add(StringTable.dbz(-1496853843))
+            goodkinds.Add(StringTable.dbz(-1496853896))
+            goodkinds.Add(StringTable.dbz(-1496853997))
+            goodkinds.Add(StringTable.dbz(-1496853970))
+            goodkinds.Add(StringTable.dbz(-1496850951))
+            goodkinds.Add(StringTable.dbz(-1496851052))
+            goodkinds.Add(StringTable.dbz(-1496854486))
+            goodkinds.Add(StringTable.dbz(-1496851025))
+            goodkinds.Add(StringTable.dbz(-1496851078))
+            goodkinds.Add(StringTable.dbz(-1496851179))
 
             Try
                 ' New Guid(Byte()) reads the first three fields little-endian, the order GUID
                 ' table entries store them in, so the uppercase text matches the usual written
                 ' form. A failing conversion counts as not valid.
-                Return goodkinds.hbx(New Guid(kind).ToString.ToUpper)
+                Return goodkinds.Contains(New Guid(kind).ToString.ToUpper)
             Catch ex As Exception
                 Return False
             End Try
@@ -69,14 +69,14 @@ Module PartitionScanner
         Friend Function IsWellKnownType() As Boolean
             Try
                 Dim wellKnownKinds As New EventPump.UniqueSet(Of String)
-                wellKnownKinds.hby(StringTable.dbz(-1496854497))
-                wellKnownKinds.hby(StringTable.dbz(-1496853563))
-                wellKnownKinds.hby(StringTable.dbz(-1496853743))
-                wellKnownKinds.hby(StringTable.dbz(-1496853716))
-                wellKnownKinds.hby(StringTable.dbz(-1496853843))
-                wellKnownKinds.hby(StringTable.dbz(-1496853896))
+                wellKnownKinds.Add(StringTable.dbz(-1496854497))
+                wellKnownKinds.Add(StringTable.dbz(-1496853563))
+                wellKnownKinds.Add(StringTable.dbz(-1496853743))
+                wellKnownKinds.Add(StringTable.dbz(-1496853716))
+                wellKnownKinds.Add(StringTable.dbz(-1496853843))
+                wellKnownKinds.Add(StringTable.dbz(-1496853896))
 
-                Return IsValidRange() AndAlso wellKnownKinds.hbx(New Guid(kind).ToString.ToUpper)
+                Return IsValidRange() AndAlso wellKnownKinds.Contains(New Guid(kind).ToString.ToUpper)
             Catch ex As Exception
                 Return False
             End Try
@@ -155,22 +155,22 @@ Module PartitionScanner
             If signature <> 19792 Then Return False
 
             If EventPump.gzg(mapEntries) = 0 Then
-                Log.ali(StringTable.dbz(-1496854399))
+                Log.Info(StringTable.dbz(-1496854399))
                 Return False
             End If
 
             If EventPump.gzg(startBlock) = 0 Then
-                Log.ali(StringTable.dbz(-1496854338))
+                Log.Info(StringTable.dbz(-1496854338))
                 Return False
             End If
 
             If EventPump.gzg(dataCount) > EventPump.gzg(blockCount) Then
-                Log.ali(StringTable.dbz(-1496854358), EventPump.gzg(dataCount), EventPump.gzg(blockCount), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                Log.Info(StringTable.dbz(-1496854358), EventPump.gzg(dataCount), EventPump.gzg(blockCount), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 Return False
             End If
 
             If GetCleanTypeName() = String.Empty Then
-                Log.ali(StringTable.dbz(-1496854448))
+                Log.Info(StringTable.dbz(-1496854448))
                 Return False
             End If
 
@@ -277,7 +277,7 @@ Module PartitionScanner
             ' bytePerLN takes the index of the first of positions 1 to 15 that carries the header
             ' signature; if none does, it keeps the value from above.
             For i As Integer = 1 To 15
-                If partition.__nfa32e92aa9fa07bb55f5e4fc(i, first, False) AndAlso _
+                If partition.ReadSector(i, first, False) AndAlso _
                     first.acg(0) = 69 AndAlso _
                     first.acg(1) = 70 AndAlso _
                     first.acg(2) = 73 AndAlso _
@@ -303,16 +303,16 @@ Module PartitionScanner
 
             ' On an item no longer than 5000 units this range overlaps the first, so positions may
             ' be read twice; RemoveDuplicates below keeps the first of each key.
-            For logicalBlockAddress As Long = partition.__n7f2f6aa003dc46f8ae9093fa() - 1000 To partition.__n7f2f6aa003dc46f8ae9093fa() - 1
+            For logicalBlockAddress As Long = partition.SectorCount - 1000 To partition.SectorCount - 1
                 possibleLogicalBlockAddresses.Add(logicalBlockAddress)
             Next
 
             For Each possibleLogicalBlockAddress In possibleLogicalBlockAddresses
-                EventPump.gyw()
-                If CancellationCheck.day() Then Return partitionsOut
+                EventPump.DoEvents()
+                If CancellationCheck.IsCancelled() Then Return partitionsOut
 
                 ' if there's no GPT at this lba, then don't sweat about it
-                If partition.__nfa32e92aa9fa07bb55f5e4fc(possibleLogicalBlockAddress, first, False) Then
+                If partition.ReadSector(possibleLogicalBlockAddress, first, False) Then
                     ' A 512-byte sector holds four 128-byte entries, at offsets 0, 128, 256 and
                     ' 384.
                     For i As Integer = 0 To 3
@@ -357,7 +357,7 @@ Module PartitionScanner
             For Each subpartition In subpartitions
                 partitionsOut.Add(subpartition)
 
-                Dim lba As Long = subpartition.bpy() + subpartition.__n7f2f6aa003dc46f8ae9093fa()
+                Dim lba As Long = subpartition.bpy() + subpartition.SectorCount
                 If Not partition.aau.Contains(lba) Then
                     partition.aau.Add(lba)
                 End If
@@ -384,12 +384,12 @@ Module PartitionScanner
         ' i advances only when nothing was removed, because RemoveAt shifts the next item into
         ' slot i.
         Do While i < partitions.Count
-            If partitionKeys.hbx(partitions(i).__n8ae5bfdc554b19380eb061cd()) Then
+            If partitionKeys.Contains(partitions(i).__n8ae5bfdc554b19380eb061cd()) Then
                 partitions.RemoveAt(i)
                 Continue Do
             End If
 
-            partitionKeys.hby(partitions(i).__n8ae5bfdc554b19380eb061cd())
+            partitionKeys.Add(partitions(i).__n8ae5bfdc554b19380eb061cd())
             i += 1
         Loop
     End Sub
@@ -399,19 +399,19 @@ Module PartitionScanner
 
         Dim i As Integer = 0
         Do While i < partitions.Count
-            If partitionKeys.hbx(partitions(i).__n8ae5bfdc554b19380eb061cd()) Then
+            If partitionKeys.Contains(partitions(i).__n8ae5bfdc554b19380eb061cd()) Then
                 partitions.RemoveAt(i)
                 Continue Do
             End If
 
-            partitionKeys.hby(partitions(i).__n8ae5bfdc554b19380eb061cd())
+            partitionKeys.Add(partitions(i).__n8ae5bfdc554b19380eb061cd())
             i += 1
         Loop
     End Sub
 
     ''' <summary>
     ''' Reports gaps over 2097152 units between neighbours and after the last item up to
-    ''' __n7f2f6aa003dc46f8ae9093fa(). A gap of exactly 2097152 is not reported, and overlapping
+    ''' SectorCount. A gap of exactly 2097152 is not reported, and overlapping
     ''' neighbours give a negative gap, also not reported. Space before the first item is never
     ''' checked.
     ''' </summary>
@@ -421,22 +421,22 @@ Module PartitionScanner
         Dim deltaBytesPerSector As Long
         ' With no items, the whole item is one free range from 0.
         If partitions.Count = 0 Then
-            freerange.Add(New LayoutParser.LinkItem(0, partition.__n7f2f6aa003dc46f8ae9093fa(), partition, String.Empty, String.Empty))
+            freerange.Add(New LayoutParser.LinkItem(0, partition.SectorCount, partition, String.Empty, String.Empty))
             Return freerange
         End If
 
         For i As Integer = 0 To partitions.Count - 2
-            deltaBytesPerSector = partitions(i + 1).bpy() - (partitions(i).bpy() + partitions(i).__n7f2f6aa003dc46f8ae9093fa())
+            deltaBytesPerSector = partitions(i + 1).bpy() - (partitions(i).bpy() + partitions(i).SectorCount)
             ' 2097152 is 2^21; in 512-byte units that is 1 GiB.
             If deltaBytesPerSector > 2097152 Then
-                freerange.Add(New LayoutParser.LinkItem(partitions(i).bpy() + partitions(i).__n7f2f6aa003dc46f8ae9093fa(), deltaBytesPerSector, partition, String.Empty, String.Empty))
+                freerange.Add(New LayoutParser.LinkItem(partitions(i).bpy() + partitions(i).SectorCount, deltaBytesPerSector, partition, String.Empty, String.Empty))
             End If
         Next
 
         Dim final As LayoutParser.LinkItem = partitions(partitions.Count - 1)
-        deltaBytesPerSector = partition.__n7f2f6aa003dc46f8ae9093fa() - (final.bpy() + final.__n7f2f6aa003dc46f8ae9093fa())
+        deltaBytesPerSector = partition.SectorCount - (final.bpy() + final.SectorCount)
         If deltaBytesPerSector > 2097152 Then
-            freerange.Add(New LayoutParser.LinkItem(final.bpy() + final.__n7f2f6aa003dc46f8ae9093fa(), deltaBytesPerSector, partition, String.Empty, String.Empty))
+            freerange.Add(New LayoutParser.LinkItem(final.bpy() + final.SectorCount, deltaBytesPerSector, partition, String.Empty, String.Empty))
         End If
 
         Return freerange
@@ -457,15 +457,15 @@ Module PartitionScanner
         ' compares as zero here, so this logs every nested table and any table read at position
         ' zero.
         If level > Nothing OrElse Depth = Nothing Then
-            Log.ali(String.Format(StringTable.dbz(-1496848541), Depth, Remaining, level))
+            Log.Info(String.Format(StringTable.dbz(-1496848541), Depth, Remaining, level))
         End If
 
-        EventPump.gyw()
-        If CancellationCheck.day() Then Return
+        EventPump.DoEvents()
+        If CancellationCheck.IsCancelled() Then Return
 
         Dim mbr As e.SectorBuffer = Nothing
         Dim partitions(3) As MbrEntry
-        If Not Partition.__nfa32e92aa9fa07bb55f5e4fc(Depth, mbr, False) Then Return
+        If Not Partition.ReadSector(Depth, mbr, False) Then Return
         ' Any pairing of the listed byte values passes here, so this accepts sectors
         ' HasMbrSignature rejects, such as 85 followed by 187.
         If mbr.acg(510) = 85 OrElse mbr.acg(510) = 222 Then
@@ -474,15 +474,15 @@ Module PartitionScanner
                 ' whole sector and leaves both lists untouched; the second loop only runs on a
                 ' sector that passed.
                 For i As Integer = 0 To 3
-                    Dim physicalEntryOffset As Byte = mbr.acf(446 + i * 16)
-                    partitions(i).PartitionType = mbr.acf(446 + i * 16 + 4)
+                    Dim physicalEntryOffset As Byte = mbr.Data(446 + i * 16)
+                    partitions(i).PartitionType = mbr.Data(446 + i * 16 + 4)
                     ' Start and count are 32-bit values read by BitConverter in machine byte
                     ' order, then scaled by __n092e935744f4aed76f5a9075() over 512. The multiply
                     ' comes first, so the integer division drops less. Example: a stored start of
                     ' 256 with 4096 from that call gives 2048.
-                    partitions(i).StartSector = (CLng(BitConverter.ToUInt32(mbr.acf, 446 + i * 16 + 8)) * Partition.__n092e935744f4aed76f5a9075()) \ 512
-                    partitions(i).SectorCount = (CLng(BitConverter.ToUInt32(mbr.acf, 446 + i * 16 + 12)) * Partition.__n092e935744f4aed76f5a9075()) \ 512
-                    Log.ali(StringTable.dbz(-1496848587), i, partitions(i).PartitionType, partitions(i).StartSector, partitions(i).SectorCount, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    partitions(i).StartSector = (CLng(BitConverter.ToUInt32(mbr.Data, 446 + i * 16 + 8)) * Partition.__n092e935744f4aed76f5a9075()) \ 512
+                    partitions(i).SectorCount = (CLng(BitConverter.ToUInt32(mbr.Data, 446 + i * 16 + 12)) * Partition.__n092e935744f4aed76f5a9075()) \ 512
+                    Log.Info(StringTable.dbz(-1496848587), i, partitions(i).PartitionType, partitions(i).StartSector, partitions(i).SectorCount, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                     ' An empty slot must be zero in start, count and first byte; anything else
                     ' rejects the sector.
@@ -494,9 +494,9 @@ Module PartitionScanner
                         If physicalEntryOffset <> Nothing Then Return
                     Else
                         ' A used slot needs a nonzero start not beyond
-                        ' __n7f2f6aa003dc46f8ae9093fa(), at least 63 sectors, and a first byte of
+                        ' SectorCount, at least 63 sectors, and a first byte of
                         ' zero or &H80.
-                        If partitions(i).StartSector = Nothing OrElse partitions(i).StartSector > Partition.__n7f2f6aa003dc46f8ae9093fa() OrElse partitions(i).SectorCount < 63 OrElse (physicalEntryOffset <> Nothing AndAlso physicalEntryOffset <> &H80) Then Return
+                        If partitions(i).StartSector = Nothing OrElse partitions(i).StartSector > Partition.SectorCount OrElse partitions(i).SectorCount < 63 OrElse (physicalEntryOffset <> Nothing AndAlso physicalEntryOffset <> &H80) Then Return
                     End If
                 Next
 
@@ -559,7 +559,7 @@ Module PartitionScanner
                         freespace.Add(physicalOffset)
 
                         ' SectorCount is already in 512-byte units, so times 512 gives bytes.
-                        Log.ali(String.Format(StringTable.dbz(-1496848741), Depth, i, Depth + pi.StartSector, EventPump.gzl(pi.SectorCount * 512), type, pi.StartSector))
+                        Log.Info(String.Format(StringTable.dbz(-1496848741), Depth, i, Depth + pi.StartSector, EventPump.gzl(pi.SectorCount * 512), type, pi.StartSector))
                     End If
                 Next
             End If
@@ -609,7 +609,7 @@ Module PartitionScanner
         Trace.Assert(partitions IsNot Nothing, StringTable.dbz(-1496850221))
 
         For Each partition In partitions
-            Log.ali(partition.__n46f191aa659f1e0925e6e8fb())
+            Log.Info(partition.__n46f191aa659f1e0925e6e8fb())
 
             Remaining = Nothing
 
@@ -625,7 +625,7 @@ Module PartitionScanner
 
                 For Each part In mbrParts
                     ' The cast holds because ScanMbr adds only LinkItem objects to this list.
-                    Dim newCachedBlocks As Long = CType(part, LayoutParser.LinkItem).bpy() + CType(part, LayoutParser.LinkItem).__n7f2f6aa003dc46f8ae9093fa()
+                    Dim newCachedBlocks As Long = CType(part, LayoutParser.LinkItem).bpy() + CType(part, LayoutParser.LinkItem).SectorCount
                     If Not partition.aau.Contains(newCachedBlocks) Then
                         partition.aau.Add(newCachedBlocks)
                     End If
@@ -640,7 +640,7 @@ Module PartitionScanner
 
     ''' <summary>
     ''' Checks positions 0 to 1000 of each item, two entries per sector at offsets 0 and 256. Only
-    ''' entries ending before __n7f2f6aa003dc46f8ae9093fa() are kept; each gets sourceBKP, and its
+    ''' entries ending before SectorCount are kept; each gets sourceBKP, and its
     ''' end offset goes to aau.
     ''' </summary>
     Friend Function ScanApmPartitions(ByVal partitions As List(Of e.LayoutItem)) As List(Of e.LayoutItem)
@@ -650,17 +650,17 @@ Module PartitionScanner
         For Each partition As e.LayoutItem In partitions
 
             For i As Integer = 0 To 1000
-                EventPump.gyw()
-                If CancellationCheck.day() Then Return result
+                EventPump.DoEvents()
+                If CancellationCheck.IsCancelled() Then Return result
 
-                If partition.__nfa32e92aa9fa07bb55f5e4fc(i, first, False) Then
+                If partition.ReadSector(i, first, False) Then
                     Dim entry As New ApmEntry
                     For j As Integer = 0 To 1
                         first.ach(j * 256, System.Runtime.InteropServices.Marshal.SizeOf(entry), entry)
 
                         If entry.IsValidPartition() Then
-                            If entry.GetStartSector() + entry.GetSectorCountValue() >= partition.__n7f2f6aa003dc46f8ae9093fa() Then
-                                Log.ali(StringTable.dbz(-1496850227), entry.GetStartSector(), entry.GetSectorCountValue(), partition.__n7f2f6aa003dc46f8ae9093fa(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                            If entry.GetStartSector() + entry.GetSectorCountValue() >= partition.SectorCount Then
+                                Log.Info(StringTable.dbz(-1496850227), entry.GetStartSector(), entry.GetSectorCountValue(), partition.SectorCount, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                                 ' This moves on to the next entry in the same sector, not the next
                                 ' sector.
                                 Continue For
@@ -671,12 +671,12 @@ Module PartitionScanner
                             physicalOffset.__na6b56a2b4dd07e43d0c8feb0(e.PartitionFlag.sourceBKP)
                             result.Add(physicalOffset)
 
-                            Dim newCachedBlocks As Long = physicalOffset.bpy() + physicalOffset.__n7f2f6aa003dc46f8ae9093fa()
+                            Dim newCachedBlocks As Long = physicalOffset.bpy() + physicalOffset.SectorCount
                             If Not partition.aau.Contains(newCachedBlocks) Then
                                 partition.aau.Add(newCachedBlocks)
                             End If
 
-                            Log.ali(StringTable.dbz(-1496850205))
+                            Log.Info(StringTable.dbz(-1496850205))
                         End If
                     Next    'Map entries in sector
                 End If

@@ -2,12 +2,8 @@ Imports System.IO
 
 ''' <summary>Trace output: a message and the values it reports.</summary>
 Friend Module Log
-    Friend Sub ali(ByVal message As String, ByVal ParamArray values() As Object)
-        Trace.WriteLine(Compose(message, values))
-    End Sub
-
     Friend Sub Info(ByVal message As String, ByVal ParamArray values() As Object)
-        ali(message, values)
+        Trace.WriteLine(Compose(message, values))
     End Sub
 
     Friend Function Compose(ByVal message As String, ByVal values() As Object) As String
@@ -158,14 +154,6 @@ Friend Module EventPump
 
     Friend Class UniqueSet(Of T)
         Inherits HashSet(Of T)
-
-        Friend Sub hby(ByVal item As T)
-            Add(item)
-        End Sub
-
-        Friend Function hbx(ByVal item As T) As Boolean
-            Return Contains(item)
-        End Function
     End Class
 
     Friend Class CursorState
@@ -174,12 +162,8 @@ Friend Module EventPump
         End Sub
     End Class
 
-    Friend Sub gyw()
-        Application.DoEvents()
-    End Sub
-
     Friend Sub DoEvents()
-        gyw()
+        Application.DoEvents()
     End Sub
 
     Friend Function gyu(ByVal seconds As Double) As String
@@ -368,7 +352,7 @@ Friend Class fd
     End Sub
 
     Friend Sub co()
-        MessageBox.Show(AppHost.ehl().eih, _device.__n46f191aa659f1e0925e6e8fb(), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        MessageBox.Show(AppHost.GetCurrent().GetMainForm, _device.__n46f191aa659f1e0925e6e8fb(), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 End Class
 

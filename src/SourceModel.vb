@@ -45,22 +45,6 @@ Namespace e
             End Get
         End Property
 
-        Friend ReadOnly Property fcc As Long
-            Get
-                Return SectorCount
-            End Get
-        End Property
-
-        Friend ReadOnly Property __n8bcf139d7f2fca0bfd347d64 As Long
-            Get
-                Return Capacity
-            End Get
-        End Property
-
-        Friend Function __n7f2f6aa003dc46f8ae9093fa() As Long
-            Return SectorCount
-        End Function
-
         Friend Function __n092e935744f4aed76f5a9075() As Long
             Return 512
         End Function
@@ -122,10 +106,6 @@ Namespace e
             Return True
         End Function
 
-        Friend Function __nfa32e92aa9fa07bb55f5e4fc(ByVal sector As Long, ByRef buffer As SectorBuffer, ByVal flag As Boolean) As Boolean
-            Return ReadSector(sector, buffer, flag)
-        End Function
-
         Public Overrides Function ToString() As String
             Return If(_label = String.Empty, _name, String.Concat(_name, " ", _label))
         End Function
@@ -134,12 +114,6 @@ Namespace e
     ''' <summary>One 512-byte sector.</summary>
     Friend Class SectorBuffer
         Friend Data As Byte() = New Byte(511) {}
-
-        Friend ReadOnly Property acf As Byte()
-            Get
-                Return Data
-            End Get
-        End Property
 
         Friend Function acg(ByVal index As Integer) As Byte
             Return Data(index)
@@ -203,7 +177,7 @@ Namespace e
             Try
                 _stream.Lock(0, _stream.Length)
             Catch ex As IOException
-                Log.ali(ex.Message)
+                Log.Info(ex.Message)
             End Try
         End Sub
     End Class

@@ -33,7 +33,7 @@ Friend Module uk
     Friend Function gmp(ByVal force As Boolean) As Boolean
         If gmj.Count = 0 OrElse (gmm AndAlso Not force) Then Return False
         Using dialog As New xr()
-            dialog.ShowDialog(AppHost.ehl().eih)
+            dialog.ShowDialog(AppHost.GetCurrent().GetMainForm)
         End Using
         Return True
     End Function

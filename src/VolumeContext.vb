@@ -50,7 +50,7 @@ Friend Class VolumeContext
             PartitionScanner.RemoveDuplicates(ranges)
             If ranges.Count = 0 Then ranges.Add(source)
             For i As Integer = 0 To ranges.Count - 1
-                If CancellationCheck.day() Then Exit For
+                If CancellationCheck.IsCancelled() Then Exit For
                 Dim type As FileSystems.FsType
                 Dim root As FolderEntry = FileSystemEngine.ReadVolume(ranges(i), gjc.Count, type)
                 If root IsNot Nothing Then
@@ -65,7 +65,7 @@ Friend Class VolumeContext
                 ul.gmq = CLng(gkf * source.SectorCount)
             Next
         Finally
-            gkh = CancellationCheck.day()
+            gkh = CancellationCheck.IsCancelled()
             gki = False
         End Try
     End Sub

@@ -4,7 +4,7 @@ Partial Public NotInheritable Class xr
 
         ' The dialog is filled only when asking is still on or the owner's control is visible;
         ' otherwise Load leaves it as the designer built it.
-        If uk.gmm = False OrElse AppHost.ehl().eih.__n34358c747d3556bb2e308ffb.Visible = True Then
+        If uk.gmm = False OrElse AppHost.GetCurrent().GetMainForm.__n34358c747d3556bb2e308ffb.Visible = True Then
             DetailsLinkLabel.Links.Clear()
 
             DetailsLinkLabel.Links.Add(0, 20).LinkData = StringTable.dbz(-1496901359)
@@ -97,11 +97,11 @@ Partial Public NotInheritable Class xr
 
             ' Centres on the owner: Left 100 and Width 800 give centre 500, so a 714 wide dialog
             ' gets Left 143.
-            Dim ownerCenterX As Integer = AppHost.ehl().eih.Left + (AppHost.ehl().eih.Width \ 2)
-            Dim ownerCenterY As Integer = AppHost.ehl().eih.Top + (AppHost.ehl().eih.Height \ 2)
+            Dim ownerCenterX As Integer = AppHost.GetCurrent().GetMainForm.Left + (AppHost.GetCurrent().GetMainForm.Width \ 2)
+            Dim ownerCenterY As Integer = AppHost.GetCurrent().GetMainForm.Top + (AppHost.GetCurrent().GetMainForm.Height \ 2)
             Me.Left = ownerCenterX - (Me.Width \ 2)
             Me.Top = ownerCenterY - (Me.Height \ 2)
-            Owner = CType(IIf(Owner Is Nothing, AppHost.ehl().eih, Owner), Form)
+            Owner = CType(IIf(Owner Is Nothing, AppHost.GetCurrent().GetMainForm, Owner), Form)
 
             ' This form is disabled with the rest and re-enabled next; FormClosing re-enables them
             ' all.
@@ -110,8 +110,8 @@ Partial Public NotInheritable Class xr
             Next
             Enabled = True
             ' Hidden while the owner's control is visible.
-            DontAskCheckBox.Visible = Not AppHost.ehl().eih.__n34358c747d3556bb2e308ffb.Visible
-            EventPump.gyw()
+            DontAskCheckBox.Visible = Not AppHost.GetCurrent().GetMainForm.__n34358c747d3556bb2e308ffb.Visible
+            EventPump.DoEvents()
         End If
     End Sub
 
@@ -151,7 +151,7 @@ Partial Public NotInheritable Class xr
         ' The next Load reads this flag and the control's visibility.
         uk.gmm = DontAskCheckBox.Checked
 
-        AppHost.ehl().eih.__n34358c747d3556bb2e308ffb.Visible = uk.gmm
+        AppHost.GetCurrent().GetMainForm.__n34358c747d3556bb2e308ffb.Visible = uk.gmm
     End Sub
 
     Friend Sub JoinButton_Click(sender As Object, eventArgs As EventArgs)
@@ -162,24 +162,24 @@ Partial Public NotInheritable Class xr
 
                 Dim clickedEntry As FileEntry = DirectCast(DirectCast(sender, Button).Tag, FileEntry)
                 If clickedEntry Is Nothing Then
-                    Log.ali(StringTable.dbz(-1496947169))
+                    Log.Info(StringTable.dbz(-1496947169))
                     Return
                 End If
 
                 Dim folder As uz.FolderEntry = clickedEntry.__n46f26c6aebcb8396da75bf1c
                 If folder Is Nothing Then
-                    Log.ali(StringTable.dbz(-1496947200))
+                    Log.Info(StringTable.dbz(-1496947200))
                     Return
                 End If
 
-                ' Paired with CancellationCheck.dau after the write and in the Catch.
-                CancellationCheck.dat(StringTable.dbz(-1496947160), False, True, Nothing, False)
+                ' Paired with CancellationCheck.Finish after the write and in the Catch.
+                CancellationCheck.ReportStatus(StringTable.dbz(-1496947160), False, True, Nothing, False)
 
                 Dim suffixLength As Integer = 0
 
                 Dim baseName As String = SplitPartName(clickedEntry.__nae538b7355117840bb55ac80, suffixLength)
 
-                Log.ali(StringTable.dbz(-1496948245), baseName, suffixLength, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                Log.Info(StringTable.dbz(-1496948245), baseName, suffixLength, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                 ' Sorted by part number so parts are joined in numeric order whatever the folder
                 ' order; a repeated number makes Add throw into the Catch.
@@ -187,7 +187,7 @@ Partial Public NotInheritable Class xr
                 For Each candidate As FileEntry In folder.__n84ba479adf95a5e15d9e507a
                     If TypeOf candidate Is uz.FolderEntry Then Continue For
                     If candidate.__nae538b7355117840bb55ac80.Length = clickedEntry.__nae538b7355117840bb55ac80.Length Then
-                        Log.ali(StringTable.dbz(-1496948341), candidate.__nae538b7355117840bb55ac80(baseName.Length), candidate.__nae538b7355117840bb55ac80, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                        Log.Info(StringTable.dbz(-1496948341), candidate.__nae538b7355117840bb55ac80(baseName.Length), candidate.__nae538b7355117840bb55ac80, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                         Dim partNumber As Integer = 0
                         ' A name with this ending keeps part number 0; a name whose other suffix is
                         ' not a number is no part and is skipped.
@@ -195,7 +195,7 @@ Partial Public NotInheritable Class xr
                             If Not IsNumeric(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength)) Then Continue For
                             partNumber = CInt(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength))
                         End If
-                        Log.ali(StringTable.dbz(-1496948303), partNumber, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                        Log.Info(StringTable.dbz(-1496948303), partNumber, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                         If Microsoft.VisualBasic.Left(candidate.__nae538b7355117840bb55ac80, baseName.Length).ToLower() = baseName.ToLower() Then
                             parts.Add(partNumber, candidate)
                         End If
@@ -208,7 +208,7 @@ Partial Public NotInheritable Class xr
                 layout.abj(StringTable.dbz(-1496880259))
                 For Each part As FileEntry In parts.Values
                     Dim chunk As New ud.DataChunk(part.__n851b10762aed03264f09c3a6, VolumeContext.gjc(part.bhn).__ncebc031c79f42794552831f7(part.bgl, part.__n851b10762aed03264f09c3a6, False))
-                    Log.ali(StringTable.dbz(-1496948314), clickedEntry.__nae538b7355117840bb55ac80(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    Log.Info(StringTable.dbz(-1496948314), clickedEntry.__nae538b7355117840bb55ac80(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     layout.bov(chunk)
                 Next
                 ' Named base name, separator, part count and extension; a bare name resolves
@@ -219,9 +219,9 @@ Partial Public NotInheritable Class xr
                 fs.bxs = New System.IO.FileStream(outputPath, System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
                 e.zx(layout)
                 fs.bxs.Close()
-                CancellationCheck.dau()
-                Log.ali(String.Concat(StringTable.dbz(-1496899946), outputPath))
-                DiagnosticLog.gql(StringTable.dbz(-1496948353), baseName, layout.__n8bcf139d7f2fca0bfd347d64, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                CancellationCheck.Finish()
+                Log.Info(String.Concat(StringTable.dbz(-1496899946), outputPath))
+                DiagnosticLog.gql(StringTable.dbz(-1496948353), baseName, layout.Capacity, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 ' Starts a new instance of the tool with the joined file as its one quoted argument.
                 Diagnostics.Process.Start(Application.ExecutablePath, String.Concat("""", StringTable.dbz(-1496899946), outputPath, """"))
 
@@ -231,9 +231,9 @@ Partial Public NotInheritable Class xr
                 End If
 
             Catch ex As Exception
-                If AppHost.ehl().eif.Visible Then CancellationCheck.dau()
+                If AppHost.GetCurrent().eif.Visible Then CancellationCheck.Finish()
                 If fs.bxs IsNot Nothing Then fs.bxs.Close()
-                Log.ali(StringTable.dbz(-1496948467), ex.Message, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                Log.Info(StringTable.dbz(-1496948467), ex.Message, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 EventPump.gxl.fli(False)
             End Try
         End SyncLock
@@ -254,9 +254,9 @@ Partial Public NotInheritable Class xr
         For Each openForm As System.Windows.Forms.Form In Application.OpenForms
             openForm.Enabled = True
         Next
-        AppHost.ehl().eih.BringToFront()
+        AppHost.GetCurrent().GetMainForm.BringToFront()
 
-        EventPump.gyw()
+        EventPump.DoEvents()
 
     End Sub
 

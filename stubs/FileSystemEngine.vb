@@ -25,7 +25,7 @@ Friend Module FileSystemEngine
 
     Private Sub AddFolder(ByVal fileSystem As DiscFileSystem, ByVal folder As DiscDirectoryInfo, ByVal entry As FolderEntry)
         For Each file As DiscFileInfo In folder.GetFiles()
-            EventPump.gyw()
+            EventPump.DoEvents()
             Dim offset As Long = 0
             For Each extent As Streams.StreamExtent In CType(fileSystem, IClusterBasedFileSystem).PathToExtents(file.FullName)
                 offset = extent.Start
@@ -37,7 +37,7 @@ Friend Module FileSystemEngine
             found.Accessed = file.LastAccessTime
         Next
         For Each subfolder As DiscDirectoryInfo In folder.GetDirectories()
-            If CancellationCheck.day() Then Return
+            If CancellationCheck.IsCancelled() Then Return
             Dim child As New FolderEntry(subfolder.Name, entry, entry.bhn)
             child.Created = subfolder.CreationTime
             child.Modified = subfolder.LastWriteTime

@@ -102,12 +102,12 @@ Friend Module Support
         [to].gio.Clear()
         uk.gmj.Clear()
         uk.gmm = False
-        CancellationCheck.dau()
+        CancellationCheck.Finish()
     End Sub
 
     ''' <summary>The main window as the start makes it, shown.</summary>
     Friend Function StartMainForm(ByVal ParamArray sources() As String) As FileTreeForm
-        Dim form As FileTreeForm = AppHost.ehl().CreateMainForm(sources)
+        Dim form As FileTreeForm = AppHost.GetCurrent().CreateMainForm(sources)
         form.Show()
         Application.DoEvents()
         Return form
