@@ -18,7 +18,7 @@ Friend NotInheritable Class AppHost
             ' A new instance started by the join dialog gets the joined file after this prefix.
             If arg.StartsWith(StringTable.dbz(-1496899946)) Then arg = arg.Substring(StringTable.dbz(-1496899946).Length)
             Try
-                [to].gio.Add(New e.f(arg))
+                [to].gio.Add(New e.ImageLayoutItem(arg))
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try

@@ -127,8 +127,8 @@ Partial Friend NotInheritable Class FileTreeForm
     Private Sub Preview(ByVal entry As FileEntry)
         Dim volume As LayoutItem = VolumeContext.gjc(entry.bhn)
         PreviewTabControl.SelectedTab = PreviewTabPage4
-        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(volume.__ncebc031c79f42794552831f7(entry.bgl, Math.Min(entry.fdx, 4096), False)))
-        Dim data As Func(Of IO.MemoryStream) = Function() New IO.MemoryStream(volume.__ncebc031c79f42794552831f7(entry.bgl, Math.Min(entry.fdx, 4194304), False))
+        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(volume.ReadRange(entry.bgl, Math.Min(entry.fdx, 4096), False)))
+        Dim data As Func(Of IO.MemoryStream) = Function() New IO.MemoryStream(volume.ReadRange(entry.bgl, Math.Min(entry.fdx, 4194304), False))
         Select Case BoxedAppBridge.ClassifyExtension(IO.Path.GetExtension(entry.__nae538b7355117840bb55ac80))
             Case BoxedAppBridge.FileKind.Image
                 Try

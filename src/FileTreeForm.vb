@@ -24,7 +24,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
             Me.Text = yz.bwb
             Me.MinimumSize = New Size(600, 480)
-            Me.Icon = qk.fco(k.fbu)
+            Me.Icon = VirtualDisks.ToIcon(k.fbu)
             glc()
 
             If ab.cm Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done") : End If
@@ -59,7 +59,7 @@ Partial Friend NotInheritable Class FileTreeForm
             lbResult = False
             Do While lfolder.boo.Count > 0
                 If TypeOf lfolder.boo(0) Is LayoutParser.ImageItem Then
-                    lbResult = (DirectCast(lfolder.boo(0), LayoutParser.ImageItem).boq = 0 AndAlso lfolder.boo(0).btu = e.u.FolderWith)
+                    lbResult = (DirectCast(lfolder.boo(0), LayoutParser.ImageItem).boq = 0 AndAlso lfolder.boo(0).Role = e.NodeKind.FolderWith)
                     Exit Do
                 End If
                 If Not TypeOf (lfolder.boo(0)) Is LayoutParser.ItemCollection Then
@@ -446,7 +446,7 @@ Partial Friend NotInheritable Class FileTreeForm
                     FinalizeEntryTransfer(folder, l_wds, cFile, Writer)
                     Return
                 End If
-                Dim data As Byte() = VolumeContext.gjc(l_wds.bhn).__ncebc031c79f42794552831f7(l_wds.bgl + done, Math.Min(1048576, l_wds.fdx - done), False)
+                Dim data As Byte() = VolumeContext.gjc(l_wds.bhn).ReadRange(l_wds.bgl + done, Math.Min(1048576, l_wds.fdx - done), False)
                 If data.Length = 0 Then Exit Do
                 Writer.Write(data, 0, data.Length)
                 done += data.Length
@@ -495,16 +495,16 @@ Partial Friend NotInheritable Class FileTreeForm
 
                 l_a = Nothing
 
-                l_a = qk.fca(cFileDirName)
+                l_a = VirtualDisks.OpenVhd(cFileDirName)
                 If l_a Is Nothing = False Then l_de.Add(l_a)
 
             ElseIf IsTypeTwoFile(cFileDirName) Then
                 l_bs = Nothing
-                l_bs = cg.bat(cFileDirName)
+                l_bs = DiskFormats.OpenDisk(cFileDirName)
                 If l_bs Is Nothing = False Then l_de.Add(l_bs)
 
             Else
-                l_f2 = New e.f(cFileDirName)
+                l_f2 = New e.ImageLayoutItem(cFileDirName)
             End If
 
             If Not l_f2 Is Nothing Then
@@ -543,10 +543,10 @@ Partial Friend NotInheritable Class FileTreeForm
 
         ResolveDiffPairs(l_de)
 
-        Dim l_dd As System.Collections.Generic.List(Of qk.qo)
+        Dim l_dd As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
 
         l_dd = FindUniqueEntries(l_de)
-        Dim l_de2 As qk.qo
+        Dim l_de2 As VirtualDisks.VirtualDiskItem
 
         For Each l_de2 In l_dd
             [to].gio.Add(l_de2)
@@ -554,36 +554,36 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     Private Sub ResolveDiffPairs(ByVal l_de As System.Collections.Generic.List(Of LayoutItem))
-        Dim l_e As LayoutItem, l_db As qk.qo
+        Dim l_e As LayoutItem, l_db As VirtualDisks.VirtualDiskItem
 
         For Each l_e In l_de
-            l_db = CType(l_e, qk.qo)
-            Select Case l_db.fds
-                Case qk.qn.Diff
-                    Dim l_db2 As qk.qo
-                    l_db2 = CType(qk.fby(l_de, l_db), qk.qo)
-                    l_db.feb(l_db2)
+            l_db = CType(l_e, VirtualDisks.VirtualDiskItem)
+            Select Case l_db.Kind
+                Case VirtualDisks.DiskKind.Diff
+                    Dim l_db2 As VirtualDisks.VirtualDiskItem
+                    l_db2 = CType(VirtualDisks.FindParent(l_de, l_db), VirtualDisks.VirtualDiskItem)
+                    l_db.SetParent(l_db2)
             End Select
         Next
 
     End Sub
 
-    Private Function FindUniqueEntries(ByVal l_de As System.Collections.Generic.List(Of LayoutItem)) As System.Collections.Generic.List(Of qk.qo)
+    Private Function FindUniqueEntries(ByVal l_de As System.Collections.Generic.List(Of LayoutItem)) As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
         Dim l_e As LayoutItem
-        Dim l_e2 As LayoutItem, l_db As qk.qo, l_db2 As qk.qo
-        Dim l_dd As System.Collections.Generic.List(Of qk.qo)
+        Dim l_e2 As LayoutItem, l_db As VirtualDisks.VirtualDiskItem, l_db2 As VirtualDisks.VirtualDiskItem
+        Dim l_dd As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
 
-        l_dd = New System.Collections.Generic.List(Of qk.qo)
+        l_dd = New System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
 
         For Each l_e2 In l_de
-            l_db = CType(l_e2, qk.qo)
+            l_db = CType(l_e2, VirtualDisks.VirtualDiskItem)
 
             Dim l_bb As Boolean
             l_bb = True
 
             For Each l_e In l_de
-                l_db2 = CType(l_e, qk.qo)
-                If l_db.Equals(l_db2) = False AndAlso l_db2.fdt Is Nothing = False AndAlso l_db2.fdt.Equals(l_db) Then
+                l_db2 = CType(l_e, VirtualDisks.VirtualDiskItem)
+                If l_db.Equals(l_db2) = False AndAlso l_db2.Parent Is Nothing = False AndAlso l_db2.Parent.Equals(l_db) Then
                     l_bb = False
                     Exit For
                 End If

@@ -10,7 +10,7 @@ Partial Module LayoutParser
         Dim document As New XmlDocument()
         document.Load(fileName)
         Dim item As LayoutItem = bli(document.DocumentElement)
-        If item IsNot Nothing Then item.abj(IO.Path.GetFileName(fileName))
+        If item IsNot Nothing Then item.SetLabel(IO.Path.GetFileName(fileName))
         Return item
     End Function
 
@@ -26,7 +26,7 @@ Partial Module LayoutParser
     Private Function blg(ByVal layoutName As String) As LayoutItem
         If layoutName = String.Empty Then Return EmptyItem
         For Each source As LayoutItem In [to].gio
-            If String.Equals(source.__n1be95aa8e1eb22fdb0bc6600(), layoutName, StringComparison.OrdinalIgnoreCase) Then Return source
+            If String.Equals(source.Name(), layoutName, StringComparison.OrdinalIgnoreCase) Then Return source
         Next
         Return Nothing
     End Function
@@ -124,9 +124,9 @@ Partial Module LayoutParser
             _start = start
             _parent = parent
             _length = length * 512
-            _name = If(name = String.Empty, String.Concat(parent.__n1be95aa8e1eb22fdb0bc6600(), "@", start), name)
+            _name = If(name = String.Empty, String.Concat(parent.Name(), "@", start), name)
             _label = label
-            _key = String.Concat(parent.__n8ae5bfdc554b19380eb061cd(), "/", start, "+", length)
+            _key = String.Concat(parent.Key(), "/", start, "+", length)
         End Sub
 
         Friend Function bpy() As Long

@@ -216,9 +216,9 @@ Partial Module LayoutParser
                     DiagnosticLog.gql("234", layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Throw New System.Exception("cannot identify layout " & layoutName)
                 End If
-                If Not position = String.Empty AndAlso Not (found.__n8ae5bfdc554b19380eb061cd() = position) Then
-                    DiagnosticLog.gql("238", found.__n1be95aa8e1eb22fdb0bc6600(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
-                    Log.Info("238", found.__n1be95aa8e1eb22fdb0bc6600(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                If Not position = String.Empty AndAlso Not (found.Key() = position) Then
+                    DiagnosticLog.gql("238", found.Name(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    Log.Info("238", found.Name(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Throw New System.Exception("Error: depth " & layoutName)
                 End If
                 ' A zero or missing height is taken from the looked-up item.
@@ -227,13 +227,13 @@ Partial Module LayoutParser
                 End If
                 ' EmptyItem is compared by reference. When distance is zero and the item is not
                 ' EmptyItem, it is wrapped in a new LinkItem. Otherwise the looked-up instance is
-                ' returned directly and its aat is overwritten, so every other place that holds
+                ' returned directly and its Distance is overwritten, so every other place that holds
                 ' that instance sees the new distance.
                 If distance = 0 AndAlso Not found Is EmptyItem Then
                     item = New LinkItem(width, height, found, String.Empty, String.Empty)
                 Else
                     item = found
-                    found.aat = distance
+                    found.Distance = distance
                 End If
             Case "bsections"
                 Dim paraCount As Integer = -1

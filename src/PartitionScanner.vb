@@ -257,7 +257,7 @@ Module PartitionScanner
     ''' <summary>
     ''' For each item, looks for GUID table entries at positions 0 to 4000 and in the last 1000.
     ''' Entries with a valid range and listed type go to the result; well-known types and unused
-    ''' gaps also go to physicalOffsets. Each entry's end offset is added to the item's aau list. On
+    ''' gaps also go to physicalOffsets. Each entry's end offset is added to the item's EndOffsets list. On
     ''' cancellation the partial result is returned.
     ''' </summary>
     Friend Function CollectGptEntries(ByVal partitions As List(Of e.LayoutItem), ByVal physicalOffsets As List(Of e.LayoutItem)) As List(Of e.LayoutItem)
@@ -272,20 +272,20 @@ Module PartitionScanner
             Dim subpartitions As New List(Of LayoutParser.LinkItem)
 
             ' Integer division: 4096 gives 8, 512 gives 1, anything below 512 gives 0.
-            Dim bytePerLN As Long = partition.__n092e935744f4aed76f5a9075() \ 512
+            Dim bytePerLN As Long = partition.BytesPerSector() \ 512
 
             ' bytePerLN takes the index of the first of positions 1 to 15 that carries the header
             ' signature; if none does, it keeps the value from above.
             For i As Integer = 1 To 15
                 If partition.ReadSector(i, first, False) AndAlso _
-                    first.acg(0) = 69 AndAlso _
-                    first.acg(1) = 70 AndAlso _
-                    first.acg(2) = 73 AndAlso _
-                    first.acg(3) = 32 AndAlso _
-                    first.acg(4) = 80 AndAlso _
-                    first.acg(5) = 65 AndAlso _
-                    first.acg(6) = 82 AndAlso _
-                    first.acg(7) = 84 Then 'EFI PART
+                    first.ByteAt(0) = 69 AndAlso _
+                    first.ByteAt(1) = 70 AndAlso _
+                    first.ByteAt(2) = 73 AndAlso _
+                    first.ByteAt(3) = 32 AndAlso _
+                    first.ByteAt(4) = 80 AndAlso _
+                    first.ByteAt(5) = 65 AndAlso _
+                    first.ByteAt(6) = 82 AndAlso _
+                    first.ByteAt(7) = 84 Then 'EFI PART
 
                     bytePerLN = i
 
@@ -316,7 +316,7 @@ Module PartitionScanner
                     ' A 512-byte sector holds four 128-byte entries, at offsets 0, 128, 256 and
                     ' 384.
                     For i As Integer = 0 To 3
-                        first.ach(i * 128, 128, header)
+                        first.ReadStructure(i * 128, 128, header)
 
                         ' make sure it's not:
                         ' 1) a lba mirror
@@ -332,16 +332,16 @@ Module PartitionScanner
                             End If
 
                             Dim emptyPartition As New LayoutParser.LinkItem(header.FirstLba * bytePerLN, header.GetSectorCount() * bytePerLN, partition, String.Empty, String.Empty)
-                            emptyPartition.__na6b56a2b4dd07e43d0c8feb0(e.PartitionFlag.sourceGpt)
+                            emptyPartition.AddFlag(e.PartitionFlag.sourceGpt)
                             ' The label is the type name when the entry has no name, the name once
                             ' when it equals the type name, and otherwise name, separator and type
                             ' name.
                             If header.PartitionName = String.Empty Then
-                                emptyPartition.abj(header.GetTypeName())
+                                emptyPartition.SetLabel(header.GetTypeName())
                             ElseIf header.PartitionName = header.GetTypeName() Then
-                                emptyPartition.abj(header.PartitionName)
+                                emptyPartition.SetLabel(header.PartitionName)
                             Else
-                                emptyPartition.abj(header.PartitionName + StringTable.dbz(-1496881977) + header.GetTypeName())
+                                emptyPartition.SetLabel(header.PartitionName + StringTable.dbz(-1496881977) + header.GetTypeName())
                             End If
                             subpartitions.Add(emptyPartition)
                         End If
@@ -358,8 +358,8 @@ Module PartitionScanner
                 partitionsOut.Add(subpartition)
 
                 Dim lba As Long = subpartition.bpy() + subpartition.SectorCount
-                If Not partition.aau.Contains(lba) Then
-                    partition.aau.Add(lba)
+                If Not partition.EndOffsets.Contains(lba) Then
+                    partition.EndOffsets.Add(lba)
                 End If
             Next
 
@@ -374,7 +374,7 @@ Module PartitionScanner
     End Function
 
     ''' <summary>
-    ''' Keeps the first item for each __n8ae5bfdc554b19380eb061cd() key and removes later ones in
+    ''' Keeps the first item for each Key() key and removes later ones in
     ''' place, preserving order.
     ''' </summary>
     Private Sub RemoveDuplicates(ByVal partitions As List(Of LayoutParser.LinkItem))
@@ -384,12 +384,12 @@ Module PartitionScanner
         ' i advances only when nothing was removed, because RemoveAt shifts the next item into
         ' slot i.
         Do While i < partitions.Count
-            If partitionKeys.Contains(partitions(i).__n8ae5bfdc554b19380eb061cd()) Then
+            If partitionKeys.Contains(partitions(i).Key()) Then
                 partitions.RemoveAt(i)
                 Continue Do
             End If
 
-            partitionKeys.Add(partitions(i).__n8ae5bfdc554b19380eb061cd())
+            partitionKeys.Add(partitions(i).Key())
             i += 1
         Loop
     End Sub
@@ -399,12 +399,12 @@ Module PartitionScanner
 
         Dim i As Integer = 0
         Do While i < partitions.Count
-            If partitionKeys.Contains(partitions(i).__n8ae5bfdc554b19380eb061cd()) Then
+            If partitionKeys.Contains(partitions(i).Key()) Then
                 partitions.RemoveAt(i)
                 Continue Do
             End If
 
-            partitionKeys.Add(partitions(i).__n8ae5bfdc554b19380eb061cd())
+            partitionKeys.Add(partitions(i).Key())
             i += 1
         Loop
     End Sub
@@ -468,8 +468,8 @@ Module PartitionScanner
         If Not Partition.ReadSector(Depth, mbr, False) Then Return
         ' Any pairing of the listed byte values passes here, so this accepts sectors
         ' HasMbrSignature rejects, such as 85 followed by 187.
-        If mbr.acg(510) = 85 OrElse mbr.acg(510) = 222 Then
-            If mbr.acg(511) = 170 OrElse mbr.acg(511) = 187 OrElse mbr.acg(511) = 173 Then
+        If mbr.ByteAt(510) = 85 OrElse mbr.ByteAt(510) = 222 Then
+            If mbr.ByteAt(511) = 170 OrElse mbr.ByteAt(511) = 187 OrElse mbr.ByteAt(511) = 173 Then
                 ' All four entries are checked before any is recorded. One bad entry rejects the
                 ' whole sector and leaves both lists untouched; the second loop only runs on a
                 ' sector that passed.
@@ -477,11 +477,11 @@ Module PartitionScanner
                     Dim physicalEntryOffset As Byte = mbr.Data(446 + i * 16)
                     partitions(i).PartitionType = mbr.Data(446 + i * 16 + 4)
                     ' Start and count are 32-bit values read by BitConverter in machine byte
-                    ' order, then scaled by __n092e935744f4aed76f5a9075() over 512. The multiply
+                    ' order, then scaled by BytesPerSector() over 512. The multiply
                     ' comes first, so the integer division drops less. Example: a stored start of
                     ' 256 with 4096 from that call gives 2048.
-                    partitions(i).StartSector = (CLng(BitConverter.ToUInt32(mbr.Data, 446 + i * 16 + 8)) * Partition.__n092e935744f4aed76f5a9075()) \ 512
-                    partitions(i).SectorCount = (CLng(BitConverter.ToUInt32(mbr.Data, 446 + i * 16 + 12)) * Partition.__n092e935744f4aed76f5a9075()) \ 512
+                    partitions(i).StartSector = (CLng(BitConverter.ToUInt32(mbr.Data, 446 + i * 16 + 8)) * Partition.BytesPerSector()) \ 512
+                    partitions(i).SectorCount = (CLng(BitConverter.ToUInt32(mbr.Data, 446 + i * 16 + 12)) * Partition.BytesPerSector()) \ 512
                     Log.Info(StringTable.dbz(-1496848587), i, partitions(i).PartitionType, partitions(i).StartSector, partitions(i).SectorCount, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                     ' An empty slot must be zero in start, count and first byte; anything else
@@ -503,7 +503,7 @@ Module PartitionScanner
                 ' A top-level table found anywhere but position zero is also written to the
                 ' diagnostic log.
                 If Depth <> Nothing AndAlso level = Nothing Then
-                    DiagnosticLog.gql(StringTable.dbz(-1496848700), Depth, Partition.__n1be95aa8e1eb22fdb0bc6600(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    DiagnosticLog.gql(StringTable.dbz(-1496848700), Depth, Partition.Name(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 End If
 
                 For i As Integer = 0 To 3
@@ -525,7 +525,7 @@ Module PartitionScanner
 
                     Dim type As String = GetMbrTypeName(pi.PartitionType)
 
-                    ' These types go to subpartitions, and their end offset to Partition.aau,
+                    ' These types go to subpartitions, and their end offset to Partition.EndOffsets,
                     ' before the discardUndetected filter below, so they are kept even when that
                     ' filter skips them.
                     Select Case pi.PartitionType
@@ -534,8 +534,8 @@ Module PartitionScanner
                             subpartitions.Add(New LayoutParser.LinkItem(Depth + pi.StartSector, pi.SectorCount, Partition, String.Empty, String.Empty))
 
                             Dim subpartitionOffset As Long = Depth + pi.StartSector + pi.SectorCount
-                            If Not Partition.aau.Contains(subpartitionOffset) Then
-                                Partition.aau.Add(subpartitionOffset)
+                            If Not Partition.EndOffsets.Contains(subpartitionOffset) Then
+                                Partition.EndOffsets.Add(subpartitionOffset)
                             End If
                     End Select
 
@@ -554,8 +554,8 @@ Module PartitionScanner
                     ' &HEE, the GPT protective type, is never added to freespace.
                     If pi.PartitionType <> &HEE Then
                         Dim physicalOffset As New LayoutParser.LinkItem(Depth + pi.StartSector, pi.SectorCount, Partition, String.Empty, String.Empty)
-                        physicalOffset.abj(type)
-                        physicalOffset.__na6b56a2b4dd07e43d0c8feb0(e.PartitionFlag.sourceMbr)
+                        physicalOffset.SetLabel(type)
+                        physicalOffset.AddFlag(e.PartitionFlag.sourceMbr)
                         freespace.Add(physicalOffset)
 
                         ' SectorCount is already in 512-byte units, so times 512 gives bytes.
@@ -596,7 +596,7 @@ Module PartitionScanner
     ''' <summary>
     ''' Tries a boot-sector table at every position from 0 to 8192 of each item, 8193 reads per
     ''' item, so tables away from the start are found too. Found entries go to the result and their
-    ''' end offsets to the item's aau list.
+    ''' end offsets to the item's EndOffsets list.
     ''' </summary>
     Friend Function ScanPartitionSectors(ByVal partitions As List(Of e.LayoutItem), ByVal offsets As List(Of e.LayoutItem), ByVal discardUndetected As Boolean) As List(Of e.LayoutItem)
         Dim Remaining As Long
@@ -609,7 +609,7 @@ Module PartitionScanner
         Trace.Assert(partitions IsNot Nothing, StringTable.dbz(-1496850221))
 
         For Each partition In partitions
-            Log.Info(partition.__n46f191aa659f1e0925e6e8fb())
+            Log.Info(partition.Description())
 
             Remaining = Nothing
 
@@ -626,8 +626,8 @@ Module PartitionScanner
                 For Each part In mbrParts
                     ' The cast holds because ScanMbr adds only LinkItem objects to this list.
                     Dim newCachedBlocks As Long = CType(part, LayoutParser.LinkItem).bpy() + CType(part, LayoutParser.LinkItem).SectorCount
-                    If Not partition.aau.Contains(newCachedBlocks) Then
-                        partition.aau.Add(newCachedBlocks)
+                    If Not partition.EndOffsets.Contains(newCachedBlocks) Then
+                        partition.EndOffsets.Add(newCachedBlocks)
                     End If
                 Next
 
@@ -641,7 +641,7 @@ Module PartitionScanner
     ''' <summary>
     ''' Checks positions 0 to 1000 of each item, two entries per sector at offsets 0 and 256. Only
     ''' entries ending before SectorCount are kept; each gets sourceBKP, and its
-    ''' end offset goes to aau.
+    ''' end offset goes to EndOffsets.
     ''' </summary>
     Friend Function ScanApmPartitions(ByVal partitions As List(Of e.LayoutItem)) As List(Of e.LayoutItem)
         Dim first As e.SectorBuffer = Nothing
@@ -656,7 +656,7 @@ Module PartitionScanner
                 If partition.ReadSector(i, first, False) Then
                     Dim entry As New ApmEntry
                     For j As Integer = 0 To 1
-                        first.ach(j * 256, System.Runtime.InteropServices.Marshal.SizeOf(entry), entry)
+                        first.ReadStructure(j * 256, System.Runtime.InteropServices.Marshal.SizeOf(entry), entry)
 
                         If entry.IsValidPartition() Then
                             If entry.GetStartSector() + entry.GetSectorCountValue() >= partition.SectorCount Then
@@ -667,13 +667,13 @@ Module PartitionScanner
                             End If
 
                             Dim physicalOffset As New LayoutParser.LinkItem(entry.GetStartSector(), entry.GetSectorCountValue(), partition, String.Empty, String.Empty)
-                            physicalOffset.abj(entry.GetPartitionName() + StringTable.dbz(-1496882168) + entry.GetCleanTypeName())
-                            physicalOffset.__na6b56a2b4dd07e43d0c8feb0(e.PartitionFlag.sourceBKP)
+                            physicalOffset.SetLabel(entry.GetPartitionName() + StringTable.dbz(-1496882168) + entry.GetCleanTypeName())
+                            physicalOffset.AddFlag(e.PartitionFlag.sourceBKP)
                             result.Add(physicalOffset)
 
                             Dim newCachedBlocks As Long = physicalOffset.bpy() + physicalOffset.SectorCount
-                            If Not partition.aau.Contains(newCachedBlocks) Then
-                                partition.aau.Add(newCachedBlocks)
+                            If Not partition.EndOffsets.Contains(newCachedBlocks) Then
+                                partition.EndOffsets.Add(newCachedBlocks)
                             End If
 
                             Log.Info(StringTable.dbz(-1496850205))
@@ -690,8 +690,8 @@ Module PartitionScanner
     ''' Stricter than the check in ScanMbr: only the pairs 85/170 and 222/173 pass.
     ''' </summary>
     Friend Function HasMbrSignature(ByVal mbr As e.SectorBuffer) As Boolean
-        If mbr.acg(510) = 85 AndAlso mbr.acg(511) = 170 Then Return True
-        If mbr.acg(510) = 222 AndAlso mbr.acg(511) = 173 Then Return True
+        If mbr.ByteAt(510) = 85 AndAlso mbr.ByteAt(511) = 170 Then Return True
+        If mbr.ByteAt(510) = 222 AndAlso mbr.ByteAt(511) = 173 Then Return True
 
         Return False
     End Function

@@ -56,17 +56,17 @@ Friend Module k
 End Module
 
 ''' <summary>Virtual disk images as sources.</summary>
-Friend Module qk
-    Friend Enum qn
+Friend Module VirtualDisks
+    Friend Enum DiskKind
         Whole
         Diff
     End Enum
 
-    ''' <summary>A virtual disk; a differencing one (Diff) is paired with its parent in fdt.</summary>
-    Friend Class qo
+    ''' <summary>A virtual disk; a differencing one (Diff) is paired with its parent in Parent.</summary>
+    Friend Class VirtualDiskItem
         Inherits LayoutItem
-        Friend fds As qn
-        Friend fdt As qo
+        Friend Kind As DiskKind
+        Friend Parent As VirtualDiskItem
         Private ReadOnly _disk As DiscUtils.VirtualDisk
         Friend ReadOnly ParentPaths As New List(Of String)
 
@@ -77,15 +77,15 @@ Friend Module qk
             _length = disk.Capacity
             Dim layer As DiscUtils.VirtualDiskLayer = disk.Layers.First()
             If layer.NeedsParent Then
-                fds = qn.Diff
+                Kind = DiskKind.Diff
                 For Each location As String In layer.GetParentLocations()
                     ParentPaths.Add(Path.GetFullPath(Path.Combine(Path.GetDirectoryName(_key), location)))
                 Next
             End If
         End Sub
 
-        Friend Sub feb(ByVal other As qo)
-            fdt = other
+        Friend Sub SetParent(ByVal other As VirtualDiskItem)
+            Parent = other
         End Sub
 
         Friend Overrides Function ReadAt(ByVal position As Long, ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer) As Integer
@@ -96,29 +96,29 @@ Friend Module qk
         End Function
     End Class
 
-    Friend Function fco(ByVal data As Byte()) As Icon
+    Friend Function ToIcon(ByVal data As Byte()) As Icon
         Return New Icon(New MemoryStream(data))
     End Function
 
-    Friend Function fca(ByVal fileName As String) As LayoutItem
-        Return New qo(New DiscUtils.Vhd.Disk(fileName, FileAccess.Read), fileName)
+    Friend Function OpenVhd(ByVal fileName As String) As LayoutItem
+        Return New VirtualDiskItem(New DiscUtils.Vhd.Disk(fileName, FileAccess.Read), fileName)
     End Function
 
     ''' <summary>The item in the list that is item's parent disk.</summary>
-    Friend Function fby(ByVal items As List(Of LayoutItem), ByVal item As qo) As LayoutItem
+    Friend Function FindParent(ByVal items As List(Of LayoutItem), ByVal item As VirtualDiskItem) As LayoutItem
         For Each other As LayoutItem In items
-            If other IsNot item AndAlso item.ParentPaths.Contains(other.__n8ae5bfdc554b19380eb061cd()) Then Return other
+            If other IsNot item AndAlso item.ParentPaths.Contains(other.Key()) Then Return other
         Next
         Return Nothing
     End Function
 End Module
 
-Friend Module cg
+Friend Module DiskFormats
     ''' <summary>A virtual disk of any format that DiscUtils opens, Nothing for an unknown one.</summary>
-    Friend Function bat(ByVal fileName As String) As LayoutItem
+    Friend Function OpenDisk(ByVal fileName As String) As LayoutItem
         Dim disk As DiscUtils.VirtualDisk = DiscUtils.VirtualDisk.OpenDisk(fileName, FileAccess.Read)
         If disk Is Nothing Then Return Nothing
-        Return New qk.qo(disk, fileName)
+        Return New VirtualDisks.VirtualDiskItem(disk, fileName)
     End Function
 End Module
 
@@ -301,7 +301,7 @@ Friend Module fs
     End Sub
 
     Private Function CheckpointText() As String
-        Dim source As String = If(VolumeContext.gja Is Nothing, String.Empty, VolumeContext.gja.__n8ae5bfdc554b19380eb061cd())
+        Dim source As String = If(VolumeContext.gja Is Nothing, String.Empty, VolumeContext.gja.Key())
         Return String.Join(vbLf, source, bxy, VolumeContext.gjs)
     End Function
 
@@ -352,7 +352,7 @@ Friend Class fd
     End Sub
 
     Friend Sub co()
-        MessageBox.Show(AppHost.GetCurrent().GetMainForm, _device.__n46f191aa659f1e0925e6e8fb(), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        MessageBox.Show(AppHost.GetCurrent().GetMainForm, _device.Description(), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 End Class
 

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 
 Namespace e
 
-    Friend Enum u
+    Friend Enum NodeKind
         None
         FolderWith
     End Enum
@@ -21,9 +21,9 @@ Namespace e
     ''' which each kind of item gives from its own data.
     ''' </summary>
     Friend Class LayoutItem
-        Friend aat As Long
-        Friend aau As New List(Of Long)
-        Friend btu As u
+        Friend Distance As Long
+        Friend EndOffsets As New List(Of Long)
+        Friend Role As NodeKind
         Friend bto As String = String.Empty
         Friend btq As String = String.Empty
         Friend Flags As PartitionFlag
@@ -45,19 +45,19 @@ Namespace e
             End Get
         End Property
 
-        Friend Function __n092e935744f4aed76f5a9075() As Long
+        Friend Function BytesPerSector() As Long
             Return 512
         End Function
 
-        Friend Overridable Function __n8ae5bfdc554b19380eb061cd() As String
+        Friend Overridable Function Key() As String
             Return _key
         End Function
 
-        Friend Function __n1be95aa8e1eb22fdb0bc6600() As String
+        Friend Function Name() As String
             Return _name
         End Function
 
-        Friend Function __n46f191aa659f1e0925e6e8fb() As String
+        Friend Function Description() As String
             Return String.Concat(_name, " ", _label, " ", SectorCount, "x512")
         End Function
 
@@ -65,11 +65,11 @@ Namespace e
             Return _label
         End Function
 
-        Friend Sub abj(ByVal name As String)
+        Friend Sub SetLabel(ByVal name As String)
             _label = name
         End Sub
 
-        Friend Sub __na6b56a2b4dd07e43d0c8feb0(ByVal flag As PartitionFlag)
+        Friend Sub AddFlag(ByVal flag As PartitionFlag)
             Flags = Flags Or flag
         End Sub
 
@@ -79,7 +79,7 @@ Namespace e
         End Function
 
         ''' <summary>The bytes from position to at most position + length, fewer at the end.</summary>
-        Friend Function __ncebc031c79f42794552831f7(ByVal position As Long, ByVal length As Long, ByVal flag As Boolean) As Byte()
+        Friend Function ReadRange(ByVal position As Long, ByVal length As Long, ByVal flag As Boolean) As Byte()
             Dim n As Long = Math.Max(0, Math.Min(length, Capacity - position))
             Dim data(CInt(n) - 1) As Byte
             Dim done As Integer = 0
@@ -94,13 +94,13 @@ Namespace e
 
         ''' <summary>The optional arguments are kept in the callers' form; the read does not use them.</summary>
         Friend Function ReadBytes(ByVal sector As Long, ByVal offset As Integer, ByVal length As Long, Optional ByVal progress As Object = Nothing, Optional ByVal whole As Boolean = True, Optional ByVal raw As Boolean = False) As Byte()
-            Return __ncebc031c79f42794552831f7(sector * 512 + offset, length, raw)
+            Return ReadRange(sector * 512 + offset, length, raw)
         End Function
 
         ''' <summary>Fills buffer with one sector; False, and buffer untouched, past either end.</summary>
         Friend Function ReadSector(ByVal sector As Long, ByRef buffer As SectorBuffer, ByVal flag As Boolean) As Boolean
             If sector < 0 OrElse sector >= SectorCount Then Return False
-            Dim data As Byte() = __ncebc031c79f42794552831f7(sector * 512, 512, flag)
+            Dim data As Byte() = ReadRange(sector * 512, 512, flag)
             buffer = New SectorBuffer()
             Array.Copy(data, buffer.Data, data.Length)
             Return True
@@ -115,12 +115,12 @@ Namespace e
     Friend Class SectorBuffer
         Friend Data As Byte() = New Byte(511) {}
 
-        Friend Function acg(ByVal index As Integer) As Byte
+        Friend Function ByteAt(ByVal index As Integer) As Byte
             Return Data(index)
         End Function
 
         ''' <summary>Copies length bytes from offset into a StructLayout class.</summary>
-        Friend Sub ach(ByVal offset As Integer, ByVal length As Integer, ByVal target As Object)
+        Friend Sub ReadStructure(ByVal offset As Integer, ByVal length As Integer, ByVal target As Object)
             Dim size As Integer = Math.Max(length, Marshal.SizeOf(target))
             Dim ptr As IntPtr = Marshal.AllocHGlobal(size)
             Try
@@ -149,7 +149,7 @@ Namespace e
     End Class
 
     ''' <summary>A disk image file as a source.</summary>
-    Friend Class f
+    Friend Class ImageLayoutItem
         Inherits LayoutItem
         Private ReadOnly _stream As FileStream
 
@@ -184,7 +184,7 @@ Namespace e
 
     ''' <summary>Writes a layout's bytes, child after child, to fs.bxs.</summary>
     Friend Module LayoutWriter
-        Friend Sub zx(ByVal layout As LayoutItem)
+        Friend Sub WriteLayout(ByVal layout As LayoutItem)
             Dim buffer(1048575) As Byte
             Dim position As Long = 0
             Do While position < layout.Capacity

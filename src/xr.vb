@@ -205,9 +205,9 @@ Partial Public NotInheritable Class xr
                 If parts.Count = 0 Then Return
 
                 Dim layout As New LayoutParser.SeparatorItem
-                layout.abj(StringTable.dbz(-1496880259))
+                layout.SetLabel(StringTable.dbz(-1496880259))
                 For Each part As FileEntry In parts.Values
-                    Dim chunk As New ud.DataChunk(part.__n851b10762aed03264f09c3a6, VolumeContext.gjc(part.bhn).__ncebc031c79f42794552831f7(part.bgl, part.__n851b10762aed03264f09c3a6, False))
+                    Dim chunk As New ud.DataChunk(part.__n851b10762aed03264f09c3a6, VolumeContext.gjc(part.bhn).ReadRange(part.bgl, part.__n851b10762aed03264f09c3a6, False))
                     Log.Info(StringTable.dbz(-1496948314), clickedEntry.__nae538b7355117840bb55ac80(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     layout.bov(chunk)
                 Next
@@ -217,7 +217,7 @@ Partial Public NotInheritable Class xr
 
                 ' FileMode.Create overwrites an existing file of that name.
                 fs.bxs = New System.IO.FileStream(outputPath, System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
-                e.zx(layout)
+                e.WriteLayout(layout)
                 fs.bxs.Close()
                 CancellationCheck.Finish()
                 Log.Info(String.Concat(StringTable.dbz(-1496899946), outputPath))

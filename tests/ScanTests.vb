@@ -12,7 +12,7 @@ Public Class ScanTests
     End Function
 
     Private Shared Function Data(ByVal entry As FileEntry) As Byte()
-        Return VolumeContext.gjc(entry.bhn).__ncebc031c79f42794552831f7(entry.bgl, entry.fdx, False)
+        Return VolumeContext.gjc(entry.bhn).ReadRange(entry.bgl, entry.fdx, False)
     End Function
 
     <Fact>
@@ -204,7 +204,7 @@ Public Class ScanTests
         Assert.Equal(64L, link.bpy())
         Assert.Equal(100L, link.SectorCount)
         Assert.Equal("disk" & StringTable.dbz(-1496882168) & "APPLE_HFS", link.Label())
-        Assert.Contains(164L, item.aau)
+        Assert.Contains(164L, item.EndOffsets)
     End Sub
 
     <Fact>

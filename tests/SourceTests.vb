@@ -18,7 +18,7 @@ Public Class SourceTests
             End Using
         Next
         form.Close()
-        Assert.Equal({"fat.img", "raw.img"}, form.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) CType(item.Tag, LayoutItem).__n1be95aa8e1eb22fdb0bc6600()))
+        Assert.Equal({"fat.img", "raw.img"}, form.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) CType(item.Tag, LayoutItem).Name()))
         Assert.Equal([to].gio, form.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) item.Tag))
     End Sub
 
@@ -61,8 +61,8 @@ Public Class SourceTests
 
     <Fact>
     Public Sub SaveRefusesWithoutFreeSpaceOrAWritableFile()
-        Dim huge As New LayoutParser.LinkItem(0, Long.MaxValue \ 1024, New e.f(FatImage), String.Empty, String.Empty)
-        Dim small As New e.f(FatImage)
+        Dim huge As New LayoutParser.LinkItem(0, Long.MaxValue \ 1024, New e.ImageLayoutItem(FatImage), String.Empty, String.Empty)
+        Dim small As New e.ImageLayoutItem(FatImage)
         Using dialog As New SaveFileDialog(), modal As New Modal(dialog, Path.Combine(Folder, "huge.img"))
             Assert.False(FileExporter.SaveFile(dialog, huge, Nothing))
             modal.FileName = Path.Combine(Folder, "no-such-folder", "small.img")
@@ -89,7 +89,7 @@ Public Class SourceTests
         Assert.Equal(2, form.SourceListView.Items.Count)
         Dim source As LayoutItem = [to].gio(1)
         Assert.IsType(Of LayoutParser.SeparatorItem)(source)
-        Assert.Equal(IO.File.ReadAllBytes(FatImage).Skip(512).Take(2048), source.__ncebc031c79f42794552831f7(0, 4096, False))
+        Assert.Equal(IO.File.ReadAllBytes(FatImage).Skip(512).Take(2048), source.ReadRange(0, 4096, False))
     End Sub
 
     <Fact>
@@ -123,14 +123,14 @@ Public Class SourceTests
         joined.bov(New ud.DataChunk(first.Length, first))
         joined.bov(New ud.DataChunk(second.Length, second))
         Assert.Equal(1300L, joined.Capacity)
-        Assert.Equal(first.Concat(second).Skip(650).Take(100), joined.__ncebc031c79f42794552831f7(650, 100, False))
+        Assert.Equal(first.Concat(second).Skip(650).Take(100), joined.ReadRange(650, 100, False))
         Dim sector As SectorBuffer = Nothing
         Assert.True(joined.ReadSector(2, sector, False))
         Assert.Equal(first.Concat(second).Skip(1024).Concat(New Byte(235) {}), sector.Data)
         Assert.False(joined.ReadSector(3, sector, False))
 
         Dim link As New LayoutParser.LinkItem(1, 1, joined, String.Empty, String.Empty)
-        Assert.Equal(first.Concat(second).Skip(512).Take(512), link.__ncebc031c79f42794552831f7(0, 4096, False))
+        Assert.Equal(first.Concat(second).Skip(512).Take(512), link.ReadRange(0, 4096, False))
         Dim links As New List(Of LayoutParser.LinkItem) From {New LayoutParser.LinkItem(9, 1, joined, "", ""), link, New LayoutParser.LinkItem(1, 0, joined, "", "")}
         links.Sort()
         Assert.Equal({1L, 1L, 9L}, links.Select(Function(l) l.bpy()))

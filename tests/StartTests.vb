@@ -32,7 +32,7 @@ Public Class StartTests
     Public Sub JoinedFileArgumentIsOpenedAsASource()
         Dim form As FileTreeForm = StartMainForm(StringTable.dbz(-1496899946) & FatImage)
         form.Close()
-        Assert.Equal("fat.img", Assert.Single([to].gio).__n1be95aa8e1eb22fdb0bc6600())
+        Assert.Equal("fat.img", Assert.Single([to].gio).Name())
     End Sub
 
     <Fact>
