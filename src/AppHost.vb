@@ -18,7 +18,7 @@ Friend NotInheritable Class AppHost
             ' A new instance started by the join dialog gets the joined file after this prefix.
             If arg.StartsWith(StringTable.dbz(-1496899946)) Then arg = arg.Substring(StringTable.dbz(-1496899946).Length)
             Try
-                [to].gio.Add(New e.ImageLayoutItem(arg))
+                SourceList.Items.Add(New e.ImageLayoutItem(arg))
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
@@ -104,7 +104,7 @@ Friend Module CancellationCheck
 
     ''' <summary>Cancel was pressed, or a stop was asked for while a scan runs.</summary>
     Friend Function IsCancelled() As Boolean
-        Return _cancelled OrElse (VolumeContext.gki AndAlso ul.gmr)
+        Return _cancelled OrElse (VolumeContext.Running AndAlso ul.gmr)
     End Function
 
     Friend Sub Cancel()

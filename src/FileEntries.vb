@@ -1,11 +1,11 @@
-''' <summary>A node of the found tree; fdx is its size in bytes, a folder's counting all below it.</summary>
-Friend Class tn
-    Friend fdx As Long
+''' <summary>A node of the found tree; SizeInBytes is its size in bytes, a folder's counting all below it.</summary>
+Friend Class FoundNode
+    Friend SizeInBytes As Long
 End Class
 
 Namespace uz
 
-    Friend Enum vb
+    Friend Enum EntryState
         None
     End Enum
 
@@ -13,67 +13,63 @@ Namespace uz
     Friend Class EntryCounter
         Friend Count As Integer
 
-        Friend Sub eje()
+        Friend Sub Increment()
             Count += 1
         End Sub
     End Class
 
-    ''' <summary>A found file: its data starts at byte bgl of volume bhn (VolumeContext.gjc).</summary>
+    ''' <summary>A found file: its data starts at byte DataOffset of volume VolumeIndex (VolumeContext.Volumes).</summary>
     Friend Class FileEntry
-        Inherits tn
-        Friend bhn As Integer
-        Friend bgl As Long
+        Inherits FoundNode
+        Friend VolumeIndex As Integer
+        Friend DataOffset As Long
         Friend Created, Modified, Accessed As Date
-        Friend State As vb
+        Friend State As EntryState
         Private ReadOnly _name As String
         Private ReadOnly _parent As FolderEntry
 
         Friend Sub New(ByVal name As String, ByVal size As Long, ByVal parent As FolderEntry, ByVal volume As Integer, ByVal offset As Long)
             _name = name
-            fdx = size
+            SizeInBytes = size
             _parent = parent
-            bhn = volume
-            bgl = offset
-            If parent IsNot Nothing Then parent.__n84ba479adf95a5e15d9e507a.Add(Me)
+            VolumeIndex = volume
+            DataOffset = offset
+            If parent IsNot Nothing Then parent.Children.Add(Me)
             Do While parent IsNot Nothing
-                parent.fdx += size
-                parent = parent.__n46f26c6aebcb8396da75bf1c()
+                parent.SizeInBytes += size
+                parent = parent.GetParent()
             Loop
         End Sub
 
-        Friend ReadOnly Property __nae538b7355117840bb55ac80 As String
+        Friend ReadOnly Property Name As String
             Get
                 Return _name
             End Get
         End Property
 
-        Friend Function __n851b10762aed03264f09c3a6() As Long
-            Return fdx
-        End Function
-
-        Friend Function __n46f26c6aebcb8396da75bf1c() As FolderEntry
+        Friend Function GetParent() As FolderEntry
             Return _parent
         End Function
 
         ''' <summary>The path from the volume's root folder down to this entry.</summary>
-        Friend Function bhp() As String
+        Friend Function GetPath() As String
             If _parent Is Nothing Then Return _name
-            Return IO.Path.Combine(_parent.bhp(), _name)
+            Return IO.Path.Combine(_parent.GetPath(), _name)
         End Function
     End Class
 
     Friend Class FolderEntry
         Inherits FileEntry
-        Friend __n84ba479adf95a5e15d9e507a As New List(Of FileEntry)
-        Friend fdb As New EntryCounter
+        Friend Children As New List(Of FileEntry)
+        Friend DroppedFiles As New EntryCounter
 
         Friend Sub New(ByVal name As String, ByVal parent As FolderEntry, ByVal volume As Integer)
             MyBase.New(name, 0, parent, volume, 0)
         End Sub
 
-        Friend Sub SetState(ByVal value As vb, ByVal recursive As Boolean)
+        Friend Sub SetState(ByVal value As EntryState, ByVal recursive As Boolean)
             State = value
-            For Each child As FileEntry In __n84ba479adf95a5e15d9e507a
+            For Each child As FileEntry In Children
                 If recursive AndAlso TypeOf child Is FolderEntry Then
                     CType(child, FolderEntry).SetState(value, True)
                 Else

@@ -1,6 +1,6 @@
 Partial Friend NotInheritable Class FileTreeForm
 
-    ' The designer's controls under the names that FileTreeForm.vb gives them.
+    ' The designer's controls under the names that FileTreeForm.EntryState gives them.
     Friend Button1 As ToolStripButton
     Friend Button2 As ToolStripSplitButton
     Friend Button3 As ToolStripButton
@@ -18,7 +18,7 @@ Partial Friend NotInheritable Class FileTreeForm
     Friend lsMain As Label
     Friend NewFileToScan1 As ToolStripMenuItem
     ''' <summary>Shown when the join dialog is not to ask again; it opens that dialog.</summary>
-    Friend __n34358c747d3556bb2e308ffb As ToolStripButton
+    Friend JoinPartsButton As ToolStripButton
     ''' <summary>The panels of a scan's results view.</summary>
     Friend ReadOnly pnlDeepScanSave, pnlDeepScanCompleted, pnlDeepScanInterrupted As New Panel
     ''' <summary>The media player of the preview, Nothing where there is none.</summary>
@@ -45,7 +45,7 @@ Partial Friend NotInheritable Class FileTreeForm
         lblVersion = ToolStripStatusLabel1
         lsMain = SourceLinkLabel
         NewFileToScan1 = ToolStripMenuItem1
-        __n34358c747d3556bb2e308ffb = ToolStripButton5
+        JoinPartsButton = ToolStripButton5
         AddHandler Load, Sub() DispatchLoad()
         AddHandler FormClosing, AddressOf HandleFormClosing
         AddHandler KeyDown, AddressOf HandleKeyDownShortcut
@@ -71,7 +71,7 @@ Partial Friend NotInheritable Class FileTreeForm
     ''' <summary>Shows the sources in the sources tab.</summary>
     Private Sub glc()
         SourceListView.Items.Clear()
-        For Each source As LayoutItem In [to].gio
+        For Each source As LayoutItem In SourceList.Items
             SourceListView.Items.Add(New ListViewItem(New String() {source.ToString(), EventPump.gzl(source.Capacity)}) With {.Tag = source})
         Next
     End Sub
@@ -112,12 +112,12 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub HandleRetrieveFileItem(ByVal sender As Object, ByVal e As RetrieveVirtualItemEventArgs)
         Dim entry As FileEntry = _listed(e.ItemIndex)
-        e.Item = New ListViewItem(New String() {entry.__nae538b7355117840bb55ac80, EventPump.gzl(entry.fdx), entry.Modified.ToString(), entry.bhp()})
+        e.Item = New ListViewItem(New String() {entry.Name, EventPump.gzl(entry.SizeInBytes), entry.Modified.ToString(), entry.GetPath()})
     End Sub
 
     Private Function NewNode(ByVal folder As FolderEntry) As TreeNode
-        Dim node As New TreeNode(folder.__nae538b7355117840bb55ac80) With {.Tag = folder}
-        For Each child As FileEntry In folder.__n84ba479adf95a5e15d9e507a
+        Dim node As New TreeNode(folder.Name) With {.Tag = folder}
+        For Each child As FileEntry In folder.Children
             If TypeOf child Is FolderEntry Then node.Nodes.Add(NewNode(CType(child, FolderEntry)))
         Next
         Return node
@@ -125,11 +125,11 @@ Partial Friend NotInheritable Class FileTreeForm
 
     ''' <summary>The hex dump of a file's start; images and media in their own tabs where they can be shown.</summary>
     Private Sub Preview(ByVal entry As FileEntry)
-        Dim volume As LayoutItem = VolumeContext.gjc(entry.bhn)
+        Dim volume As LayoutItem = VolumeContext.Volumes(entry.VolumeIndex)
         PreviewTabControl.SelectedTab = PreviewTabPage4
-        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(volume.ReadRange(entry.bgl, Math.Min(entry.fdx, 4096), False)))
-        Dim data As Func(Of IO.MemoryStream) = Function() New IO.MemoryStream(volume.ReadRange(entry.bgl, Math.Min(entry.fdx, 4194304), False))
-        Select Case BoxedAppBridge.ClassifyExtension(IO.Path.GetExtension(entry.__nae538b7355117840bb55ac80))
+        PreviewTextBox.Text = BoxedAppBridge.BuildHexDump(New IO.MemoryStream(volume.ReadRange(entry.DataOffset, Math.Min(entry.SizeInBytes, 4096), False)))
+        Dim data As Func(Of IO.MemoryStream) = Function() New IO.MemoryStream(volume.ReadRange(entry.DataOffset, Math.Min(entry.SizeInBytes, 4194304), False))
+        Select Case BoxedAppBridge.ClassifyExtension(IO.Path.GetExtension(entry.Name))
             Case BoxedAppBridge.FileKind.Image
                 Try
                     PreviewPictureBox.Image = Image.FromStream(data())
@@ -139,7 +139,7 @@ Partial Friend NotInheritable Class FileTreeForm
                 End Try
             Case BoxedAppBridge.FileKind.Audio, BoxedAppBridge.FileKind.Video
                 If ffz Is Nothing Then BoxedAppBridge.EmbedMediaPlayer(ffz, Me, PreviewTabPage5)
-                If BoxedAppBridge.MountStreamAsVirtualFile(data(), IO.Path.Combine(wp.hgk, entry.__nae538b7355117840bb55ac80)) Then PreviewTabControl.SelectedTab = PreviewTabPage5
+                If BoxedAppBridge.MountStreamAsVirtualFile(data(), IO.Path.Combine(wp.hgk, entry.Name)) Then PreviewTabControl.SelectedTab = PreviewTabPage5
         End Select
     End Sub
 
@@ -157,7 +157,7 @@ Partial Friend NotInheritable Class FileTreeForm
         If OpenFileDialog3.ShowDialog(Me) <> DialogResult.OK Then Return
         Try
             Dim layout As LayoutItem = LayoutParser.LoadLayout(OpenFileDialog3.FileName)
-            If layout IsNot Nothing Then [to].gio.Add(layout)
+            If layout IsNot Nothing Then SourceList.Items.Add(layout)
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -100,7 +100,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub HandleTreeAfterSelect(ByVal sender As System.Object, ByVal e As TreeViewEventArgs)
         If TypeOf e.Node.Tag Is FolderEntry Then
-            ShowFiles(CType(e.Node.Tag, FolderEntry).__n84ba479adf95a5e15d9e507a.Where(Function(entry) Not TypeOf entry Is FolderEntry).ToList())
+            ShowFiles(CType(e.Node.Tag, FolderEntry).Children.Where(Function(entry) Not TypeOf entry Is FolderEntry).ToList())
         End If
     End Sub
 
@@ -119,7 +119,7 @@ Partial Friend NotInheritable Class FileTreeForm
             llrMsg = oz.eqr(StringTable.dbz(-1496898569)) & lk.kj(oz.eqr(StringTable.dbz(-1496898488))) & oz.eqr(StringTable.dbz(-1496898488))
             llrReply = MsgBox(oz.eqr(StringTable.dbz(-1496898622)) & " " & llrMsg, llroption, oz.eqr(StringTable.dbz(-1496898366)))
             If llrReply = vbYes Then
-                VolumeContext.gkj = True
+                VolumeContext.ResetAgreed = True
             End If
         End If
 
@@ -128,7 +128,7 @@ Partial Friend NotInheritable Class FileTreeForm
     Private Sub UpdateProgressDisplay()
         Dim llfPercentDone As Double
 
-        llfPercentDone = VolumeContext.gkf
+        llfPercentDone = VolumeContext.DoneFraction
 
         If llfPercentDone < 0.0 Then
             llfPercentDone = 0.0
@@ -144,9 +144,9 @@ Partial Friend NotInheritable Class FileTreeForm
 
         llstrResult = String.Empty
 
-        If _wasRunning And VolumeContext.gki = False Then
+        If _wasRunning And VolumeContext.Running = False Then
             'Just finished
-            _wasRunning = VolumeContext.gki
+            _wasRunning = VolumeContext.Running
             Me.Button3.Enabled = False
             Me.Button1.Enabled = True
 
@@ -155,15 +155,15 @@ Partial Friend NotInheritable Class FileTreeForm
             End If
 
             llrMsgType = MsgBoxStyle.Information
-            If VolumeContext.gkh Then
+            If VolumeContext.Stopped Then
                 llstrResult = oz.eqr(StringTable.dbz(-1496899145))
             Else
                 llstrResult = oz.eqr(StringTable.dbz(-1496899252))
             End If
-            If VolumeContext.gjs = 0 Then
+            If VolumeContext.FilesFound = 0 Then
                 llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899209))
                 llrMsgType = MsgBoxStyle.Exclamation
-                If ul.gmq / VolumeContext.gja.SectorCount > 0.99 Then
+                If ul.gmq / VolumeContext.ScannedSource.SectorCount > 0.99 Then
                     llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899314))
                     llrMsgType = MsgBoxStyle.Critical
                 End If
@@ -176,21 +176,21 @@ Partial Friend NotInheritable Class FileTreeForm
 
         Else
             'Running/Part-Window-state
-            If VolumeContext.gki And EventPump.gxj Then
+            If VolumeContext.Running And EventPump.gxj Then
                 fkz(StringTable.dbz(-1496899400), Color.Blue, False, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
-            ElseIf VolumeContext.gki Then
+            ElseIf VolumeContext.Running Then
                 llColor = System.Drawing.SystemColors.ControlText
-                If VolumeContext.gjs = 0 Then
+                If VolumeContext.FilesFound = 0 Then
                     llColor = Color.Red
                     llstrResult = oz.eqr(StringTable.dbz(-1496899520))
                 Else
-                    llstrResult = String.Format(oz.eqr(StringTable.dbz(-1496899563)), VolumeContext.gjt)
+                    llstrResult = String.Format(oz.eqr(StringTable.dbz(-1496899563)), VolumeContext.FileSystemsFound)
                 End If
                 fkz(StringTable.dbz(-1496898623) & (llfPercentDone * 100).ToString(StringTable.dbz(-1496881935)) & StringTable.dbz(-1496898574) & llstrResult, llColor, True, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
             End If
         End If
 
-        _wasRunning = VolumeContext.gki
+        _wasRunning = VolumeContext.Running
     End Sub
 
     Private Sub RefreshControlStates()
@@ -259,11 +259,11 @@ Partial Friend NotInheritable Class FileTreeForm
             End If
 
 
-            Me.Button3.Enabled = VolumeContext.gki AndAlso ul.gms = False
+            Me.Button3.Enabled = VolumeContext.Running AndAlso ul.gms = False
 
             If ul.gmr Then
                 Me.Button3.Text = oz.eqr(StringTable.dbz(-1496898666))
-                If _warningShown = False AndAlso VolumeContext.gjz Then
+                If _warningShown = False AndAlso VolumeContext.Resumable Then
                     _warningShown = True
                     MessageBox.Show(Me, oz.eqr(StringTable.dbz(-1496898685)) & StringTable.dbz(-1496882168) & EventPump.gyu(Now.Subtract(_startedAt).TotalSeconds) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898726)) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898704)), oz.eqr(StringTable.dbz(-1496898872)), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
 
@@ -273,7 +273,7 @@ Partial Friend NotInheritable Class FileTreeForm
                 End If
             Else
                 Me.Button3.Text = oz.eqr(StringTable.dbz(-1496897977))
-                If CInt(VolumeContext.gkf * 100) - fs.bxy >= fs.bya Or Now.Subtract(fs.bxz).TotalHours >= fs.byb Then
+                If CInt(VolumeContext.DoneFraction * 100) - fs.bxy >= fs.bya Or Now.Subtract(fs.bxz).TotalHours >= fs.byb Then
                     fs.cbm()
                 End If
             End If
@@ -317,7 +317,7 @@ Partial Friend NotInheritable Class FileTreeForm
     End Function
 
     Private Sub ClearStagingFolder()
-        SyncLock VolumeContext.gkg
+        SyncLock VolumeContext.SyncRoot
             Dim ddnd As New DirectoryInfo(wp.hgk)
             Try
                 Dim d As New DriveInfo(ddnd.Root.Name.Substring(0, 1))
@@ -392,10 +392,10 @@ Partial Friend NotInheritable Class FileTreeForm
         Dim llResult As Boolean
         llResult = False
 
-        If VolumeContext.gjc(4) Is Nothing = True Then Return llResult
+        If VolumeContext.Volumes(4) Is Nothing = True Then Return llResult
 
 
-        llResult = CType(VolumeContext.gjc(4), id.ie).bfz(f)
+        llResult = CType(VolumeContext.Volumes(4), id.ie).bfz(f)
 
         Return llResult
     End Function
@@ -404,10 +404,10 @@ Partial Friend NotInheritable Class FileTreeForm
 
         Dim lfi As Double
 
-        If VolumeContext.gkm <= 0 Then
+        If VolumeContext.BytesToRecover <= 0 Then
             lfi = 0
         Else
-            lfi = VolumeContext.gkk / VolumeContext.gkm 'This is number to mult by
+            lfi = VolumeContext.BytesRecovered / VolumeContext.BytesToRecover 'This is number to mult by
         End If
 
         CancellationCheck.daw(cLastNewFile, lfi)
@@ -415,7 +415,7 @@ Partial Friend NotInheritable Class FileTreeForm
         EventPump.DoEvents()
     End Sub
 
-    Private Sub ProcessNode(ByVal cCopyTo As String, ByVal fc As tn, ByVal bCopyDeletedFiles As Boolean, ByVal bRecursive As Boolean)
+    Private Sub ProcessNode(ByVal cCopyTo As String, ByVal fc As FoundNode, ByVal bCopyDeletedFiles As Boolean, ByVal bRecursive As Boolean)
 
         Dim llMethod As ib.ic
 
@@ -428,38 +428,38 @@ Partial Friend NotInheritable Class FileTreeForm
         Dim folder As FolderEntry = TryCast(fc, FolderEntry)
         If folder Is Nothing Then Return
         Dim cDir As String = cCopyTo
-        If gsc(llMethod).bdi Then cDir = IO.Path.Combine(cCopyTo, folder.__nae538b7355117840bb55ac80)
+        If gsc(llMethod).bdi Then cDir = IO.Path.Combine(cCopyTo, folder.Name)
         IO.Directory.CreateDirectory(cDir)
-        For Each l_wds In folder.__n84ba479adf95a5e15d9e507a
+        For Each l_wds In folder.Children
             If CancellationCheck.IsCancelled() Then Return
             If TypeOf l_wds Is FolderEntry Then
                 If bRecursive Then ProcessNode(cDir, l_wds, bCopyDeletedFiles, bRecursive)
                 Continue For
             End If
-            Dim cFile As String = IO.Path.Combine(cDir, l_wds.__nae538b7355117840bb55ac80)
+            Dim cFile As String = IO.Path.Combine(cDir, l_wds.Name)
             Dim Writer As New lc.ld(cFile)
-            VolumeContext.gkk += l_wds.fdx
+            VolumeContext.BytesRecovered += l_wds.SizeInBytes
             Dim done As Long = 0
-            Do While done < l_wds.fdx
+            Do While done < l_wds.SizeInBytes
                 EventPump.DoEvents()
                 If CancellationCheck.IsCancelled() Then
                     FinalizeEntryTransfer(folder, l_wds, cFile, Writer)
                     Return
                 End If
-                Dim data As Byte() = VolumeContext.gjc(l_wds.bhn).ReadRange(l_wds.bgl + done, Math.Min(1048576, l_wds.fdx - done), False)
+                Dim data As Byte() = VolumeContext.Volumes(l_wds.VolumeIndex).ReadRange(l_wds.DataOffset + done, Math.Min(1048576, l_wds.SizeInBytes - done), False)
                 If data.Length = 0 Then Exit Do
                 Writer.Write(data, 0, data.Length)
                 done += data.Length
             Loop
             Writer.Close()
-            VolumeContext.gkl += 1
+            VolumeContext.FilesRecovered += 1
             ReportProgress(cFile)
         Next
     End Sub
 
     Private Sub FinalizeEntryTransfer(ByVal f As FolderEntry, ByVal wds As FileEntry, ByVal cFile As String, ByVal Writer As lc.ld)
         CancellationCheck.dar = True
-        VolumeContext.gkk -= wds.fdx
+        VolumeContext.BytesRecovered -= wds.SizeInBytes
         ReportProgress(cFile)
         Try
             If IO.File.Exists(cFile) Then
@@ -470,7 +470,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
         End Try
 
-        f.fdb.eje()
+        f.DroppedFiles.Increment()
 
     End Sub
 
@@ -508,7 +508,7 @@ Partial Friend NotInheritable Class FileTreeForm
             End If
 
             If Not l_f2 Is Nothing Then
-                [to].gio.Add(l_f2)
+                SourceList.Items.Add(l_f2)
             End If
         Next
 
@@ -549,7 +549,7 @@ Partial Friend NotInheritable Class FileTreeForm
         Dim l_de2 As VirtualDisks.VirtualDiskItem
 
         For Each l_de2 In l_dd
-            [to].gio.Add(l_de2)
+            SourceList.Items.Add(l_de2)
         Next
     End Sub
 
@@ -697,14 +697,14 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     Private Sub HandleSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        uk.gmp(True)
+        SplitParts.AskToJoin(True)
     End Sub
 
     Private Sub ExportSelectedItems(ByVal sender As System.Object, ByVal e As System.EventArgs)
         DiagnosticLog.gql(Me.Text & StringTable.dbz(-1496895769) & Me.lblVersion.Text)
 
         au.alr = False
-        If uk.gmp(False) Then Exit Sub
+        If SplitParts.AskToJoin(False) Then Exit Sub
 
         If es.brf() = False Then
             NotifyRefreshRequested()
@@ -713,8 +713,8 @@ Partial Friend NotInheritable Class FileTreeForm
 
         lc.ld.ejw()
 
-        SyncLock VolumeContext.gkg
-            VolumeContext.gkk = 0
+        SyncLock VolumeContext.SyncRoot
+            VolumeContext.BytesRecovered = 0
             Dim lsFirstCopyToDrive As String
             lsFirstCopyToDrive = String.Empty
             Dim lSaveFileDialogOption1 As SaveFileDialog
@@ -736,7 +736,7 @@ Partial Friend NotInheritable Class FileTreeForm
             Try
                 wp.hgl(StringTable.dbz(-1496895854), 0, Me.FolderBrowserDialog1.SelectedPath)
                 CancellationCheck.ReportStatus(StringTable.dbz(-1496895868), True, True, Nothing, True)
-                VolumeContext.gkm = Math.Max(CType(Me.TreeView1.SelectedNode.Tag, tn).fdx, 1)
+                VolumeContext.BytesToRecover = Math.Max(CType(Me.TreeView1.SelectedNode.Tag, FoundNode).SizeInBytes, 1)
                 kz.ejf = kz.la.AllOK
                 CancellationCheck.ReportStatus(StringTable.dbz(-1496895838), True, True, Nothing, True)
 
@@ -764,15 +764,15 @@ Partial Friend NotInheritable Class FileTreeForm
         ul.gmv = False
         Dim dirData As String 'Destination end of write
         dirData = EventPump.gyn(cCopyTo)
-        VolumeContext.gkl = 0
-        VolumeContext.gkk = 0
-        VolumeContext.gkm = jy.dtz
+        VolumeContext.FilesRecovered = 0
+        VolumeContext.BytesRecovered = 0
+        VolumeContext.BytesToRecover = jy.dtz
 
         ul.gnf()
 
         For Each tnNode As TreeNode In tvTreeView.Nodes
-            ProcessNode(dirData, CType(tnNode.Tag, tn), True, True)
-            CType(tnNode.Tag, FolderEntry).SetState(uz.vb.None, True)
+            ProcessNode(dirData, CType(tnNode.Tag, FoundNode), True, True)
+            CType(tnNode.Tag, FolderEntry).SetState(uz.EntryState.None, True)
             If CancellationCheck.IsCancelled() Then
                 Return
             End If

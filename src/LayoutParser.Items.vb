@@ -25,7 +25,7 @@ Partial Module LayoutParser
     ''' <summary>The source of that name, EmptyItem for no name, Nothing when none matches.</summary>
     Private Function blg(ByVal layoutName As String) As LayoutItem
         If layoutName = String.Empty Then Return EmptyItem
-        For Each source As LayoutItem In [to].gio
+        For Each source As LayoutItem In SourceList.Items
             If String.Equals(source.Name(), layoutName, StringComparison.OrdinalIgnoreCase) Then Return source
         Next
         Return Nothing

@@ -136,8 +136,8 @@ Friend Module lk
 End Module
 
 ''' <summary>The sources.</summary>
-Friend Module [to]
-    Friend gio As New List(Of LayoutItem)
+Friend Module SourceList
+    Friend Items As New List(Of LayoutItem)
 End Module
 
 ''' <summary>The UI pump and the formatting of values.</summary>
@@ -288,7 +288,7 @@ Friend Module fs
     Friend byb As Double = 1
 
     Friend Sub cbm()
-        bxy = CInt(VolumeContext.gkf * 100)
+        bxy = CInt(VolumeContext.DoneFraction * 100)
         bxz = Now
         If Not bxt Then Return
         Try
@@ -301,8 +301,8 @@ Friend Module fs
     End Sub
 
     Private Function CheckpointText() As String
-        Dim source As String = If(VolumeContext.gja Is Nothing, String.Empty, VolumeContext.gja.Key())
-        Return String.Join(vbLf, source, bxy, VolumeContext.gjs)
+        Dim source As String = If(VolumeContext.ScannedSource Is Nothing, String.Empty, VolumeContext.ScannedSource.Key())
+        Return String.Join(vbLf, source, bxy, VolumeContext.FilesFound)
     End Function
 
     ''' <summary>The hash of a checkpoint file.</summary>
@@ -362,7 +362,7 @@ Namespace id
         Inherits LayoutItem
 
         Friend Function bfz(ByVal folder As FolderEntry) As Boolean
-            Return VolumeContext.gjc.IndexOf(Me) = folder.bhn
+            Return VolumeContext.Volumes.IndexOf(Me) = folder.VolumeIndex
         End Function
     End Class
 End Namespace

@@ -56,7 +56,7 @@ Friend Class SearchQuery
     End Function
 
     Private Sub Collect(ByVal folder As FolderEntry, ByVal found As List(Of FileEntry))
-        For Each entry As FileEntry In folder.__n84ba479adf95a5e15d9e507a
+        For Each entry As FileEntry In folder.Children
             If TypeOf entry Is FolderEntry Then
                 Collect(CType(entry, FolderEntry), found)
             ElseIf Matches(entry) Then
@@ -66,15 +66,15 @@ Friend Class SearchQuery
     End Sub
 
     Friend Function Matches(ByVal entry As FileEntry) As Boolean
-        If MinBytes >= 0 AndAlso entry.fdx < MinBytes Then Return False
-        If MaxBytes >= 0 AndAlso entry.fdx > MaxBytes Then Return False
+        If MinBytes >= 0 AndAlso entry.SizeInBytes < MinBytes Then Return False
+        If MaxBytes >= 0 AndAlso entry.SizeInBytes > MaxBytes Then Return False
         If ModifiedSince <> Date.MinValue AndAlso entry.Modified < ModifiedSince.Date Then Return False
         If CreatedSince <> Date.MinValue AndAlso entry.Created < CreatedSince.Date Then Return False
         If UnusedSince <> Date.MinValue AndAlso entry.Accessed >= UnusedSince Then Return False
         If Words.Length = 0 Then Return True
-        Dim text As String = entry.__nae538b7355117840bb55ac80
+        Dim text As String = entry.Name
         If Scope = ScopeFilter.FileExtension Then text = IO.Path.GetExtension(text).TrimStart("."c)
-        If Scope = ScopeFilter.FilePath Then text = entry.bhp()
+        If Scope = ScopeFilter.FilePath Then text = entry.GetPath()
         Dim hits As Integer = Words.Count(Function(word) text.IndexOf(word, StringComparison.OrdinalIgnoreCase) >= 0)
         Select Case Kind
             Case KindFilter.AND : Return hits = Words.Length

@@ -31,14 +31,14 @@ Friend Module FileSystemEngine
                 offset = extent.Start
                 Exit For
             Next
-            Dim found As New FileEntry(file.Name, file.Length, entry, entry.bhn, offset)
+            Dim found As New FileEntry(file.Name, file.Length, entry, entry.VolumeIndex, offset)
             found.Created = file.CreationTime
             found.Modified = file.LastWriteTime
             found.Accessed = file.LastAccessTime
         Next
         For Each subfolder As DiscDirectoryInfo In folder.GetDirectories()
             If CancellationCheck.IsCancelled() Then Return
-            Dim child As New FolderEntry(subfolder.Name, entry, entry.bhn)
+            Dim child As New FolderEntry(subfolder.Name, entry, entry.VolumeIndex)
             child.Created = subfolder.CreationTime
             child.Modified = subfolder.LastWriteTime
             AddFolder(fileSystem, subfolder, child)

@@ -61,7 +61,7 @@ Public Class RecoverTests
     End Function
 
     Private Shared Function Find(ByVal query As SearchQuery, Optional ByVal roots As IEnumerable(Of FolderEntry) = Nothing) As String()
-        Return query.Apply(If(roots, {Tree()})).Select(Function(entry) entry.__nae538b7355117840bb55ac80).OrderBy(Function(name) name, StringComparer.OrdinalIgnoreCase).ToArray()
+        Return query.Apply(If(roots, {Tree()})).Select(Function(entry) entry.Name).OrderBy(Function(name) name, StringComparer.OrdinalIgnoreCase).ToArray()
     End Function
 
     Private Shared Function Query(ByVal text As String, Optional ByVal kind As KindFilter = KindFilter.OR, Optional ByVal scope As ScopeFilter = ScopeFilter.FileName,
@@ -89,7 +89,7 @@ Public Class RecoverTests
         Assert.Equal({"photo.jpg", "Report.DOC"}, Find(Query("", created:=#1/1/2020 3:00:00 PM#)))
         Assert.Equal({"Report.DOC", "report.txt"}, Find(Query("", unused:=#1/1/2021#)))
         Dim root As FolderEntry = Tree()
-        Dim inOld As New SearchQuery("", KindFilter.OR, CType(root.__n84ba479adf95a5e15d9e507a(2), FolderEntry), ScopeFilter.FileName, -1, -1, Nothing, Nothing, Nothing)
+        Dim inOld As New SearchQuery("", KindFilter.OR, CType(root.Children(2), FolderEntry), ScopeFilter.FileName, -1, -1, Nothing, Nothing, Nothing)
         Assert.Equal({"report.txt"}, Find(inOld, {root}))
     End Sub
 
@@ -99,13 +99,13 @@ Public Class RecoverTests
         Scan(form)
         Dim asked As Integer = 0
         Using modal As New Modal(onForm:=Sub(shown)
-                                             Dim dialog As xr = CType(shown, xr)
+                                             Dim dialog As JoinPartsDialog = CType(shown, JoinPartsDialog)
                                              asked += 1
                                              dialog.DontAskCheckBox.Checked = True
                                              dialog.CancelActionButton.PerformClick()
                                          End Sub)
             form.ToolStripMenuItem12.PerformClick()
-            Assert.True(uk.gmm)
+            Assert.True(SplitParts.DontAsk)
             Assert.True(form.ToolStripButton5.Visible)
             form.ToolStripMenuItem12.PerformClick()
         End Using
@@ -125,7 +125,7 @@ Public Class RecoverTests
         For Each file As String In {"hello.bin", "a.bin", "docs/big.dat", "parts/data.001", "parts/data.002", "parts/data.003"}
             Assert.Equal(IO.File.ReadAllBytes(Path.Combine(Folder, Path.GetFileName(file))), IO.File.ReadAllBytes(Path.Combine(target, "fat.img", file)))
         Next
-        Assert.Equal(6L, VolumeContext.gkl)
+        Assert.Equal(6L, VolumeContext.FilesRecovered)
     End Sub
 
     <Fact>
@@ -143,8 +143,8 @@ Public Class RecoverTests
         End Using
         form.Close()
         Assert.False(IO.File.Exists(Path.Combine(target, "large.img", "large.bin")))
-        Assert.Equal(1, CType(form.FolderTreeView.Nodes(0).Tag, FolderEntry).fdb.Count)
-        Assert.Equal(0L, VolumeContext.gkk)
+        Assert.Equal(1, CType(form.FolderTreeView.Nodes(0).Tag, FolderEntry).DroppedFiles.Count)
+        Assert.Equal(0L, VolumeContext.BytesRecovered)
     End Sub
 
     <Fact>
@@ -160,7 +160,7 @@ Public Class RecoverTests
         Using modal As New Modal(onForm:=Sub(shown)
                                              If joined Then Return
                                              joined = True
-                                             CType(shown, xr).PartsLayout.Controls.OfType(Of Button)().Single().PerformClick()
+                                             CType(shown, JoinPartsDialog).PartsLayout.Controls.OfType(Of Button)().Single().PerformClick()
                                              shown.Close()
                                          End Sub)
             form.ToolStripButton5.PerformClick()

@@ -8,11 +8,11 @@ Public Class ScanTests
     End Function
 
     Private Shared Function Files(ByVal folder As FolderEntry) As Dictionary(Of String, FileEntry)
-        Return folder.__n84ba479adf95a5e15d9e507a.Where(Function(entry) Not TypeOf entry Is FolderEntry).ToDictionary(Function(entry) entry.__nae538b7355117840bb55ac80)
+        Return folder.Children.Where(Function(entry) Not TypeOf entry Is FolderEntry).ToDictionary(Function(entry) entry.Name)
     End Function
 
     Private Shared Function Data(ByVal entry As FileEntry) As Byte()
-        Return VolumeContext.gjc(entry.bhn).ReadRange(entry.bgl, entry.fdx, False)
+        Return VolumeContext.Volumes(entry.VolumeIndex).ReadRange(entry.DataOffset, entry.SizeInBytes, False)
     End Function
 
     <Fact>
@@ -24,12 +24,12 @@ Public Class ScanTests
             Assert.Equal({"docs", "parts"}, Folders(root))
             Dim top As Dictionary(Of String, FileEntry) = Files(CType(root.Tag, FolderEntry))
             Assert.Equal({"a.bin", "hello.bin"}, top.Keys.OrderBy(Function(name) name))
-            Assert.Equal(12L, top("hello.bin").fdx)
+            Assert.Equal(12L, top("hello.bin").SizeInBytes)
             Dim big As FileEntry = Files(CType(root.Nodes(0).Tag, FolderEntry))("big.dat")
             Assert.Equal(IO.File.ReadAllBytes(Path.Combine(Folder, "big.dat")), Data(big))
             Assert.Equal(IO.File.ReadAllBytes(Path.Combine(Folder, "a.bin")), Data(top("a.bin")))
             Assert.Equal(1L, DiskInfo.bxk(FileSystems.FsType.FAT))
-            Assert.Equal({"data.001"}, uk.gmj.Select(Function(entry) entry.__nae538b7355117840bb55ac80))
+            Assert.Equal({"data.001"}, SplitParts.FirstParts.Select(Function(entry) entry.Name))
             Assert.Same(form.FilesTabPage, form.ExplorerTabs.SelectedTab)
         Finally
             form.Close()
@@ -102,8 +102,8 @@ Public Class ScanTests
             Threading.Thread.Sleep(10)
             Scan(form)
         End Using
-        Assert.True(VolumeContext.gkh)
-        Assert.False(VolumeContext.gki)
+        Assert.True(VolumeContext.Stopped)
+        Assert.False(VolumeContext.Running)
         Assert.Empty(form.FolderTreeView.Nodes)
         form.Close()
     End Sub

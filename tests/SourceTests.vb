@@ -19,7 +19,7 @@ Public Class SourceTests
         Next
         form.Close()
         Assert.Equal({"fat.img", "raw.img"}, form.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) CType(item.Tag, LayoutItem).Name()))
-        Assert.Equal([to].gio, form.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) item.Tag))
+        Assert.Equal(SourceList.Items, form.SourceListView.Items.Cast(Of ListViewItem)().Select(Function(item) item.Tag))
     End Sub
 
     <Fact>
@@ -30,7 +30,7 @@ Public Class SourceTests
             form.Close()
             Assert.Single(modal.Messages)
         End Using
-        Assert.Empty([to].gio)
+        Assert.Empty(SourceList.Items)
     End Sub
 
     <Fact>
@@ -87,7 +87,7 @@ Public Class SourceTests
         End Using
         form.Close()
         Assert.Equal(2, form.SourceListView.Items.Count)
-        Dim source As LayoutItem = [to].gio(1)
+        Dim source As LayoutItem = SourceList.Items(1)
         Assert.IsType(Of LayoutParser.SeparatorItem)(source)
         Assert.Equal(IO.File.ReadAllBytes(FatImage).Skip(512).Take(2048), source.ReadRange(0, 4096, False))
     End Sub

@@ -11,7 +11,7 @@ Public Class StartTests
             Assert.Equal(New Drawing.Size(600, 480), form.MinimumSize)
             Assert.NotNull(form.Icon)
             Dim item As ListViewItem = Assert.Single(form.SourceListView.Items.Cast(Of ListViewItem)())
-            Assert.Same([to].gio(0), item.Tag)
+            Assert.Same(SourceList.Items(0), item.Tag)
             Assert.Equal("fat.img", item.Text)
         Finally
             form.Close()
@@ -25,14 +25,14 @@ Public Class StartTests
             form.Close()
             Assert.Single(modal.Messages)
         End Using
-        Assert.Empty([to].gio)
+        Assert.Empty(SourceList.Items)
     End Sub
 
     <Fact>
     Public Sub JoinedFileArgumentIsOpenedAsASource()
         Dim form As FileTreeForm = StartMainForm(StringTable.dbz(-1496899946) & FatImage)
         form.Close()
-        Assert.Equal("fat.img", Assert.Single([to].gio).Name())
+        Assert.Equal("fat.img", Assert.Single(SourceList.Items).Name())
     End Sub
 
     <Fact>

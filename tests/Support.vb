@@ -99,9 +99,9 @@ Friend Module Support
 
     ''' <summary>Clears what the program keeps between runs.</summary>
     Friend Sub Reset()
-        [to].gio.Clear()
-        uk.gmj.Clear()
-        uk.gmm = False
+        SourceList.Items.Clear()
+        SplitParts.FirstParts.Clear()
+        SplitParts.DontAsk = False
         CancellationCheck.Finish()
     End Sub
 

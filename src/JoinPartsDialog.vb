@@ -1,10 +1,10 @@
-Partial Public NotInheritable Class xr
+Partial Public NotInheritable Class JoinPartsDialog
 
     Private Sub xr_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The dialog is filled only when asking is still on or the owner's control is visible;
         ' otherwise Load leaves it as the designer built it.
-        If uk.gmm = False OrElse AppHost.GetCurrent().GetMainForm.__n34358c747d3556bb2e308ffb.Visible = True Then
+        If SplitParts.DontAsk = False OrElse AppHost.GetCurrent().GetMainForm.JoinPartsButton.Visible = True Then
             DetailsLinkLabel.Links.Clear()
 
             DetailsLinkLabel.Links.Add(0, 20).LinkData = StringTable.dbz(-1496901359)
@@ -23,31 +23,31 @@ Partial Public NotInheritable Class xr
             partsTable.RowStyles.Clear()
             partsTable.RowCount = 0
             Me.Height = 230
-            ' Keyed by entry, so a duplicate entry in uk.gmj makes Add throw.
+            ' Keyed by entry, so a duplicate entry in SplitParts.FirstParts makes Add throw.
             Dim groupTexts As New Dictionary(Of FileEntry, String)
             Dim groupSizes As New Dictionary(Of FileEntry, Long)
-            For Each entry As FileEntry In uk.gmj
-                groupTexts.Add(entry, String.Concat(ShortenText(entry.bhp()), StringTable.dbz(-1496887839)))
-                groupSizes.Add(entry, entry.__n851b10762aed03264f09c3a6())
-                Dim entryName As String = entry.__nae538b7355117840bb55ac80
+            For Each entry As FileEntry In SplitParts.FirstParts
+                groupTexts.Add(entry, String.Concat(ShortenText(entry.GetPath()), StringTable.dbz(-1496887839)))
+                groupSizes.Add(entry, entry.SizeInBytes)
+                Dim entryName As String = entry.Name
                 Dim suffixLength As Integer = 0
                 Dim baseName As String = SplitPartName(entryName, suffixLength)
 
-                Dim folder As uz.FolderEntry = entry.__n46f26c6aebcb8396da75bf1c()
+                Dim folder As uz.FolderEntry = entry.GetParent()
                 If folder IsNot Nothing Then
-                    For Each sibling As FileEntry In folder.__n84ba479adf95a5e15d9e507a
+                    For Each sibling As FileEntry In folder.Children
                         If TypeOf sibling Is uz.FolderEntry Then Continue For
                         ' Only names of the same length count as parts, since part numbers are
                         ' fixed width.
-                        If sibling.__nae538b7355117840bb55ac80.Length = entry.__nae538b7355117840bb55ac80.Length Then
+                        If sibling.Name.Length = entry.Name.Length Then
                             ' With an empty base name every other file of equal length in the
                             ' folder matches.
                             If Not sibling.Equals(entry) AndAlso
-                            Microsoft.VisualBasic.Left(sibling.__nae538b7355117840bb55ac80, baseName.Length).ToLower() =
+                            Microsoft.VisualBasic.Left(sibling.Name, baseName.Length).ToLower() =
                                 baseName.ToLower() Then
-                                Dim siblingText As String = ShortenText(sibling.bhp())
+                                Dim siblingText As String = ShortenText(sibling.GetPath())
                                 groupTexts(entry) += String.Concat(siblingText, StringTable.dbz(-1496887839))
-                                groupSizes(entry) += sibling.__n851b10762aed03264f09c3a6
+                                groupSizes(entry) += sibling.SizeInBytes
                             End If
                         End If
                     Next
@@ -59,7 +59,7 @@ Partial Public NotInheritable Class xr
             For Each group As KeyValuePair(Of FileEntry, String) In groupTexts
                 partsTable.RowStyles.Add(New RowStyle(SizeType.Absolute))
                 partsTable.RowCount += 1
-                ' Groups are numbered from 1 in the order of uk.gmj.
+                ' Groups are numbered from 1 in the order of SplitParts.FirstParts.
                 Dim newGroupBox As New GroupBox With {.Text = String.Concat(StringTable.dbz(-1496947034), CStr(rowIndex + 1), StringTable.dbz(-1496888215), EventPump.gzl(groupSizes(group.Key))),
                     .Dock = DockStyle.Fill, .AutoSize = True
                 }
@@ -110,7 +110,7 @@ Partial Public NotInheritable Class xr
             Next
             Enabled = True
             ' Hidden while the owner's control is visible.
-            DontAskCheckBox.Visible = Not AppHost.GetCurrent().GetMainForm.__n34358c747d3556bb2e308ffb.Visible
+            DontAskCheckBox.Visible = Not AppHost.GetCurrent().GetMainForm.JoinPartsButton.Visible
             EventPump.DoEvents()
         End If
     End Sub
@@ -149,14 +149,14 @@ Partial Public NotInheritable Class xr
 
     Private Sub DontAskCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DontAskCheckBox.CheckedChanged
         ' The next Load reads this flag and the control's visibility.
-        uk.gmm = DontAskCheckBox.Checked
+        SplitParts.DontAsk = DontAskCheckBox.Checked
 
-        AppHost.GetCurrent().GetMainForm.__n34358c747d3556bb2e308ffb.Visible = uk.gmm
+        AppHost.GetCurrent().GetMainForm.JoinPartsButton.Visible = SplitParts.DontAsk
     End Sub
 
     Friend Sub JoinButton_Click(sender As Object, eventArgs As EventArgs)
         ' Serialises access to the volume while parts are read.
-        SyncLock VolumeContext.gkg
+        SyncLock VolumeContext.SyncRoot
 
             Try
 
@@ -166,7 +166,7 @@ Partial Public NotInheritable Class xr
                     Return
                 End If
 
-                Dim folder As uz.FolderEntry = clickedEntry.__n46f26c6aebcb8396da75bf1c
+                Dim folder As uz.FolderEntry = clickedEntry.GetParent
                 If folder Is Nothing Then
                     Log.Info(StringTable.dbz(-1496947200))
                     Return
@@ -177,26 +177,26 @@ Partial Public NotInheritable Class xr
 
                 Dim suffixLength As Integer = 0
 
-                Dim baseName As String = SplitPartName(clickedEntry.__nae538b7355117840bb55ac80, suffixLength)
+                Dim baseName As String = SplitPartName(clickedEntry.Name, suffixLength)
 
                 Log.Info(StringTable.dbz(-1496948245), baseName, suffixLength, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
 
                 ' Sorted by part number so parts are joined in numeric order whatever the folder
                 ' order; a repeated number makes Add throw into the Catch.
                 Dim parts As New SortedList(Of Integer, FileEntry)
-                For Each candidate As FileEntry In folder.__n84ba479adf95a5e15d9e507a
+                For Each candidate As FileEntry In folder.Children
                     If TypeOf candidate Is uz.FolderEntry Then Continue For
-                    If candidate.__nae538b7355117840bb55ac80.Length = clickedEntry.__nae538b7355117840bb55ac80.Length Then
-                        Log.Info(StringTable.dbz(-1496948341), candidate.__nae538b7355117840bb55ac80(baseName.Length), candidate.__nae538b7355117840bb55ac80, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    If candidate.Name.Length = clickedEntry.Name.Length Then
+                        Log.Info(StringTable.dbz(-1496948341), candidate.Name(baseName.Length), candidate.Name, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                         Dim partNumber As Integer = 0
                         ' A name with this ending keeps part number 0; a name whose other suffix is
                         ' not a number is no part and is skipped.
-                        If Not Microsoft.VisualBasic.Right(candidate.__nae538b7355117840bb55ac80.ToLower(), 4) = StringTable.dbz(-1496906955) Then
-                            If Not IsNumeric(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength)) Then Continue For
-                            partNumber = CInt(Microsoft.VisualBasic.Mid(candidate.__nae538b7355117840bb55ac80, candidate.__nae538b7355117840bb55ac80.Length - suffixLength + 1, suffixLength))
+                        If Not Microsoft.VisualBasic.Right(candidate.Name.ToLower(), 4) = StringTable.dbz(-1496906955) Then
+                            If Not IsNumeric(Microsoft.VisualBasic.Mid(candidate.Name, candidate.Name.Length - suffixLength + 1, suffixLength)) Then Continue For
+                            partNumber = CInt(Microsoft.VisualBasic.Mid(candidate.Name, candidate.Name.Length - suffixLength + 1, suffixLength))
                         End If
                         Log.Info(StringTable.dbz(-1496948303), partNumber, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
-                        If Microsoft.VisualBasic.Left(candidate.__nae538b7355117840bb55ac80, baseName.Length).ToLower() = baseName.ToLower() Then
+                        If Microsoft.VisualBasic.Left(candidate.Name, baseName.Length).ToLower() = baseName.ToLower() Then
                             parts.Add(partNumber, candidate)
                         End If
                     End If
@@ -207,8 +207,8 @@ Partial Public NotInheritable Class xr
                 Dim layout As New LayoutParser.SeparatorItem
                 layout.SetLabel(StringTable.dbz(-1496880259))
                 For Each part As FileEntry In parts.Values
-                    Dim chunk As New ud.DataChunk(part.__n851b10762aed03264f09c3a6, VolumeContext.gjc(part.bhn).ReadRange(part.bgl, part.__n851b10762aed03264f09c3a6, False))
-                    Log.Info(StringTable.dbz(-1496948314), clickedEntry.__nae538b7355117840bb55ac80(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    Dim chunk As New ud.DataChunk(part.SizeInBytes, VolumeContext.Volumes(part.VolumeIndex).ReadRange(part.DataOffset, part.SizeInBytes, False))
+                    Log.Info(StringTable.dbz(-1496948314), clickedEntry.Name(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     layout.bov(chunk)
                 Next
                 ' Named base name, separator, part count and extension; a bare name resolves

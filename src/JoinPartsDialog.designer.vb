@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class xr
+Partial Class JoinPartsDialog
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -22,7 +22,7 @@ Partial Class xr
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(xr))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(JoinPartsDialog))
         Me.MainLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.HeaderLayout = New System.Windows.Forms.TableLayoutPanel()
         Me.IconPictureBox = New System.Windows.Forms.PictureBox()
@@ -220,7 +220,7 @@ Partial Class xr
         Me.DontAskCheckBox.Text = StringTable.dbz(-1496946948)
         Me.DontAskCheckBox.UseVisualStyleBackColor = True
         '
-        'xr
+        'JoinPartsDialog
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
