@@ -36,7 +36,7 @@ Friend NotInheritable Class AppHost
     End Function
 
     ''' <summary>The progress window of CancellationCheck.</summary>
-    Friend ReadOnly Property eif As ProgressWindow
+    Friend ReadOnly Property Progress As ProgressWindow
         Get
             If _progress Is Nothing OrElse _progress.IsDisposed Then _progress = New ProgressWindow()
             Return _progress
@@ -68,15 +68,15 @@ End Class
 ''' <summary>Progress and cancellation of a long operation, shown in AppHost's progress window.</summary>
 Friend Module CancellationCheck
     ''' <summary>A transfer was dropped.</summary>
-    Friend dar As Boolean
+    Friend TransferDropped As Boolean
     ''' <summary>How recovered folders are laid out.</summary>
-    Friend dho As ib.ic = ib.ic.KeepFolders
+    Friend RecoveryLayout As ib.FolderLayout = ib.FolderLayout.KeepFolders
     Private _cancelled As Boolean
 
     ''' <summary>Opens the progress window; canCancel shows its Cancel button.</summary>
     Friend Sub ReportStatus(ByVal text As String, ByVal showBar As Boolean, ByVal canCancel As Boolean, ByVal owner As Object, ByVal keepOnTop As Boolean)
         _cancelled = False
-        Dim window As ProgressWindow = AppHost.GetCurrent().eif
+        Dim window As ProgressWindow = AppHost.GetCurrent().Progress
         window.Text = text
         window.StatusLabel.Text = text
         window.Bar.Visible = showBar
@@ -86,25 +86,25 @@ Friend Module CancellationCheck
         EventPump.DoEvents()
     End Sub
 
-    Friend Sub daw(ByVal fileName As String, ByVal fraction As Double)
-        Dim window As ProgressWindow = AppHost.GetCurrent().eif
+    Friend Sub ShowProgress(ByVal fileName As String, ByVal fraction As Double)
+        Dim window As ProgressWindow = AppHost.GetCurrent().Progress
         If fileName IsNot Nothing Then window.StatusLabel.Text = fileName
         window.Bar.Value = CInt(Math.Max(0, Math.Min(1, fraction)) * window.Bar.Maximum)
     End Sub
 
     Friend Sub SetProgress(ByVal fraction As Double)
-        daw(Nothing, fraction)
+        ShowProgress(Nothing, fraction)
     End Sub
 
     ''' <summary>Ends the operation: the window closes and a Cancel no longer counts.</summary>
     Friend Sub Finish()
         _cancelled = False
-        AppHost.GetCurrent().eif.Hide()
+        AppHost.GetCurrent().Progress.Hide()
     End Sub
 
     ''' <summary>Cancel was pressed, or a stop was asked for while a scan runs.</summary>
     Friend Function IsCancelled() As Boolean
-        Return _cancelled OrElse (VolumeContext.Running AndAlso ul.gmr)
+        Return _cancelled OrElse (VolumeContext.Running AndAlso ul.StopRequested)
     End Function
 
     Friend Sub Cancel()

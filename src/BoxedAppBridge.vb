@@ -238,10 +238,10 @@ StringTable.dbz(-1496905191)
         BoxedAppBridge.OperationSucceeded = True
         If BoxedAppBridge.IsSdkInitialized = False Then Return False
         ' Without this object there is nothing to hand the path to, so the mount is refused.
-        If AppHost.GetCurrent().GetMainForm().ffz Is Nothing Then Return False
+        If AppHost.GetCurrent().GetMainForm().MediaPlayer Is Nothing Then Return False
 
         Try
-            CallByName(AppHost.GetCurrent().GetMainForm().ffz, StringTable.dbz(-1496849665), CallType.Method)
+            CallByName(AppHost.GetCurrent().GetMainForm().MediaPlayer, StringTable.dbz(-1496849665), CallType.Method)
             BoxedAppSDK.NativeMethods.BoxedAppSDK_Init()
             ' The handle is closed when the block ends, after the path has been passed on.
             Using virtualFile = New Microsoft.Win32.SafeHandles.SafeFileHandle(BoxedAppSDK.NativeMethods.BoxedAppSDK_CreateVirtualFileBasedOnIStream(p1, BoxedAppSDK.NativeMethods.EFileAccess.GenericWrite, BoxedAppSDK.NativeMethods.EFileShare.Read, IntPtr.Zero,
@@ -249,7 +249,7 @@ StringTable.dbz(-1496905191)
                                                              New StreamComAdapter(p0)), True)
 
 
-                CallByName(AppHost.GetCurrent().GetMainForm().ffz, StringTable.dbz(-1496849686), CallType.Let, p1)
+                CallByName(AppHost.GetCurrent().GetMainForm().MediaPlayer, StringTable.dbz(-1496849686), CallType.Let, p1)
                 Return OperationSucceeded
             End Using
 

@@ -22,7 +22,7 @@ Partial Friend NotInheritable Class FileTreeForm
     ''' <summary>The panels of a scan's results view.</summary>
     Friend ReadOnly pnlDeepScanSave, pnlDeepScanCompleted, pnlDeepScanInterrupted As New Panel
     ''' <summary>The media player of the preview, Nothing where there is none.</summary>
-    Friend ffz As Object
+    Friend MediaPlayer As Object
     ''' <summary>The files shown in FileList.</summary>
     Private _listed As New List(Of FileEntry)
     Private _search As SearchFilterForm
@@ -69,33 +69,33 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     ''' <summary>Shows the sources in the sources tab.</summary>
-    Private Sub glc()
+    Private Sub ShowSources()
         SourceListView.Items.Clear()
         For Each source As LayoutItem In SourceList.Items
-            SourceListView.Items.Add(New ListViewItem(New String() {source.ToString(), EventPump.gzl(source.Capacity)}) With {.Tag = source})
+            SourceListView.Items.Add(New ListViewItem(New String() {source.ToString(), EventPump.FormatBytes(source.Capacity)}) With {.Tag = source})
         Next
     End Sub
 
     ''' <summary>Shows the status text in its colour, and the progress bar while busy.</summary>
-    Private Sub fkz(ByVal statusText As String, ByVal color As Color, ByVal busy As Boolean, ByVal progressValue As Integer)
+    Private Sub ShowStatus(ByVal statusText As String, ByVal color As Color, ByVal busy As Boolean, ByVal progressValue As Integer)
         Label5.Text = statusText
         Label5.ForeColor = color
         ProgressBar1.Visible = busy
         ProgressBar1.Value = Math.Max(0, Math.Min(ProgressBar1.Maximum, progressValue))
     End Sub
 
-    Private Function gsc(ByVal method As ib.ic) As hb.ha
-        Return New hb.ha With {.bdi = (method = ib.ic.KeepFolders)}
+    Private Function GetRecoverySettings(ByVal method As ib.FolderLayout) As hb.RecoverySettings
+        Return New hb.RecoverySettings With {.MakeFolders = (method = ib.FolderLayout.KeepFolders)}
     End Function
 
     ''' <summary>The file selected in the file list, or Nothing.</summary>
-    Private Function gsd() As FileEntry
+    Private Function GetSelectedFile() As FileEntry
         If FileList.SelectedIndices.Count <> 1 Then Return Nothing
         Return _listed(FileList.SelectedIndices(0))
     End Function
 
     ''' <summary>Searches the found files and lists the matches.</summary>
-    Private Sub fjn(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ShowSearch(ByVal sender As Object, ByVal e As EventArgs)
         If _search Is Nothing OrElse _search.IsDisposed OrElse Not SearchFilterForm.RememberSearch Then _search = New SearchFilterForm()
         _search._outcome = DialogOutcome.None
         _search.ShowDialog(Me)
@@ -112,7 +112,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub HandleRetrieveFileItem(ByVal sender As Object, ByVal e As RetrieveVirtualItemEventArgs)
         Dim entry As FileEntry = _listed(e.ItemIndex)
-        e.Item = New ListViewItem(New String() {entry.Name, EventPump.gzl(entry.SizeInBytes), entry.Modified.ToString(), entry.GetPath()})
+        e.Item = New ListViewItem(New String() {entry.Name, EventPump.FormatBytes(entry.SizeInBytes), entry.Modified.ToString(), entry.GetPath()})
     End Sub
 
     Private Function NewNode(ByVal folder As FolderEntry) As TreeNode
@@ -138,8 +138,8 @@ Partial Friend NotInheritable Class FileTreeForm
                     Log.Info(ex.Message)
                 End Try
             Case BoxedAppBridge.FileKind.Audio, BoxedAppBridge.FileKind.Video
-                If ffz Is Nothing Then BoxedAppBridge.EmbedMediaPlayer(ffz, Me, PreviewTabPage5)
-                If BoxedAppBridge.MountStreamAsVirtualFile(data(), IO.Path.Combine(wp.hgk, entry.Name)) Then PreviewTabControl.SelectedTab = PreviewTabPage5
+                If MediaPlayer Is Nothing Then BoxedAppBridge.EmbedMediaPlayer(MediaPlayer, Me, PreviewTabPage5)
+                If BoxedAppBridge.MountStreamAsVirtualFile(data(), IO.Path.Combine(AppSettings.WorkFolder, entry.Name)) Then PreviewTabControl.SelectedTab = PreviewTabPage5
         End Select
     End Sub
 
@@ -150,7 +150,7 @@ Partial Friend NotInheritable Class FileTreeForm
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        glc()
+        ShowSources()
     End Sub
 
     Private Sub HandleOpenLayoutClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -161,7 +161,7 @@ Partial Friend NotInheritable Class FileTreeForm
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        glc()
+        ShowSources()
     End Sub
 
     Private Sub HandleSaveImageClick(ByVal sender As Object, ByVal e As EventArgs)

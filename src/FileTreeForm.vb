@@ -15,19 +15,19 @@ Partial Friend NotInheritable Class FileTreeForm
     'Required by the Windows Form Designer
 
     Private Sub DispatchLoad()
-        If ab.cm Then
-            If ab.cm Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started") : End If
+        If TraceSettings.Enabled Then
+            If TraceSettings.Enabled Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started") : End If
 
             'Initialize
 
-            qa.bqx()
+            Startup.Initialize()
 
-            Me.Text = yz.bwb
+            Me.Text = AppInfo.Title
             Me.MinimumSize = New Size(600, 480)
-            Me.Icon = VirtualDisks.ToIcon(k.fbu)
-            glc()
+            Me.Icon = VirtualDisks.ToIcon(AppIcon.Data)
+            ShowSources()
 
-            If ab.cm Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done") : End If
+            If TraceSettings.Enabled Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done") : End If
         End If
 
     End Sub
@@ -48,7 +48,7 @@ Partial Friend NotInheritable Class FileTreeForm
             lbResult = False
 
         ElseIf TypeOf (lnode) Is LayoutParser.ImageItem Then
-            If DirectCast(lnode, LayoutParser.dv).boq > 0 Then
+            If DirectCast(lnode, LayoutParser.GraphItem).GraphIndex > 0 Then
                 lbResult = False
             Else
                 lbResult = True
@@ -57,16 +57,16 @@ Partial Friend NotInheritable Class FileTreeForm
             Dim lfolder As LayoutParser.ItemCollection
             lfolder = CType(lnode, LayoutParser.ItemCollection)
             lbResult = False
-            Do While lfolder.boo.Count > 0
-                If TypeOf lfolder.boo(0) Is LayoutParser.ImageItem Then
-                    lbResult = (DirectCast(lfolder.boo(0), LayoutParser.ImageItem).boq = 0 AndAlso lfolder.boo(0).Role = e.NodeKind.FolderWith)
+            Do While lfolder.Items.Count > 0
+                If TypeOf lfolder.Items(0) Is LayoutParser.ImageItem Then
+                    lbResult = (DirectCast(lfolder.Items(0), LayoutParser.ImageItem).GraphIndex = 0 AndAlso lfolder.Items(0).Role = e.NodeKind.FolderWith)
                     Exit Do
                 End If
-                If Not TypeOf (lfolder.boo(0)) Is LayoutParser.ItemCollection Then
+                If Not TypeOf (lfolder.Items(0)) Is LayoutParser.ItemCollection Then
                     lbResult = False
                     Exit Do
                 End If
-                lfolder = CType(lfolder.boo(0), LayoutParser.ItemCollection)
+                lfolder = CType(lfolder.Items(0), LayoutParser.ItemCollection)
             Loop
         End If
 
@@ -81,15 +81,15 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Friend Sub RaiseEntrySelected(ByVal device As LayoutItem)
 
-        If ab.cm Then
-            If ab.cm Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started  Device:" & device.bto & " " & device.btq) : End If
+        If TraceSettings.Enabled Then
+            If TraceSettings.Enabled Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started  Device:" & device.bto & " " & device.btq) : End If
             If True Then
-                Dim lfrmFailed As fd
-                lfrmFailed = New fd(device)
-                lfrmFailed.co()
+                Dim lfrmFailed As SourceErrorMessage
+                lfrmFailed = New SourceErrorMessage(device)
+                lfrmFailed.Show()
             End If
 
-            If ab.cm Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done    Device:" & device.bto & " " & device.btq) : End If
+            If TraceSettings.Enabled Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done    Device:" & device.bto & " " & device.btq) : End If
         End If
 
     End Sub
@@ -109,7 +109,7 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     Private Sub NotifyStateReset()
-        If ab.cm Then
+        If TraceSettings.Enabled Then
             Dim llroption As MsgBoxStyle
             Dim llrReply As MsgBoxResult
             Dim llrMsg As String
@@ -163,7 +163,7 @@ Partial Friend NotInheritable Class FileTreeForm
             If VolumeContext.FilesFound = 0 Then
                 llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899209))
                 llrMsgType = MsgBoxStyle.Exclamation
-                If ul.gmq / VolumeContext.ScannedSource.SectorCount > 0.99 Then
+                If ul.SectorsRead / VolumeContext.ScannedSource.SectorCount > 0.99 Then
                     llstrResult = llstrResult & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496899314))
                     llrMsgType = MsgBoxStyle.Critical
                 End If
@@ -172,12 +172,12 @@ Partial Friend NotInheritable Class FileTreeForm
             If Me.WindowState <> FormWindowState.Minimized Then
                 MessageBox.Show(Me, llstrResult, oz.eqr(StringTable.dbz(-1496899428)), MessageBoxButtons.OK, CType(llrMsgType, MessageBoxIcon))
             End If
-            fkz(StringTable.dbz(-1496899448) & EventPump.gyu(Now.Subtract(_startedAt).TotalSeconds) & StringTable.dbz(-1496882168) & llstrResult, System.Drawing.SystemColors.ControlText, False, 0)
+            ShowStatus(StringTable.dbz(-1496899448) & EventPump.FormatSeconds(Now.Subtract(_startedAt).TotalSeconds) & StringTable.dbz(-1496882168) & llstrResult, System.Drawing.SystemColors.ControlText, False, 0)
 
         Else
             'Running/Part-Window-state
-            If VolumeContext.Running And EventPump.gxj Then
-                fkz(StringTable.dbz(-1496899400), Color.Blue, False, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
+            If VolumeContext.Running And EventPump.ScanWaiting Then
+                ShowStatus(StringTable.dbz(-1496899400), Color.Blue, False, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
             ElseIf VolumeContext.Running Then
                 llColor = System.Drawing.SystemColors.ControlText
                 If VolumeContext.FilesFound = 0 Then
@@ -186,7 +186,7 @@ Partial Friend NotInheritable Class FileTreeForm
                 Else
                     llstrResult = String.Format(oz.eqr(StringTable.dbz(-1496899563)), VolumeContext.FileSystemsFound)
                 End If
-                fkz(StringTable.dbz(-1496898623) & (llfPercentDone * 100).ToString(StringTable.dbz(-1496881935)) & StringTable.dbz(-1496898574) & llstrResult, llColor, True, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
+                ShowStatus(StringTable.dbz(-1496898623) & (llfPercentDone * 100).ToString(StringTable.dbz(-1496881935)) & StringTable.dbz(-1496898574) & llstrResult, llColor, True, CInt(llfPercentDone * Me.ProgressBar1.Maximum))
             End If
         End If
 
@@ -195,7 +195,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub RefreshControlStates()
 
-        If Not EventPump.gxk Then
+        If Not EventPump.HoldControlStates Then
 
             Dim lftRefreshButt As Boolean
             lftRefreshButt = Me.TabControl1.SelectedTab.Equals(Me.TabPage1) And Me.TreeView1.Nodes.Count > 0
@@ -259,22 +259,22 @@ Partial Friend NotInheritable Class FileTreeForm
             End If
 
 
-            Me.Button3.Enabled = VolumeContext.Running AndAlso ul.gms = False
+            Me.Button3.Enabled = VolumeContext.Running AndAlso ul.Stopping = False
 
-            If ul.gmr Then
+            If ul.StopRequested Then
                 Me.Button3.Text = oz.eqr(StringTable.dbz(-1496898666))
                 If _warningShown = False AndAlso VolumeContext.Resumable Then
                     _warningShown = True
-                    MessageBox.Show(Me, oz.eqr(StringTable.dbz(-1496898685)) & StringTable.dbz(-1496882168) & EventPump.gyu(Now.Subtract(_startedAt).TotalSeconds) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898726)) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898704)), oz.eqr(StringTable.dbz(-1496898872)), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                    MessageBox.Show(Me, oz.eqr(StringTable.dbz(-1496898685)) & StringTable.dbz(-1496882168) & EventPump.FormatSeconds(Now.Subtract(_startedAt).TotalSeconds) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898726)) & StringTable.dbz(-1496882168) & oz.eqr(StringTable.dbz(-1496898704)), oz.eqr(StringTable.dbz(-1496898872)), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
 
-                    fs.cbm()
+                    Checkpoint.Write()
                     Me.Button1.Enabled = True
                     Return
                 End If
             Else
                 Me.Button3.Text = oz.eqr(StringTable.dbz(-1496897977))
-                If CInt(VolumeContext.DoneFraction * 100) - fs.bxy >= fs.bya Or Now.Subtract(fs.bxz).TotalHours >= fs.byb Then
-                    fs.cbm()
+                If CInt(VolumeContext.DoneFraction * 100) - Checkpoint.LastPercent >= Checkpoint.PercentStep Or Now.Subtract(Checkpoint.LastTime).TotalHours >= Checkpoint.HoursStep Then
+                    Checkpoint.Write()
                 End If
             End If
         End If
@@ -294,8 +294,8 @@ Partial Friend NotInheritable Class FileTreeForm
         Me.pnlDeepScanCompleted.Visible = False
         Me.pnlDeepScanInterrupted.Visible = False
 
-        jy.dtx = 0
-        jy.dty = 0
+        FoundTotals.Folders = 0
+        FoundTotals.Files = 0
         Me.TreeView1.Nodes.Clear()
         ShowFiles(New List(Of FileEntry))
 
@@ -318,19 +318,19 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub ClearStagingFolder()
         SyncLock VolumeContext.SyncRoot
-            Dim ddnd As New DirectoryInfo(wp.hgk)
+            Dim ddnd As New DirectoryInfo(AppSettings.WorkFolder)
             Try
                 Dim d As New DriveInfo(ddnd.Root.Name.Substring(0, 1))
                 If d.AvailableFreeSpace < 2L * 1024 * 1024 * 1024 Then
                     'Don't permanetly not use!!
-                    fs.bxt = False
+                    Checkpoint.Enabled = False
                     Return
                 Else
                     Dim dirs As DirectoryInfo() = ddnd.GetDirectories()
                     For i = 0 To dirs.Length - 1
                         Dim subdir As DirectoryInfo
                         subdir = dirs(i)
-                        If fs.bxv = String.Empty OrElse subdir.FullName.ToLower() <> (New FileInfo(fs.bxv)).DirectoryName.ToLower() Then
+                        If Checkpoint.FilePath = String.Empty OrElse subdir.FullName.ToLower() <> (New FileInfo(Checkpoint.FilePath)).DirectoryName.ToLower() Then
                             subdir.Delete(True)
                         End If
                     Next
@@ -340,10 +340,10 @@ Partial Friend NotInheritable Class FileTreeForm
             End Try
 
             Try
-                System.IO.Directory.CreateDirectory(fs.bxu)
-                Dim fi As New FileInfo(fs.bxv)
-                If fs.cbj(fs.bxv) = fs.cbn() Then
-                    fi.CopyTo(System.IO.Path.Combine(fs.bxu, fi.Name), True)
+                System.IO.Directory.CreateDirectory(Checkpoint.SavedFolder)
+                Dim fi As New FileInfo(Checkpoint.FilePath)
+                If Checkpoint.HashOfFile(Checkpoint.FilePath) = Checkpoint.CurrentHash() Then
+                    fi.CopyTo(System.IO.Path.Combine(Checkpoint.SavedFolder, fi.Name), True)
                 End If
                 Dim diTemp As New DirectoryInfo(fi.DirectoryName)
                 diTemp.Delete(True)
@@ -395,7 +395,7 @@ Partial Friend NotInheritable Class FileTreeForm
         If VolumeContext.Volumes(4) Is Nothing = True Then Return llResult
 
 
-        llResult = CType(VolumeContext.Volumes(4), id.ie).bfz(f)
+        llResult = CType(VolumeContext.Volumes(4), id.VolumeItem).HoldsFolder(f)
 
         Return llResult
     End Function
@@ -410,25 +410,25 @@ Partial Friend NotInheritable Class FileTreeForm
             lfi = VolumeContext.BytesRecovered / VolumeContext.BytesToRecover 'This is number to mult by
         End If
 
-        CancellationCheck.daw(cLastNewFile, lfi)
+        CancellationCheck.ShowProgress(cLastNewFile, lfi)
 
         EventPump.DoEvents()
     End Sub
 
     Private Sub ProcessNode(ByVal cCopyTo As String, ByVal fc As FoundNode, ByVal bCopyDeletedFiles As Boolean, ByVal bRecursive As Boolean)
 
-        Dim llMethod As ib.ic
+        Dim llMethod As ib.FolderLayout
 
-        llMethod = CancellationCheck.dho
+        llMethod = CancellationCheck.RecoveryLayout
         If True Then
-            Dim llcln As hb.ha = gsc(llMethod)
-            Dim bbln As Boolean = llcln.bdi
+            Dim llcln As hb.RecoverySettings = GetRecoverySettings(llMethod)
+            Dim bbln As Boolean = llcln.MakeFolders
         End If
-        Dim l_wds As FileEntry = gsd()
+        Dim l_wds As FileEntry = GetSelectedFile()
         Dim folder As FolderEntry = TryCast(fc, FolderEntry)
         If folder Is Nothing Then Return
         Dim cDir As String = cCopyTo
-        If gsc(llMethod).bdi Then cDir = IO.Path.Combine(cCopyTo, folder.Name)
+        If GetRecoverySettings(llMethod).MakeFolders Then cDir = IO.Path.Combine(cCopyTo, folder.Name)
         IO.Directory.CreateDirectory(cDir)
         For Each l_wds In folder.Children
             If CancellationCheck.IsCancelled() Then Return
@@ -437,7 +437,7 @@ Partial Friend NotInheritable Class FileTreeForm
                 Continue For
             End If
             Dim cFile As String = IO.Path.Combine(cDir, l_wds.Name)
-            Dim Writer As New lc.ld(cFile)
+            Dim Writer As New lc.RecoveredFileWriter(cFile)
             VolumeContext.BytesRecovered += l_wds.SizeInBytes
             Dim done As Long = 0
             Do While done < l_wds.SizeInBytes
@@ -457,8 +457,8 @@ Partial Friend NotInheritable Class FileTreeForm
         Next
     End Sub
 
-    Private Sub FinalizeEntryTransfer(ByVal f As FolderEntry, ByVal wds As FileEntry, ByVal cFile As String, ByVal Writer As lc.ld)
-        CancellationCheck.dar = True
+    Private Sub FinalizeEntryTransfer(ByVal f As FolderEntry, ByVal wds As FileEntry, ByVal cFile As String, ByVal Writer As lc.RecoveredFileWriter)
+        CancellationCheck.TransferDropped = True
         VolumeContext.BytesRecovered -= wds.SizeInBytes
         ReportProgress(cFile)
         Try
@@ -643,7 +643,7 @@ Partial Friend NotInheritable Class FileTreeForm
     End Function
 
     Private Sub HandleRowActivated(ByVal sender As Object, ByVal e As EventArgs)
-        Dim entry As FileEntry = gsd()
+        Dim entry As FileEntry = GetSelectedFile()
         If entry IsNot Nothing Then Preview(entry)
     End Sub
 
@@ -671,7 +671,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
     End Sub
 
-    Private Sub NotifyStatusChanged(ByVal esMode As EventPump.vw)
+    Private Sub NotifyStatusChanged(ByVal esMode As EventPump.StatusMode)
 
     End Sub
 
@@ -684,10 +684,10 @@ Partial Friend NotInheritable Class FileTreeForm
 
 
     Private Sub ToggleAutoMode(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        ul.gmr = Not ul.gmr
+        ul.StopRequested = Not ul.StopRequested
         Me.Label5.Text = String.Empty
 
-        If ul.gmr Then
+        If ul.StopRequested Then
             Me.Button3.Text = oz.eqr(StringTable.dbz(-1496898666))
             Me.Button1.Enabled = True
         Else
@@ -701,7 +701,7 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
     Private Sub ExportSelectedItems(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        DiagnosticLog.gql(Me.Text & StringTable.dbz(-1496895769) & Me.lblVersion.Text)
+        DiagnosticLog.Write(Me.Text & StringTable.dbz(-1496895769) & Me.lblVersion.Text)
 
         au.alr = False
         If SplitParts.AskToJoin(False) Then Exit Sub
@@ -711,7 +711,7 @@ Partial Friend NotInheritable Class FileTreeForm
             Exit Sub
         End If
 
-        lc.ld.ejw()
+        lc.RecoveredFileWriter.ResetWritten()
 
         SyncLock VolumeContext.SyncRoot
             VolumeContext.BytesRecovered = 0
@@ -723,7 +723,7 @@ Partial Friend NotInheritable Class FileTreeForm
             lFolderBrowserOption2 = Me.FolderBrowserDialog1
 
             Dim lbChoose As Boolean
-            lbChoose = EventPump.han(lsFirstCopyToDrive, lSaveFileDialogOption1, lFolderBrowserOption2)
+            lbChoose = EventPump.ChooseDestination(lsFirstCopyToDrive, lSaveFileDialogOption1, lFolderBrowserOption2)
             Me.FolderBrowserDialog1 = lFolderBrowserOption2
             Me.SaveFileDialog1 = lSaveFileDialogOption1
 
@@ -734,7 +734,7 @@ Partial Friend NotInheritable Class FileTreeForm
 
             Log.Info(StringTable.dbz(-1496896706), lsFirstCopyToDrive, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
             Try
-                wp.hgl(StringTable.dbz(-1496895854), 0, Me.FolderBrowserDialog1.SelectedPath)
+                AppSettings.Save(StringTable.dbz(-1496895854), 0, Me.FolderBrowserDialog1.SelectedPath)
                 CancellationCheck.ReportStatus(StringTable.dbz(-1496895868), True, True, Nothing, True)
                 VolumeContext.BytesToRecover = Math.Max(CType(Me.TreeView1.SelectedNode.Tag, FoundNode).SizeInBytes, 1)
                 kz.ejf = kz.la.AllOK
@@ -747,7 +747,7 @@ Partial Friend NotInheritable Class FileTreeForm
             Finally
 
 
-                Me.Label5.Text = oz.eqr(StringTable.dbz(-1496894441)) & EventPump.gyu(Now.Subtract(_operationStart).TotalSeconds)
+                Me.Label5.Text = oz.eqr(StringTable.dbz(-1496894441)) & EventPump.FormatSeconds(Now.Subtract(_operationStart).TotalSeconds)
                 CancellationCheck.Finish()
             End Try
 
@@ -761,14 +761,14 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Friend Sub ProcessTree(ByVal cCopyTo As String, ByVal tvTreeView As TreeView)
 
-        ul.gmv = False
+        ul.FilesHeldBack = False
         Dim dirData As String 'Destination end of write
-        dirData = EventPump.gyn(cCopyTo)
+        dirData = EventPump.CreateFolder(cCopyTo)
         VolumeContext.FilesRecovered = 0
         VolumeContext.BytesRecovered = 0
-        VolumeContext.BytesToRecover = jy.dtz
+        VolumeContext.BytesToRecover = FoundTotals.Bytes
 
-        ul.gnf()
+        ul.Reset()
 
         For Each tnNode As TreeNode In tvTreeView.Nodes
             ProcessNode(dirData, CType(tnNode.Tag, FoundNode), True, True)
@@ -798,7 +798,7 @@ Partial Friend NotInheritable Class FileTreeForm
         'Search TV
         If Me.TreeView1.Nodes.Count > 0 Then
             If e.Control AndAlso e.KeyCode = Keys.F Then
-                fjn(sender, e)
+                ShowSearch(sender, e)
             End If
         End If
     End Sub

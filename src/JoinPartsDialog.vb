@@ -60,7 +60,7 @@ Partial Public NotInheritable Class JoinPartsDialog
                 partsTable.RowStyles.Add(New RowStyle(SizeType.Absolute))
                 partsTable.RowCount += 1
                 ' Groups are numbered from 1 in the order of SplitParts.FirstParts.
-                Dim newGroupBox As New GroupBox With {.Text = String.Concat(StringTable.dbz(-1496947034), CStr(rowIndex + 1), StringTable.dbz(-1496888215), EventPump.gzl(groupSizes(group.Key))),
+                Dim newGroupBox As New GroupBox With {.Text = String.Concat(StringTable.dbz(-1496947034), CStr(rowIndex + 1), StringTable.dbz(-1496888215), EventPump.FormatBytes(groupSizes(group.Key))),
                     .Dock = DockStyle.Fill, .AutoSize = True
                 }
                 Dim groupBox As GroupBox = newGroupBox
@@ -209,19 +209,19 @@ Partial Public NotInheritable Class JoinPartsDialog
                 For Each part As FileEntry In parts.Values
                     Dim chunk As New ud.DataChunk(part.SizeInBytes, VolumeContext.Volumes(part.VolumeIndex).ReadRange(part.DataOffset, part.SizeInBytes, False))
                     Log.Info(StringTable.dbz(-1496948314), clickedEntry.Name(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
-                    layout.bov(chunk)
+                    layout.AddItem(chunk)
                 Next
                 ' Named base name, separator, part count and extension; a bare name resolves
                 ' against the current directory.
                 Dim outputPath As String = String.Concat(baseName, StringTable.dbz(-1496947097), CStr(parts.Count), StringTable.dbz(-1496948401))
 
                 ' FileMode.Create overwrites an existing file of that name.
-                fs.bxs = New System.IO.FileStream(outputPath, System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
+                Checkpoint.OutputStream = New System.IO.FileStream(outputPath, System.IO.FileMode.Create, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite)
                 e.WriteLayout(layout)
-                fs.bxs.Close()
+                Checkpoint.OutputStream.Close()
                 CancellationCheck.Finish()
                 Log.Info(String.Concat(StringTable.dbz(-1496899946), outputPath))
-                DiagnosticLog.gql(StringTable.dbz(-1496948353), baseName, layout.Capacity, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                DiagnosticLog.Write(StringTable.dbz(-1496948353), baseName, layout.Capacity, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 ' Starts a new instance of the tool with the joined file as its one quoted argument.
                 Diagnostics.Process.Start(Application.ExecutablePath, String.Concat("""", StringTable.dbz(-1496899946), outputPath, """"))
 
@@ -231,17 +231,17 @@ Partial Public NotInheritable Class JoinPartsDialog
                 End If
 
             Catch ex As Exception
-                If AppHost.GetCurrent().eif.Visible Then CancellationCheck.Finish()
-                If fs.bxs IsNot Nothing Then fs.bxs.Close()
+                If AppHost.GetCurrent().Progress.Visible Then CancellationCheck.Finish()
+                If Checkpoint.OutputStream IsNot Nothing Then Checkpoint.OutputStream.Close()
                 Log.Info(StringTable.dbz(-1496948467), ex.Message, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
-                EventPump.gxl.fli(False)
+                EventPump.WaitCursor.SetBusy(False)
             End Try
         End SyncLock
     End Sub
 
     Private Sub DetailsLinkLabel_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles DetailsLinkLabel.LinkClicked
         Diagnostics.Process.Start(e.Link.LinkData.ToString())
-        DiagnosticLog.gql(StringTable.dbz(-1496948445))
+        DiagnosticLog.Write(StringTable.dbz(-1496948445))
     End Sub
 
     Private Sub CancelActionButton_Click(sender As Object, e As EventArgs) Handles CancelActionButton.Click

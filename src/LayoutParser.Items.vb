@@ -9,13 +9,13 @@ Partial Module LayoutParser
     Friend Function LoadLayout(ByVal fileName As String) As LayoutItem
         Dim document As New XmlDocument()
         document.Load(fileName)
-        Dim item As LayoutItem = bli(document.DocumentElement)
+        Dim item As LayoutItem = ParseNode(document.DocumentElement)
         If item IsNot Nothing Then item.SetLabel(IO.Path.GetFileName(fileName))
         Return item
     End Function
 
     ''' <summary>True when an image or table node carries the table attribute set (syncwithtable, pq).</summary>
-    Private Function blh(ByVal node As XmlNode) As Boolean
+    Private Function HasTableAttributes(ByVal node As XmlNode) As Boolean
         For Each attribute As XmlAttribute In node.Attributes
             If attribute.Name.ToLower = "syncwithtable" OrElse attribute.Name.ToLower = "pq" Then Return True
         Next
@@ -23,7 +23,7 @@ Partial Module LayoutParser
     End Function
 
     ''' <summary>The source of that name, EmptyItem for no name, Nothing when none matches.</summary>
-    Private Function blg(ByVal layoutName As String) As LayoutItem
+    Private Function FindSource(ByVal layoutName As String) As LayoutItem
         If layoutName = String.Empty Then Return EmptyItem
         For Each source As LayoutItem In SourceList.Items
             If String.Equals(source.Name(), layoutName, StringComparison.OrdinalIgnoreCase) Then Return source
@@ -86,16 +86,16 @@ Partial Module LayoutParser
     ''' <summary>Children read one after another, as one run of bytes.</summary>
     Friend Class ItemCollection
         Inherits LayoutItem
-        Friend boo As New List(Of LayoutItem)
+        Friend Items As New List(Of LayoutItem)
 
-        Friend Sub bov(ByVal child As LayoutItem)
-            boo.Add(child)
+        Friend Sub AddItem(ByVal child As LayoutItem)
+            Items.Add(child)
         End Sub
 
         Friend Overrides ReadOnly Property Capacity As Long
             Get
                 Dim total As Long = 0
-                For Each child As LayoutItem In boo
+                For Each child As LayoutItem In Items
                     total += child.Capacity
                 Next
                 Return total
@@ -103,7 +103,7 @@ Partial Module LayoutParser
         End Property
 
         Friend Overrides Function ReadAt(ByVal position As Long, ByVal buffer() As Byte, ByVal offset As Integer, ByVal count As Integer) As Integer
-            For Each child As LayoutItem In boo
+            For Each child As LayoutItem In Items
                 If position < child.Capacity Then
                     Return child.ReadAt(position, buffer, offset, CInt(Math.Min(count, child.Capacity - position)))
                 End If
@@ -129,7 +129,7 @@ Partial Module LayoutParser
             _key = String.Concat(parent.Key(), "/", start, "+", length)
         End Sub
 
-        Friend Function bpy() As Long
+        Friend Function FirstSector() As Long
             Return _start
         End Function
 
@@ -148,20 +148,20 @@ Partial Module LayoutParser
         Inherits ItemCollection
     End Class
 
-    Friend Class dv
+    Friend Class GraphItem
         Inherits ItemCollection
-        Friend boq As Long
+        Friend GraphIndex As Long
     End Class
 
     Friend Class ImageItem
-        Inherits dv
+        Inherits GraphItem
         Friend ReadOnly Id, TableIndex, LinesInSync, MaxLines As Long
         Friend ReadOnly Mode As LoadMode
         Friend ReadOnly Text As String
 
         Friend Sub New(ByVal id As Long, ByVal graphIndex As Long, ByVal tableIndex As Long, ByVal mode As LoadMode, ByVal linesInSync As Long, ByVal maxLines As Long, ByVal text As String)
             Me.Id = id
-            boq = graphIndex
+            Me.GraphIndex = graphIndex
             Me.TableIndex = tableIndex
             Me.Mode = mode
             Me.LinesInSync = linesInSync
@@ -184,7 +184,7 @@ Partial Module LayoutParser
         Friend Class GridColumn
             Friend Token As String
 
-            Friend Shared Function bpr(ByVal token As String) As GridColumn
+            Friend Shared Function Parse(ByVal token As String) As GridColumn
                 Return New GridColumn With {.Token = token}
             End Function
         End Class
@@ -254,7 +254,7 @@ Partial Module LayoutParser
             Me.Text = text
         End Sub
 
-        Friend Sub bog(ByVal token As Long, ByVal column As Integer, ByVal arg As Integer, ByVal lineUnique As Integer)
+        Friend Sub AddFunction(ByVal token As Long, ByVal column As Integer, ByVal arg As Integer, ByVal lineUnique As Integer)
             Functions.Add(New Long() {token, column, arg, lineUnique})
         End Sub
     End Class

@@ -8,7 +8,7 @@ Partial Module LayoutParser
     ''' Returns Nothing for div and unrecognised nodes, and throws on any invalid attribute or
     ''' child.
     ''' </summary>
-    Private Function bli(ByVal node As XmlNode) As LayoutItem
+    Private Function ParseNode(ByVal node As XmlNode) As LayoutItem
         'Return Nothing if space, comment or whatnot
         Dim item As LayoutItem = Nothing
         Log.Info(StringTable.dbz(-1496972559))
@@ -40,7 +40,7 @@ Partial Module LayoutParser
                 Dim tokens As String() = Split(primaryTokens, " / ", , CompareMethod.Binary)
                 For i As Integer = 0 To tokens.Length - 1
                     tokens(i) = tokens(i).Trim
-                    columns.Add(GridItem.GridColumn.bpr(tokens(i)))
+                    columns.Add(GridItem.GridColumn.Parse(tokens(i)))
                 Next
                 item = New GridItem(primaryHeight, secondaryHeight, columns)
             Case "footers"
@@ -52,9 +52,9 @@ Partial Module LayoutParser
                 If node.ChildNodes.Count < 2 Then Throw New System.Exception("invalid layout: there must mblocks in footer")
                 item = New TextItem(footerHeight, String.Empty)
             Case "image"
-                ' blh decides which attribute set the image node is read with. In this branch,
+                ' HasTableAttributes decides which attribute set the image node is read with. In this branch,
                 ' unrecognised values leave the defaults declared below.
-                If Not blh(node) Then
+                If Not HasTableAttributes(node) Then
                     Dim itemId As Int64 = 0
                     Dim itemMode As LoadMode = LoadMode.Async, itemAlign As Alignment = Alignment.Left, itemSplit As SplitMode = SplitMode.NoSplit, itemDirection As Direction = Direction.PQ, itemValue As ValueMode = ValueMode.Normal, itemLines As Int64 = 1, itemMaxLines As Int64 = -1, itemAnchor As Placement = Placement.Ptop
                     Dim itemSize As SizeMode = SizeMode.Normal
@@ -143,7 +143,7 @@ Partial Module LayoutParser
                     item = New ContainerItem(itemId, itemAlign, itemSize, itemMode, SplitMode.Split, itemAnchor, Direction.PQ, ValueMode.Normal, linesInSync, maxLines, String.Empty)
                 End If
             Case "table"
-                If blh(node) Then
+                If HasTableAttributes(node) Then
                     Dim imageId As Int64 = 0
                     Dim graphIndex As Int64 = 0, tableIndex As Int64 = 0, linesInSync As Int64 = 1, maxLines As Int64 = -1
                     Dim imageMode As LoadMode = LoadMode.Async
@@ -211,13 +211,13 @@ Partial Module LayoutParser
                     ' "12". An empty or missing position skips the check.
                     If node.Attributes(i).Name.ToLower = "position" Then position = node.Attributes(i).Value.Replace(", ", String.Empty).Trim
                 Next
-                Dim found As LayoutItem = blg(layoutName)
+                Dim found As LayoutItem = FindSource(layoutName)
                 If found Is Nothing Then
-                    DiagnosticLog.gql("234", layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    DiagnosticLog.Write("234", layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Throw New System.Exception("cannot identify layout " & layoutName)
                 End If
                 If Not position = String.Empty AndAlso Not (found.Key() = position) Then
-                    DiagnosticLog.gql("238", found.Name(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    DiagnosticLog.Write("238", found.Name(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Log.Info("238", found.Name(), layoutName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     Throw New System.Exception("Error: depth " & layoutName)
                 End If
@@ -279,7 +279,7 @@ Partial Module LayoutParser
                             ' and the token name, gets the same string prefix before CInt or CLng
                             ' converts it, so non-numeric text throws on conversion.
                             If argz(n).ToLower = "ignore" Then temp = -1 Else temp = CInt(StringTable.dbz(-1496902349) & argz(n))
-                            CType(item, ListItem).bog(CLng(StringTable.dbz(-1496902349) & tokenName), n, temp, CInt(lineUnique))
+                            CType(item, ListItem).AddFunction(CLng(StringTable.dbz(-1496902349) & tokenName), n, temp, CInt(lineUnique))
                         Next
                     End If
                 Next
@@ -290,7 +290,7 @@ Partial Module LayoutParser
                 Return Nothing
         End Select
 
-        ' A table node for which blh returns False leaves item as Nothing, so it ends here: no
+        ' A table node for which HasTableAttributes returns False leaves item as Nothing, so it ends here: no
         ' item is built and its children are never visited.
         If item Is Nothing Then Return Nothing
         ' A node with no child list returns its item without a child pass.
@@ -300,12 +300,12 @@ Partial Module LayoutParser
         ' whitespace between elements has to be absent from the loaded document.
         For Each child As XmlNode In node.ChildNodes
             If child.Name.ToLower <> "sfunc" AndAlso child.Name.ToLower <> "div" Then
-                Dim childItem As LayoutItem = bli(child)
+                Dim childItem As LayoutItem = ParseNode(child)
                 If childItem Is Nothing Then Throw New System.Exception(StringTable.dbz(-1496969407))
                 ' Any node that has child elements must yield an ItemCollection, or the cast
                 ' throws InvalidCastException. This includes a content node that returns the
                 ' looked-up item itself.
-                CType(item, ItemCollection).bov(childItem)
+                CType(item, ItemCollection).AddItem(childItem)
             End If
         Next
         Return item

@@ -118,11 +118,11 @@ Module PartitionScanner
         <System.Runtime.InteropServices.FieldOffset(112)> Private bootEntry2 As UInteger
 
         Friend Function GetStartSector() As Long
-            Return EventPump.gzg(startBlock)
+            Return EventPump.FromBigEndian(startBlock)
         End Function
 
         Friend Function GetSectorCountValue() As Long
-            Return EventPump.gzg(blockCount)
+            Return EventPump.FromBigEndian(blockCount)
         End Function
 
         ''' <summary>
@@ -150,22 +150,22 @@ Module PartitionScanner
         ''' logged.
         ''' </summary>
         Friend Function IsValidPartition() As Boolean
-            ' signature is compared as read, without the gzg conversion the other fields go
+            ' signature is compared as read, without the FromBigEndian conversion the other fields go
             ' through.
             If signature <> 19792 Then Return False
 
-            If EventPump.gzg(mapEntries) = 0 Then
+            If EventPump.FromBigEndian(mapEntries) = 0 Then
                 Log.Info(StringTable.dbz(-1496854399))
                 Return False
             End If
 
-            If EventPump.gzg(startBlock) = 0 Then
+            If EventPump.FromBigEndian(startBlock) = 0 Then
                 Log.Info(StringTable.dbz(-1496854338))
                 Return False
             End If
 
-            If EventPump.gzg(dataCount) > EventPump.gzg(blockCount) Then
-                Log.Info(StringTable.dbz(-1496854358), EventPump.gzg(dataCount), EventPump.gzg(blockCount), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+            If EventPump.FromBigEndian(dataCount) > EventPump.FromBigEndian(blockCount) Then
+                Log.Info(StringTable.dbz(-1496854358), EventPump.FromBigEndian(dataCount), EventPump.FromBigEndian(blockCount), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 Return False
             End If
 
@@ -357,7 +357,7 @@ Module PartitionScanner
             For Each subpartition In subpartitions
                 partitionsOut.Add(subpartition)
 
-                Dim lba As Long = subpartition.bpy() + subpartition.SectorCount
+                Dim lba As Long = subpartition.FirstSector() + subpartition.SectorCount
                 If Not partition.EndOffsets.Contains(lba) Then
                     partition.EndOffsets.Add(lba)
                 End If
@@ -426,17 +426,17 @@ Module PartitionScanner
         End If
 
         For i As Integer = 0 To partitions.Count - 2
-            deltaBytesPerSector = partitions(i + 1).bpy() - (partitions(i).bpy() + partitions(i).SectorCount)
+            deltaBytesPerSector = partitions(i + 1).FirstSector() - (partitions(i).FirstSector() + partitions(i).SectorCount)
             ' 2097152 is 2^21; in 512-byte units that is 1 GiB.
             If deltaBytesPerSector > 2097152 Then
-                freerange.Add(New LayoutParser.LinkItem(partitions(i).bpy() + partitions(i).SectorCount, deltaBytesPerSector, partition, String.Empty, String.Empty))
+                freerange.Add(New LayoutParser.LinkItem(partitions(i).FirstSector() + partitions(i).SectorCount, deltaBytesPerSector, partition, String.Empty, String.Empty))
             End If
         Next
 
         Dim final As LayoutParser.LinkItem = partitions(partitions.Count - 1)
-        deltaBytesPerSector = partition.SectorCount - (final.bpy() + final.SectorCount)
+        deltaBytesPerSector = partition.SectorCount - (final.FirstSector() + final.SectorCount)
         If deltaBytesPerSector > 2097152 Then
-            freerange.Add(New LayoutParser.LinkItem(final.bpy() + final.SectorCount, deltaBytesPerSector, partition, String.Empty, String.Empty))
+            freerange.Add(New LayoutParser.LinkItem(final.FirstSector() + final.SectorCount, deltaBytesPerSector, partition, String.Empty, String.Empty))
         End If
 
         Return freerange
@@ -503,7 +503,7 @@ Module PartitionScanner
                 ' A top-level table found anywhere but position zero is also written to the
                 ' diagnostic log.
                 If Depth <> Nothing AndAlso level = Nothing Then
-                    DiagnosticLog.gql(StringTable.dbz(-1496848700), Depth, Partition.Name(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    DiagnosticLog.Write(StringTable.dbz(-1496848700), Depth, Partition.Name(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                 End If
 
                 For i As Integer = 0 To 3
@@ -559,7 +559,7 @@ Module PartitionScanner
                         freespace.Add(physicalOffset)
 
                         ' SectorCount is already in 512-byte units, so times 512 gives bytes.
-                        Log.Info(String.Format(StringTable.dbz(-1496848741), Depth, i, Depth + pi.StartSector, EventPump.gzl(pi.SectorCount * 512), type, pi.StartSector))
+                        Log.Info(String.Format(StringTable.dbz(-1496848741), Depth, i, Depth + pi.StartSector, EventPump.FormatBytes(pi.SectorCount * 512), type, pi.StartSector))
                     End If
                 Next
             End If
@@ -625,7 +625,7 @@ Module PartitionScanner
 
                 For Each part In mbrParts
                     ' The cast holds because ScanMbr adds only LinkItem objects to this list.
-                    Dim newCachedBlocks As Long = CType(part, LayoutParser.LinkItem).bpy() + CType(part, LayoutParser.LinkItem).SectorCount
+                    Dim newCachedBlocks As Long = CType(part, LayoutParser.LinkItem).FirstSector() + CType(part, LayoutParser.LinkItem).SectorCount
                     If Not partition.EndOffsets.Contains(newCachedBlocks) Then
                         partition.EndOffsets.Add(newCachedBlocks)
                     End If
@@ -671,7 +671,7 @@ Module PartitionScanner
                             physicalOffset.AddFlag(e.PartitionFlag.sourceBKP)
                             result.Add(physicalOffset)
 
-                            Dim newCachedBlocks As Long = physicalOffset.bpy() + physicalOffset.SectorCount
+                            Dim newCachedBlocks As Long = physicalOffset.FirstSector() + physicalOffset.SectorCount
                             If Not partition.EndOffsets.Contains(newCachedBlocks) Then
                                 partition.EndOffsets.Add(newCachedBlocks)
                             End If

@@ -17,37 +17,37 @@ End Module
 
 ''' <summary>The diagnostic trace, kept apart from the ordinary one by its category.</summary>
 Friend Module DiagnosticLog
-    Friend Sub gql(ByVal message As String, ByVal ParamArray values() As Object)
+    Friend Sub Write(ByVal message As String, ByVal ParamArray values() As Object)
         Trace.WriteLine(Log.Compose(message, values), "diagnostic")
     End Sub
 End Module
 
-Friend Module ab
+Friend Module TraceSettings
     ''' <summary>Trace switch; the start's initialisation runs under it.</summary>
-    Friend cm As Boolean = True
+    Friend Enabled As Boolean = True
 End Module
 
-Friend Module qa
+Friend Module Startup
     ''' <summary>Initialisation at the start.</summary>
-    Friend Sub bqx()
+    Friend Sub Initialize()
         BoxedAppBridge.InitializeSdk()
     End Sub
 End Module
 
-Friend Module yz
+Friend Module AppInfo
     ''' <summary>The window title.</summary>
-    Friend ReadOnly Property bwb As String
+    Friend ReadOnly Property Title As String
         Get
             Return String.Concat(Application.ProductName, " ", Application.ProductVersion)
         End Get
     End Property
 End Module
 
-Friend Module k
+Friend Module AppIcon
     ''' <summary>The program icon (a blank placeholder) as the bytes of an .ico file.</summary>
-    Friend ReadOnly Property fbu As Byte()
+    Friend ReadOnly Property Data As Byte()
         Get
-            Using icon As Stream = GetType(k).Assembly.GetManifestResourceStream("App.ico"), copy As New MemoryStream()
+            Using icon As Stream = GetType(AppIcon).Assembly.GetManifestResourceStream("App.ico"), copy As New MemoryStream()
                 icon.CopyTo(copy)
                 Return copy.ToArray()
             End Using
@@ -143,12 +143,12 @@ End Module
 ''' <summary>The UI pump and the formatting of values.</summary>
 Friend Module EventPump
     ''' <summary>The scan waits; its progress shows in blue.</summary>
-    Friend gxj As Boolean
+    Friend ScanWaiting As Boolean
     ''' <summary>Control states are held as they are.</summary>
-    Friend gxk As Boolean
-    Friend gxl As New CursorState
+    Friend HoldControlStates As Boolean
+    Friend WaitCursor As New CursorState
 
-    Friend Enum vw
+    Friend Enum StatusMode
         Normal
     End Enum
 
@@ -157,7 +157,7 @@ Friend Module EventPump
     End Class
 
     Friend Class CursorState
-        Friend Sub fli(ByVal busy As Boolean)
+        Friend Sub SetBusy(ByVal busy As Boolean)
             Application.UseWaitCursor = busy
         End Sub
     End Class
@@ -166,11 +166,11 @@ Friend Module EventPump
         Application.DoEvents()
     End Sub
 
-    Friend Function gyu(ByVal seconds As Double) As String
+    Friend Function FormatSeconds(ByVal seconds As Double) As String
         Return TimeSpan.FromSeconds(Math.Round(seconds)).ToString()
     End Function
 
-    Friend Function gzl(ByVal bytes As Long) As String
+    Friend Function FormatBytes(ByVal bytes As Long) As String
         Dim units() As String = {"B", "KB", "MB", "GB", "TB"}
         Dim value As Double = bytes
         Dim unit As Integer = 0
@@ -182,17 +182,17 @@ Friend Module EventPump
     End Function
 
     ''' <summary>A big-endian 32-bit value, as the APM map stores it, in machine order.</summary>
-    Friend Function gzg(ByVal value As UInteger) As UInteger
+    Friend Function FromBigEndian(ByVal value As UInteger) As UInteger
         Return (value << 24) Or ((value And &HFF00UI) << 8) Or ((value >> 8) And &HFF00UI) Or (value >> 24)
     End Function
 
     ''' <summary>The destination folder, made if missing.</summary>
-    Friend Function gyn(ByVal path As String) As String
+    Friend Function CreateFolder(ByVal path As String) As String
         Return Directory.CreateDirectory(path).FullName
     End Function
 
     ''' <summary>Asks for the folder files are recovered into.</summary>
-    Friend Function han(ByRef destination As String, ByRef saveDialog As SaveFileDialog, ByRef folderDialog As FolderBrowserDialog) As Boolean
+    Friend Function ChooseDestination(ByRef destination As String, ByRef saveDialog As SaveFileDialog, ByRef folderDialog As FolderBrowserDialog) As Boolean
         If folderDialog.ShowDialog() <> DialogResult.OK Then Return False
         destination = folderDialog.SelectedPath
         Return destination <> String.Empty
@@ -202,20 +202,20 @@ End Module
 ''' <summary>The run state of a scan.</summary>
 Friend Module ul
     ''' <summary>Sectors of the source the scan has read.</summary>
-    Friend gmq As Long
+    Friend SectorsRead As Long
     ''' <summary>The scan needs the highest edition.</summary>
     Friend gmw As Boolean
     ''' <summary>A stop is under way.</summary>
-    Friend gms As Boolean
+    Friend Stopping As Boolean
     ''' <summary>A stop was asked for.</summary>
-    Friend gmr As Boolean
+    Friend StopRequested As Boolean
     ''' <summary>Files were held back from the last recovery.</summary>
-    Friend gmv As Boolean
+    Friend FilesHeldBack As Boolean
 
     ''' <summary>A new run: no stop asked for.</summary>
-    Friend Sub gnf()
-        gmr = False
-        gms = False
+    Friend Sub Reset()
+        StopRequested = False
+        Stopping = False
     End Sub
 End Module
 
@@ -272,46 +272,46 @@ Friend Module DiskInfo
 End Module
 
 ''' <summary>Scan checkpoints, and the stream a joined file is written to.</summary>
-Friend Module fs
-    Friend bxs As FileStream
+Friend Module Checkpoint
+    Friend OutputStream As FileStream
     ''' <summary>Checkpoints are written.</summary>
-    Friend bxt As Boolean = True
+    Friend Enabled As Boolean = True
     ''' <summary>The folder the last checkpoint is kept in.</summary>
-    Friend bxu As String = Path.Combine(wp.hgk, "saved")
+    Friend SavedFolder As String = Path.Combine(AppSettings.WorkFolder, "saved")
     ''' <summary>The checkpoint file.</summary>
-    Friend bxv As String = String.Empty
+    Friend FilePath As String = String.Empty
     ''' <summary>Percent done, and time, at the last checkpoint.</summary>
-    Friend bxy As Integer
-    Friend bxz As Date = Now
+    Friend LastPercent As Integer
+    Friend LastTime As Date = Now
     ''' <summary>Percent, and hours, between checkpoints.</summary>
-    Friend bya As Integer = 10
-    Friend byb As Double = 1
+    Friend PercentStep As Integer = 10
+    Friend HoursStep As Double = 1
 
-    Friend Sub cbm()
-        bxy = CInt(VolumeContext.DoneFraction * 100)
-        bxz = Now
-        If Not bxt Then Return
+    Friend Sub Write()
+        LastPercent = CInt(VolumeContext.DoneFraction * 100)
+        LastTime = Now
+        If Not Enabled Then Return
         Try
-            bxv = Path.Combine(wp.hgk, "scan", "checkpoint.txt")
-            Directory.CreateDirectory(Path.GetDirectoryName(bxv))
-            File.WriteAllText(bxv, CheckpointText())
+            FilePath = Path.Combine(AppSettings.WorkFolder, "scan", "checkpoint.txt")
+            Directory.CreateDirectory(Path.GetDirectoryName(FilePath))
+            File.WriteAllText(FilePath, CheckpointText())
         Catch ex As IOException
-            bxt = False
+            Enabled = False
         End Try
     End Sub
 
     Private Function CheckpointText() As String
         Dim source As String = If(VolumeContext.ScannedSource Is Nothing, String.Empty, VolumeContext.ScannedSource.Key())
-        Return String.Join(vbLf, source, bxy, VolumeContext.FilesFound)
+        Return String.Join(vbLf, source, LastPercent, VolumeContext.FilesFound)
     End Function
 
     ''' <summary>The hash of a checkpoint file.</summary>
-    Friend Function cbj(ByVal path As String) As String
+    Friend Function HashOfFile(ByVal path As String) As String
         Return Hash(File.ReadAllBytes(path))
     End Function
 
     ''' <summary>The hash of the current checkpoint.</summary>
-    Friend Function cbn() As String
+    Friend Function CurrentHash() As String
         Return Hash(System.Text.Encoding.UTF8.GetBytes(CheckpointText()))
     End Function
 
@@ -323,18 +323,18 @@ Friend Module fs
 End Module
 
 ''' <summary>Totals of the files found.</summary>
-Friend Module jy
-    Friend dtx As Long
-    Friend dty As Long
-    Friend dtz As Long
+Friend Module FoundTotals
+    Friend Folders As Long
+    Friend Files As Long
+    Friend Bytes As Long
 End Module
 
 ''' <summary>Settings.</summary>
-Friend Module wp
+Friend Module AppSettings
     ''' <summary>The program's working folder.</summary>
-    Friend hgk As String = Path.Combine(Path.GetTempPath(), Application.ProductName)
+    Friend WorkFolder As String = Path.Combine(Path.GetTempPath(), Application.ProductName)
 
-    Friend Sub hgl(ByVal key As String, ByVal index As Integer, ByVal value As String)
+    Friend Sub Save(ByVal key As String, ByVal index As Integer, ByVal value As String)
         SaveSetting(Application.ProductName, "Settings", key & index, value)
     End Sub
 End Module
@@ -344,24 +344,24 @@ Friend Module au
 End Module
 
 ''' <summary>Tells that a source can't be read.</summary>
-Friend Class fd
+Friend Class SourceErrorMessage
     Private ReadOnly _device As LayoutItem
 
     Friend Sub New(ByVal device As LayoutItem)
         _device = device
     End Sub
 
-    Friend Sub co()
+    Friend Sub Show()
         MessageBox.Show(AppHost.GetCurrent().GetMainForm, _device.Description(), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 End Class
 
 Namespace id
     ''' <summary>A volume that tells whether a folder lies on it.</summary>
-    Friend Class ie
+    Friend Class VolumeItem
         Inherits LayoutItem
 
-        Friend Function bfz(ByVal folder As FolderEntry) As Boolean
+        Friend Function HoldsFolder(ByVal folder As FolderEntry) As Boolean
             Return VolumeContext.Volumes.IndexOf(Me) = folder.VolumeIndex
         End Function
     End Class
@@ -369,22 +369,22 @@ End Namespace
 
 Namespace ib
     ''' <summary>How recovered folders are laid out.</summary>
-    Friend Enum ic
+    Friend Enum FolderLayout
         KeepFolders
         Flat
     End Enum
 End Namespace
 
 Namespace hb
-    ''' <summary>The recovery settings of a layout: bdi makes each folder a folder.</summary>
-    Friend Class ha
-        Friend bdi As Boolean
+    ''' <summary>The recovery settings of a layout: MakeFolders makes each folder a folder.</summary>
+    Friend Class RecoverySettings
+        Friend MakeFolders As Boolean
     End Class
 End Namespace
 
 Namespace lc
-    ''' <summary>Writes one recovered file, counting what all writers wrote since ejw.</summary>
-    Friend Class ld
+    ''' <summary>Writes one recovered file, counting what all writers wrote since ResetWritten.</summary>
+    Friend Class RecoveredFileWriter
         Inherits FileStream
         Friend Shared Written As Long
 
@@ -397,7 +397,7 @@ Namespace lc
             Written += count
         End Sub
 
-        Friend Shared Sub ejw()
+        Friend Shared Sub ResetWritten()
             Written = 0
         End Sub
     End Class

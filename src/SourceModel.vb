@@ -182,7 +182,7 @@ Namespace e
         End Sub
     End Class
 
-    ''' <summary>Writes a layout's bytes, child after child, to fs.bxs.</summary>
+    ''' <summary>Writes a layout's bytes, child after child, to Checkpoint.OutputStream.</summary>
     Friend Module LayoutWriter
         Friend Sub WriteLayout(ByVal layout As LayoutItem)
             Dim buffer(1048575) As Byte
@@ -190,7 +190,7 @@ Namespace e
             Do While position < layout.Capacity
                 Dim got As Integer = layout.ReadAt(position, buffer, 0, CInt(Math.Min(buffer.Length, layout.Capacity - position)))
                 If got <= 0 Then Exit Do
-                fs.bxs.Write(buffer, 0, got)
+                Checkpoint.OutputStream.Write(buffer, 0, got)
                 position += got
                 CancellationCheck.SetProgress(position / layout.Capacity)
             Loop

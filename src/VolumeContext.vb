@@ -37,11 +37,11 @@ Friend Class VolumeContext
         FilesFound = 0
         FileSystemsFound = 0
         DoneFraction = 0
-        ul.gmq = 0
-        jy.dtx = 0
-        jy.dty = 0
-        jy.dtz = 0
-        ul.gnf()
+        ul.SectorsRead = 0
+        FoundTotals.Folders = 0
+        FoundTotals.Files = 0
+        FoundTotals.Bytes = 0
+        ul.Reset()
         Running = True
         Try
             Dim sources As New List(Of LayoutItem) From {source}
@@ -62,7 +62,7 @@ Friend Class VolumeContext
                     found(root)
                 End If
                 DoneFraction = (i + 1) / ranges.Count
-                ul.gmq = CLng(DoneFraction * source.SectorCount)
+                ul.SectorsRead = CLng(DoneFraction * source.SectorCount)
             Next
         Finally
             Stopped = CancellationCheck.IsCancelled()
@@ -73,11 +73,11 @@ Friend Class VolumeContext
     Private Shared Sub Tally(ByVal folder As FolderEntry)
         For Each entry As FileEntry In folder.Children
             If TypeOf entry Is FolderEntry Then
-                jy.dtx += 1
+                FoundTotals.Folders += 1
                 Tally(CType(entry, FolderEntry))
             Else
-                jy.dty += 1
-                jy.dtz += entry.SizeInBytes
+                FoundTotals.Files += 1
+                FoundTotals.Bytes += entry.SizeInBytes
                 FilesFound += 1
             End If
         Next

@@ -111,7 +111,7 @@ Public Class RecoverTests
         End Using
         form.Close()
         Assert.Equal(1, asked)
-        Assert.False(AppHost.GetCurrent().eif.Visible)
+        Assert.False(AppHost.GetCurrent().Progress.Visible)
         Assert.DoesNotContain(StringTable.dbz(-1496894441), form.ToolStripStatusLabel2.Text)
     End Sub
 

@@ -171,7 +171,7 @@ Public Class ScanTests
                                       Signature(8192), Entry(8192, 0, 11, 63, 1000), Entry(8192, 1, 5, 1100, 1500),
                                       Signature(9292), Entry(9292, 0, 12, 63, 200))
         Dim found As List(Of LayoutItem) = PartitionScanner.ScanPartitionSectors(New List(Of LayoutItem) From {item}, New List(Of LayoutItem), False)
-        Dim ranges = found.Cast(Of LayoutParser.LinkItem)().Select(Function(link) Tuple.Create(link.bpy(), link.SectorCount)).Distinct().OrderBy(Function(range) range.Item1)
+        Dim ranges = found.Cast(Of LayoutParser.LinkItem)().Select(Function(link) Tuple.Create(link.FirstSector(), link.SectorCount)).Distinct().OrderBy(Function(range) range.Item1)
         Assert.Equal({Tuple.Create(2048L, 4096L), Tuple.Create(8255L, 1000L), Tuple.Create(9355L, 200L)}, ranges)
         Assert.All(found, Sub(link) Assert.Equal(PartitionFlag.sourceMbr, link.Flags))
     End Sub
@@ -201,7 +201,7 @@ Public Class ScanTests
         bigEndian(2000).CopyTo(tooLong, 12)
         Dim item As LayoutItem = Disk(1100, Tuple.Create(1, 0, entry), Tuple.Create(1, 256, tooLong))
         Dim link As LayoutParser.LinkItem = CType(Assert.Single(PartitionScanner.ScanApmPartitions(New List(Of LayoutItem) From {item})), LayoutParser.LinkItem)
-        Assert.Equal(64L, link.bpy())
+        Assert.Equal(64L, link.FirstSector())
         Assert.Equal(100L, link.SectorCount)
         Assert.Equal("disk" & StringTable.dbz(-1496882168) & "APPLE_HFS", link.Label())
         Assert.Contains(164L, item.EndOffsets)
@@ -214,7 +214,7 @@ Public Class ScanTests
         Dim free As New List(Of LayoutItem)
         Assert.Empty(PartitionScanner.CollectGptEntries(New List(Of LayoutItem) From {item}, free))
         Dim whole As LayoutParser.LinkItem = CType(Assert.Single(free), LayoutParser.LinkItem)
-        Assert.Equal({0L, 6000L}, {whole.bpy(), whole.SectorCount})
+        Assert.Equal({0L, 6000L}, {whole.FirstSector(), whole.SectorCount})
     End Sub
 
     <Fact>

@@ -49,7 +49,7 @@ Public Class SourceTests
     Public Sub SaveCopiesTheLastShortBufferSectorBySector()
         Dim data As Byte() = IO.File.ReadAllBytes(MakeFile("odd.img", 512 * 300, 8))
         Dim source As New LayoutParser.SeparatorItem()
-        source.bov(New ud.DataChunk(data.Length, data))
+        source.AddItem(New ud.DataChunk(data.Length, data))
         Dim copy As String = Path.Combine(Folder, "odd-copy.img")
         Dim form As FileTreeForm = StartMainForm()
         Using dialog As New SaveFileDialog(), modal As New Modal(dialog, copy)
@@ -99,9 +99,9 @@ Public Class SourceTests
         Dim grid As LayoutParser.GridItem = Assert.IsType(Of LayoutParser.GridItem)(item)
         Assert.Equal({"a", "b", "c"}, grid.Columns.Select(Function(column) column.Token))
         Assert.Equal({4L, 2L}, {grid.PrimaryHeight, grid.SecondaryHeight})
-        Assert.IsType(Of LayoutParser.SeparatorItem)(grid.boo(0))
-        Dim footer As LayoutParser.TextItem = Assert.IsType(Of LayoutParser.TextItem)(grid.boo(1))
-        Assert.Equal(2, footer.boo.Count)
+        Assert.IsType(Of LayoutParser.SeparatorItem)(grid.Items(0))
+        Dim footer As LayoutParser.TextItem = Assert.IsType(Of LayoutParser.TextItem)(grid.Items(1))
+        Assert.Equal(2, footer.Items.Count)
     End Sub
 
     <Theory>
@@ -120,8 +120,8 @@ Public Class SourceTests
         Dim first As Byte() = Enumerable.Range(0, 700).Select(Function(i) CByte(i Mod 251)).ToArray()
         Dim second As Byte() = Enumerable.Range(0, 600).Select(Function(i) CByte(255 - i Mod 256)).ToArray()
         Dim joined As New LayoutParser.ItemCollection()
-        joined.bov(New ud.DataChunk(first.Length, first))
-        joined.bov(New ud.DataChunk(second.Length, second))
+        joined.AddItem(New ud.DataChunk(first.Length, first))
+        joined.AddItem(New ud.DataChunk(second.Length, second))
         Assert.Equal(1300L, joined.Capacity)
         Assert.Equal(first.Concat(second).Skip(650).Take(100), joined.ReadRange(650, 100, False))
         Dim sector As SectorBuffer = Nothing
@@ -133,7 +133,7 @@ Public Class SourceTests
         Assert.Equal(first.Concat(second).Skip(512).Take(512), link.ReadRange(0, 4096, False))
         Dim links As New List(Of LayoutParser.LinkItem) From {New LayoutParser.LinkItem(9, 1, joined, "", ""), link, New LayoutParser.LinkItem(1, 0, joined, "", "")}
         links.Sort()
-        Assert.Equal({1L, 1L, 9L}, links.Select(Function(l) l.bpy()))
+        Assert.Equal({1L, 1L, 9L}, links.Select(Function(l) l.FirstSector()))
         Assert.Equal(0L, links(0).SectorCount)
     End Sub
 End Class

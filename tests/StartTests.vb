@@ -7,7 +7,7 @@ Public Class StartTests
     Public Sub StartOpensTheMainWindowWithTheCommandLineSource()
         Dim form As FileTreeForm = StartMainForm(FatImage)
         Try
-            Assert.Equal(yz.bwb, form.Text)
+            Assert.Equal(AppInfo.Title, form.Text)
             Assert.Equal(New Drawing.Size(600, 480), form.MinimumSize)
             Assert.NotNull(form.Icon)
             Dim item As ListViewItem = Assert.Single(form.SourceListView.Items.Cast(Of ListViewItem)())
