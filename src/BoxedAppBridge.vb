@@ -151,23 +151,23 @@ StringTable.dbz(-1496905191)
 
 #Region "Other Class and Functions"
 
-    Friend Function BuildHexDump(ByVal mystream As Stream) As String
-        If mystream.Length = 0 Then Return String.Empty
+    Friend Function BuildHexDump(ByVal input As Stream) As String
+        If input.Length = 0 Then Return String.Empty
 
 
         ' The array holds the whole stream, so a stream longer than the largest array size fails
         ' here.
-        Dim bytes(mystream.Length - 1) As Byte
+        Dim bytes(input.Length - 1) As Byte
 
 
         ' Rewinding makes the dump cover the whole stream whatever its current position, so the
         ' stream must be seekable.
-        mystream.Seek(0, SeekOrigin.Begin)
-        mystream.Read(bytes, 0, bytes.Length)
+        input.Seek(0, SeekOrigin.Begin)
+        input.Read(bytes, 0, bytes.Length)
 
 
         'Return format of this similar to "xxd" command of Linux.
-        Dim sb As New System.Text.StringBuilder(CInt(mystream.Length * 6.1))
+        Dim sb As New System.Text.StringBuilder(CInt(input.Length * 6.1))
         Dim LineNumber As Integer
         Const BytesPerLine As Integer = 16
 
@@ -233,7 +233,7 @@ StringTable.dbz(-1496905191)
 
     End Function
 
-    Friend Function MountStreamAsVirtualFile(ByVal p0 As MemoryStream, ByVal p1 As String) As Boolean
+    Friend Function MountStreamAsVirtualFile(ByVal content As MemoryStream, ByVal fileName As String) As Boolean
         ' Reset first, so a False left by an earlier call is not returned for this one.
         BoxedAppBridge.OperationSucceeded = True
         If BoxedAppBridge.IsSdkInitialized = False Then Return False
@@ -244,12 +244,12 @@ StringTable.dbz(-1496905191)
             CallByName(AppHost.GetCurrent().GetMainForm().MediaPlayer, StringTable.dbz(-1496849665), CallType.Method)
             BoxedAppSDK.NativeMethods.BoxedAppSDK_Init()
             ' The handle is closed when the block ends, after the path has been passed on.
-            Using virtualFile = New Microsoft.Win32.SafeHandles.SafeFileHandle(BoxedAppSDK.NativeMethods.BoxedAppSDK_CreateVirtualFileBasedOnIStream(p1, BoxedAppSDK.NativeMethods.EFileAccess.GenericWrite, BoxedAppSDK.NativeMethods.EFileShare.Read, IntPtr.Zero,
+            Using virtualFile = New Microsoft.Win32.SafeHandles.SafeFileHandle(BoxedAppSDK.NativeMethods.BoxedAppSDK_CreateVirtualFileBasedOnIStream(fileName, BoxedAppSDK.NativeMethods.EFileAccess.GenericWrite, BoxedAppSDK.NativeMethods.EFileShare.Read, IntPtr.Zero,
                                                              BoxedAppSDK.NativeMethods.ECreationDisposition.New, BoxedAppSDK.NativeMethods.EFileAttributes.Normal, IntPtr.Zero,
-                                                             New StreamComAdapter(p0)), True)
+                                                             New StreamComAdapter(content)), True)
 
 
-                CallByName(AppHost.GetCurrent().GetMainForm().MediaPlayer, StringTable.dbz(-1496849686), CallType.Let, p1)
+                CallByName(AppHost.GetCurrent().GetMainForm().MediaPlayer, StringTable.dbz(-1496849686), CallType.Let, fileName)
                 Return OperationSucceeded
             End Using
 
@@ -277,10 +277,10 @@ StringTable.dbz(-1496905191)
         BoxedAppSDK.NativeMethods.BoxedAppSDK_Exit()
     End Sub
 
-    Friend Sub EmbedMediaPlayer(ByRef axWindowsMediaPlayer1 As Object, ByVal p1 As Form, ByVal tabPage8 As TabPage)
+    Friend Sub EmbedMediaPlayer(ByRef player As Object, ByVal owner As Form, ByVal page As TabPage)
         Try
 
-            Dim tp As Boolean = False
+            Dim playerInstalled As Boolean = False
             Dim key As RegistryKey
             ' The key is opened read-only, as only its values are read. A missing key makes the
             ' next line throw, and the Catch then leaves the player Nothing.
@@ -289,29 +289,29 @@ StringTable.dbz(-1496905191)
             If key.OpenSubKey(StringTable.dbz(-1496849797)) IsNot Nothing Then
                 ' A missing value converts to 0 through CInt, which counts as not present.
                 If CInt(key.OpenSubKey(StringTable.dbz(-1496849797)).GetValue(StringTable.dbz(-1496849912))) = 1 Then
-                    tp = True
+                    playerInstalled = True
                 End If
             ElseIf key.OpenSubKey(StringTable.dbz(-1496849862)) IsNot Nothing Then
                 If CInt(key.OpenSubKey(StringTable.dbz(-1496849862)).GetValue(StringTable.dbz(-1496849912))) = 1 Then
-                    tp = True
+                    playerInstalled = True
                 End If
             End If
             key.Close()
 
-            If tp = True Then
-                axWindowsMediaPlayer1 = New AxWMPLib.AxWindowsMediaPlayer
-                p1.Controls.Add(DirectCast(axWindowsMediaPlayer1, AxWMPLib.AxWindowsMediaPlayer))
+            If playerInstalled = True Then
+                player = New AxWMPLib.AxWindowsMediaPlayer
+                owner.Controls.Add(DirectCast(player, AxWMPLib.AxWindowsMediaPlayer))
                 ' Setting Parent moves the control from the form onto the tab page.
-                DirectCast(axWindowsMediaPlayer1, AxWMPLib.AxWindowsMediaPlayer).Parent = tabPage8
-                DirectCast(axWindowsMediaPlayer1, AxWMPLib.AxWindowsMediaPlayer).Dock = DockStyle.Fill
-                DirectCast(axWindowsMediaPlayer1, AxWMPLib.AxWindowsMediaPlayer).enableContextMenu = True
-                DirectCast(axWindowsMediaPlayer1, AxWMPLib.AxWindowsMediaPlayer).fullScreen = False
-                DirectCast(axWindowsMediaPlayer1, AxWMPLib.AxWindowsMediaPlayer).uiMode = StringTable.dbz(-1496846889)
-                DirectCast(axWindowsMediaPlayer1, AxWMPLib.AxWindowsMediaPlayer).Ctlenabled = True
+                DirectCast(player, AxWMPLib.AxWindowsMediaPlayer).Parent = page
+                DirectCast(player, AxWMPLib.AxWindowsMediaPlayer).Dock = DockStyle.Fill
+                DirectCast(player, AxWMPLib.AxWindowsMediaPlayer).enableContextMenu = True
+                DirectCast(player, AxWMPLib.AxWindowsMediaPlayer).fullScreen = False
+                DirectCast(player, AxWMPLib.AxWindowsMediaPlayer).uiMode = StringTable.dbz(-1496846889)
+                DirectCast(player, AxWMPLib.AxWindowsMediaPlayer).Ctlenabled = True
             End If
         Catch
             ' The argument is ByRef, so the caller sees Nothing whenever setup fails.
-            axWindowsMediaPlayer1 = Nothing
+            player = Nothing
         End Try
     End Sub
 

@@ -51,8 +51,8 @@ Partial Friend NotInheritable Class FileTreeForm
         AddHandler KeyDown, AddressOf HandleKeyDownShortcut
         AddHandler Timer1.Tick, AddressOf HandleTimerTick
         AddHandler ToolStripButton1.Click, AddressOf HandleStartClick
-        AddHandler ToolStripButton2.Click, AddressOf ToggleAutoMode
-        AddHandler ToolStripButton5.Click, AddressOf HandleSettingsClick
+        AddHandler ToolStripButton2.Click, AddressOf ToggleStop
+        AddHandler ToolStripButton5.Click, AddressOf HandleJoinPartsClick
         AddHandler ToolStripMenuItem12.Click, AddressOf ExportSelectedItems
         AddHandler ToolStripMenuItem1.Click, AddressOf HandleOpenClick
         AddHandler ToolStripMenuItem3.Click, AddressOf HandleOpenLayoutClick

@@ -12,8 +12,6 @@ Partial Friend NotInheritable Class FileTreeForm
     Private _operationStart As Date
     Private _exportCompleted As Boolean
 
-    'Required by the Windows Form Designer
-
     Private Sub DispatchLoad()
         If TraceSettings.Enabled Then
             If TraceSettings.Enabled Then : Trace.WriteLine("" & "Form1.SubInit()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started") : End If
@@ -79,15 +77,13 @@ Partial Friend NotInheritable Class FileTreeForm
         Return fsName.ToLower.Contains(StringTable.dbz(-1496898019)) Or fsName.ToLower.Contains(StringTable.dbz(-1496898025))
     End Function
 
-    Friend Sub RaiseEntrySelected(ByVal device As LayoutItem)
+    Friend Sub ShowSourceFailed(ByVal device As LayoutItem)
 
         If TraceSettings.Enabled Then
             If TraceSettings.Enabled Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Started  Device:" & device.bto & " " & device.btq) : End If
-            If True Then
-                Dim lfrmFailed As SourceErrorMessage
-                lfrmFailed = New SourceErrorMessage(device)
-                lfrmFailed.Show()
-            End If
+            Dim lfrmFailed As SourceErrorMessage
+            lfrmFailed = New SourceErrorMessage(device)
+            lfrmFailed.Show()
 
             If TraceSettings.Enabled Then : Trace.WriteLine("" & "Form1.SubFailed()" & " #" & System.Threading.Thread.CurrentThread.ManagedThreadId.ToString & " " & "Done    Device:" & device.bto & " " & device.btq) : End If
         End If
@@ -104,8 +100,8 @@ Partial Friend NotInheritable Class FileTreeForm
         End If
     End Sub
 
-    Private Sub SelectTab(ByVal tp As TabPage)
-        Me.TabControl1.SelectedTab = tp
+    Private Sub SelectTab(ByVal page As TabPage)
+        Me.TabControl1.SelectedTab = page
     End Sub
 
     Private Sub NotifyStateReset()
@@ -318,15 +314,15 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub ClearStagingFolder()
         SyncLock VolumeContext.SyncRoot
-            Dim ddnd As New DirectoryInfo(AppSettings.WorkFolder)
+            Dim workFolder As New DirectoryInfo(AppSettings.WorkFolder)
             Try
-                Dim d As New DriveInfo(ddnd.Root.Name.Substring(0, 1))
-                If d.AvailableFreeSpace < 2L * 1024 * 1024 * 1024 Then
+                Dim drive As New DriveInfo(workFolder.Root.Name.Substring(0, 1))
+                If drive.AvailableFreeSpace < 2L * 1024 * 1024 * 1024 Then
                     'Don't permanetly not use!!
                     Checkpoint.Enabled = False
                     Return
                 Else
-                    Dim dirs As DirectoryInfo() = ddnd.GetDirectories()
+                    Dim dirs As DirectoryInfo() = workFolder.GetDirectories()
                     For i = 0 To dirs.Length - 1
                         Dim subdir As DirectoryInfo
                         subdir = dirs(i)
@@ -345,8 +341,8 @@ Partial Friend NotInheritable Class FileTreeForm
                 If Checkpoint.HashOfFile(Checkpoint.FilePath) = Checkpoint.CurrentHash() Then
                     fi.CopyTo(System.IO.Path.Combine(Checkpoint.SavedFolder, fi.Name), True)
                 End If
-                Dim diTemp As New DirectoryInfo(fi.DirectoryName)
-                diTemp.Delete(True)
+                Dim checkpointFolder As New DirectoryInfo(fi.DirectoryName)
+                checkpointFolder.Delete(True)
             Catch
 
             End Try
@@ -373,7 +369,7 @@ Partial Friend NotInheritable Class FileTreeForm
         If Not HasSingleSelection() Then Return
         Dim source As LayoutItem = CType(Me.ListView1.SelectedItems(0).Tag, LayoutItem)
         If Not source.ReadSector(0, DiskModel.EmptySector, False) Then
-            RaiseEntrySelected(source)
+            ShowSourceFailed(source)
             Return
         End If
         ResetTreeView()
@@ -402,51 +398,47 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub ReportProgress(ByVal cLastNewFile As String)
 
-        Dim lfi As Double
+        Dim fraction As Double
 
         If VolumeContext.BytesToRecover <= 0 Then
-            lfi = 0
+            fraction = 0
         Else
-            lfi = VolumeContext.BytesRecovered / VolumeContext.BytesToRecover 'This is number to mult by
+            fraction = VolumeContext.BytesRecovered / VolumeContext.BytesToRecover 'This is number to mult by
         End If
 
-        CancellationCheck.ShowProgress(cLastNewFile, lfi)
+        CancellationCheck.ShowProgress(cLastNewFile, fraction)
 
         EventPump.DoEvents()
     End Sub
 
-    Private Sub ProcessNode(ByVal cCopyTo As String, ByVal fc As FoundNode, ByVal bCopyDeletedFiles As Boolean, ByVal bRecursive As Boolean)
+    Private Sub ProcessNode(ByVal cCopyTo As String, ByVal node As FoundNode, ByVal bCopyDeletedFiles As Boolean, ByVal bRecursive As Boolean)
 
         Dim llMethod As ib.FolderLayout
 
         llMethod = CancellationCheck.RecoveryLayout
-        If True Then
-            Dim llcln As hb.RecoverySettings = GetRecoverySettings(llMethod)
-            Dim bbln As Boolean = llcln.MakeFolders
-        End If
-        Dim l_wds As FileEntry = GetSelectedFile()
-        Dim folder As FolderEntry = TryCast(fc, FolderEntry)
+        Dim entry As FileEntry
+        Dim folder As FolderEntry = TryCast(node, FolderEntry)
         If folder Is Nothing Then Return
         Dim cDir As String = cCopyTo
         If GetRecoverySettings(llMethod).MakeFolders Then cDir = IO.Path.Combine(cCopyTo, folder.Name)
         IO.Directory.CreateDirectory(cDir)
-        For Each l_wds In folder.Children
+        For Each entry In folder.Children
             If CancellationCheck.IsCancelled() Then Return
-            If TypeOf l_wds Is FolderEntry Then
-                If bRecursive Then ProcessNode(cDir, l_wds, bCopyDeletedFiles, bRecursive)
+            If TypeOf entry Is FolderEntry Then
+                If bRecursive Then ProcessNode(cDir, entry, bCopyDeletedFiles, bRecursive)
                 Continue For
             End If
-            Dim cFile As String = IO.Path.Combine(cDir, l_wds.Name)
+            Dim cFile As String = IO.Path.Combine(cDir, entry.Name)
             Dim Writer As New lc.RecoveredFileWriter(cFile)
-            VolumeContext.BytesRecovered += l_wds.SizeInBytes
+            VolumeContext.BytesRecovered += entry.SizeInBytes
             Dim done As Long = 0
-            Do While done < l_wds.SizeInBytes
+            Do While done < entry.SizeInBytes
                 EventPump.DoEvents()
                 If CancellationCheck.IsCancelled() Then
-                    FinalizeEntryTransfer(folder, l_wds, cFile, Writer)
+                    FinalizeEntryTransfer(folder, entry, cFile, Writer)
                     Return
                 End If
-                Dim data As Byte() = VolumeContext.Volumes(l_wds.VolumeIndex).ReadRange(l_wds.DataOffset + done, Math.Min(1048576, l_wds.SizeInBytes - done), False)
+                Dim data As Byte() = VolumeContext.Volumes(entry.VolumeIndex).ReadRange(entry.DataOffset + done, Math.Min(1048576, entry.SizeInBytes - done), False)
                 If data.Length = 0 Then Exit Do
                 Writer.Write(data, 0, data.Length)
                 done += data.Length
@@ -457,9 +449,9 @@ Partial Friend NotInheritable Class FileTreeForm
         Next
     End Sub
 
-    Private Sub FinalizeEntryTransfer(ByVal f As FolderEntry, ByVal wds As FileEntry, ByVal cFile As String, ByVal Writer As lc.RecoveredFileWriter)
+    Private Sub FinalizeEntryTransfer(ByVal f As FolderEntry, ByVal entry As FileEntry, ByVal cFile As String, ByVal Writer As lc.RecoveredFileWriter)
         CancellationCheck.TransferDropped = True
-        VolumeContext.BytesRecovered -= wds.SizeInBytes
+        VolumeContext.BytesRecovered -= entry.SizeInBytes
         ReportProgress(cFile)
         Try
             If IO.File.Exists(cFile) Then
@@ -484,116 +476,116 @@ Partial Friend NotInheritable Class FileTreeForm
 
     Private Sub OpenFileDialogAndImport()
         Dim cFileDirName As String
-        Dim l_de As System.Collections.Generic.List(Of LayoutItem)
-        Dim l_f2 As LayoutItem, l_a As LayoutItem, l_bs As LayoutItem
+        Dim disks As System.Collections.Generic.List(Of LayoutItem)
+        Dim image As LayoutItem, vhd As LayoutItem, disk As LayoutItem
 
-        l_de = New System.Collections.Generic.List(Of LayoutItem)
+        disks = New System.Collections.Generic.List(Of LayoutItem)
 
         For Each cFileDirName In Me.OpenFileDialog2.FileNames
-            l_f2 = Nothing
+            image = Nothing
             If IsTypeOneFile(cFileDirName) Then
 
-                l_a = Nothing
+                vhd = Nothing
 
-                l_a = VirtualDisks.OpenVhd(cFileDirName)
-                If l_a Is Nothing = False Then l_de.Add(l_a)
+                vhd = VirtualDisks.OpenVhd(cFileDirName)
+                If vhd Is Nothing = False Then disks.Add(vhd)
 
             ElseIf IsTypeTwoFile(cFileDirName) Then
-                l_bs = Nothing
-                l_bs = DiskFormats.OpenDisk(cFileDirName)
-                If l_bs Is Nothing = False Then l_de.Add(l_bs)
+                disk = Nothing
+                disk = DiskFormats.OpenDisk(cFileDirName)
+                If disk Is Nothing = False Then disks.Add(disk)
 
             Else
-                l_f2 = New e.ImageLayoutItem(cFileDirName)
+                image = New e.ImageLayoutItem(cFileDirName)
             End If
 
-            If Not l_f2 Is Nothing Then
-                SourceList.Items.Add(l_f2)
+            If Not image Is Nothing Then
+                SourceList.Items.Add(image)
             End If
         Next
 
-        AddEntries(l_de)
+        AddEntries(disks)
     End Sub
 
     Private Function IsTypeOneFile(ByVal cFileName As String) As Boolean
-        Dim l_b As Boolean
+        Dim result As Boolean
 
         If cFileName.Length < 4 Then
-            l_b = False
+            result = False
         Else
-            l_b = Strings.Right(cFileName, 4).ToLower = StringTable.dbz(-1496907056) Or Strings.Right(cFileName, 5).ToLower = StringTable.dbz(-1496896406)
+            result = Strings.Right(cFileName, 4).ToLower = StringTable.dbz(-1496907056) Or Strings.Right(cFileName, 5).ToLower = StringTable.dbz(-1496896406)
         End If
-        Return l_b
+        Return result
     End Function
 
     Private Function IsTypeTwoFile(ByVal cFileName As String) As Boolean
-        Dim l_b As Boolean
+        Dim result As Boolean
 
 
         If cFileName.Length < 4 Then
-            l_b = False
+            result = False
         Else
-            l_b = Strings.Right(cFileName, 5).ToLower = StringTable.dbz(-1496907037) Or Strings.Right(cFileName, 6).ToLower = StringTable.dbz(-1496896410)
+            result = Strings.Right(cFileName, 5).ToLower = StringTable.dbz(-1496907037) Or Strings.Right(cFileName, 6).ToLower = StringTable.dbz(-1496896410)
         End If
-        Return l_b
+        Return result
     End Function
 
-    Friend Sub AddEntries(ByVal l_de As System.Collections.Generic.List(Of LayoutItem))
+    Friend Sub AddEntries(ByVal disks As System.Collections.Generic.List(Of LayoutItem))
 
 
-        ResolveDiffPairs(l_de)
+        ResolveDiffPairs(disks)
 
-        Dim l_dd As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
+        Dim uniqueDisks As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
 
-        l_dd = FindUniqueEntries(l_de)
-        Dim l_de2 As VirtualDisks.VirtualDiskItem
+        uniqueDisks = FindUniqueEntries(disks)
+        Dim disk As VirtualDisks.VirtualDiskItem
 
-        For Each l_de2 In l_dd
-            SourceList.Items.Add(l_de2)
+        For Each disk In uniqueDisks
+            SourceList.Items.Add(disk)
         Next
     End Sub
 
-    Private Sub ResolveDiffPairs(ByVal l_de As System.Collections.Generic.List(Of LayoutItem))
-        Dim l_e As LayoutItem, l_db As VirtualDisks.VirtualDiskItem
+    Private Sub ResolveDiffPairs(ByVal disks As System.Collections.Generic.List(Of LayoutItem))
+        Dim item As LayoutItem, disk As VirtualDisks.VirtualDiskItem
 
-        For Each l_e In l_de
-            l_db = CType(l_e, VirtualDisks.VirtualDiskItem)
-            Select Case l_db.Kind
+        For Each item In disks
+            disk = CType(item, VirtualDisks.VirtualDiskItem)
+            Select Case disk.Kind
                 Case VirtualDisks.DiskKind.Diff
-                    Dim l_db2 As VirtualDisks.VirtualDiskItem
-                    l_db2 = CType(VirtualDisks.FindParent(l_de, l_db), VirtualDisks.VirtualDiskItem)
-                    l_db.SetParent(l_db2)
+                    Dim parentDisk As VirtualDisks.VirtualDiskItem
+                    parentDisk = CType(VirtualDisks.FindParent(disks, disk), VirtualDisks.VirtualDiskItem)
+                    disk.SetParent(parentDisk)
             End Select
         Next
 
     End Sub
 
-    Private Function FindUniqueEntries(ByVal l_de As System.Collections.Generic.List(Of LayoutItem)) As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
-        Dim l_e As LayoutItem
-        Dim l_e2 As LayoutItem, l_db As VirtualDisks.VirtualDiskItem, l_db2 As VirtualDisks.VirtualDiskItem
-        Dim l_dd As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
+    Private Function FindUniqueEntries(ByVal disks As System.Collections.Generic.List(Of LayoutItem)) As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
+        Dim otherItem As LayoutItem
+        Dim item As LayoutItem, disk As VirtualDisks.VirtualDiskItem, other As VirtualDisks.VirtualDiskItem
+        Dim uniqueDisks As System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
 
-        l_dd = New System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
+        uniqueDisks = New System.Collections.Generic.List(Of VirtualDisks.VirtualDiskItem)
 
-        For Each l_e2 In l_de
-            l_db = CType(l_e2, VirtualDisks.VirtualDiskItem)
+        For Each item In disks
+            disk = CType(item, VirtualDisks.VirtualDiskItem)
 
-            Dim l_bb As Boolean
-            l_bb = True
+            Dim isUnique As Boolean
+            isUnique = True
 
-            For Each l_e In l_de
-                l_db2 = CType(l_e, VirtualDisks.VirtualDiskItem)
-                If l_db.Equals(l_db2) = False AndAlso l_db2.Parent Is Nothing = False AndAlso l_db2.Parent.Equals(l_db) Then
-                    l_bb = False
+            For Each otherItem In disks
+                other = CType(otherItem, VirtualDisks.VirtualDiskItem)
+                If disk.Equals(other) = False AndAlso other.Parent Is Nothing = False AndAlso other.Parent.Equals(disk) Then
+                    isUnique = False
                     Exit For
                 End If
             Next
 
-            If l_bb Then
-                l_dd.Add(l_db)
+            If isUnique Then
+                uniqueDisks.Add(disk)
             End If
         Next
-        Return l_dd
+        Return uniqueDisks
     End Function
 
     Private Sub HandleTreeRightClick(ByVal sender As Object, ByVal e As EventArgs)
@@ -683,7 +675,7 @@ Partial Friend NotInheritable Class FileTreeForm
     End Sub
 
 
-    Private Sub ToggleAutoMode(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToggleStop(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ul.StopRequested = Not ul.StopRequested
         Me.Label5.Text = String.Empty
 
@@ -696,7 +688,7 @@ Partial Friend NotInheritable Class FileTreeForm
         End If
     End Sub
 
-    Private Sub HandleSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub HandleJoinPartsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
         SplitParts.AskToJoin(True)
     End Sub
 

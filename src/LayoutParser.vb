@@ -258,27 +258,27 @@ Partial Module LayoutParser
                 item = New ListItem(paraCount, kind, StringTable.dbz(-1496881781))
                 ' Only sfunc children are read here. The generic child loop below skips them so
                 ' they are not parsed twice.
-                For Each cx As XmlNode In node.ChildNodes
-                    If cx.Name.ToLower = "sfunc" Then
+                For Each funcNode As XmlNode In node.ChildNodes
+                    If funcNode.Name.ToLower = "sfunc" Then
                         Dim tokenName As String = String.Empty, args As String = String.Empty, lineUnique As Int64 = 1
-                        For n = 0 To cx.Attributes.Count - 1
-                            Select Case cx.Attributes(n).Name.ToLower
-                                Case "tokenname" : tokenName = cx.Attributes(n).Value
-                                Case "args" : args = cx.Attributes(n).Value
-                                Case "lineunique" : lineUnique = cx.Attributes(n).Value
+                        For n = 0 To funcNode.Attributes.Count - 1
+                            Select Case funcNode.Attributes(n).Name.ToLower
+                                Case "tokenname" : tokenName = funcNode.Attributes(n).Value
+                                Case "args" : args = funcNode.Attributes(n).Value
+                                Case "lineunique" : lineUnique = funcNode.Attributes(n).Value
                             End Select
                         Next
                         ' The args count must equal paracount. For example, paracount 2 with args
                         ' "5, ignore" gives 5 for column 0 and -1 for column 1. Any other count
                         ' throws.
-                        Dim argz() As String = Split(args, ", "), temp As Integer = 0
-                        If argz.Length <> paraCount Then Throw New System.Exception("sfunc params must be exact to sblocks specified in bsections skipped")
+                        Dim argValues() As String = Split(args, ", "), temp As Integer = 0
+                        If argValues.Length <> paraCount Then Throw New System.Exception("sfunc params must be exact to sblocks specified in bsections skipped")
                         For n = 0 To paraCount - 1
                             temp = 0
                             ' "ignore" is matched without regard to case. Every other argument,
                             ' and the token name, gets the same string prefix before CInt or CLng
                             ' converts it, so non-numeric text throws on conversion.
-                            If argz(n).ToLower = "ignore" Then temp = -1 Else temp = CInt(StringTable.dbz(-1496902349) & argz(n))
+                            If argValues(n).ToLower = "ignore" Then temp = -1 Else temp = CInt(StringTable.dbz(-1496902349) & argValues(n))
                             CType(item, ListItem).AddFunction(CLng(StringTable.dbz(-1496902349) & tokenName), n, temp, CInt(lineUnique))
                         Next
                     End If

@@ -71,49 +71,49 @@ Friend NotInheritable Class SearchFilterForm
         Me._result = Nothing
     End Sub
 
-    Private Function build_searchclass() As SearchQuery
+    Private Function BuildSearchQuery() As SearchQuery
 
-        Dim fp_temp As FolderEntry = Nothing
+        Dim folder As FolderEntry = Nothing
 
         ' Index 1 exists only when a FolderEntry node was selected at load, so any other choice
-        ' leaves fp_temp as Nothing.
+        ' leaves folder as Nothing.
         If AppHost.GetCurrent().GetMainForm().FolderTree.SelectedNode IsNot Nothing AndAlso _
         TypeOf AppHost.GetCurrent().GetMainForm().FolderTree.SelectedNode.Tag Is FolderEntry AndAlso _
         TargetBox.SelectedIndex = 1 Then
-            fp_temp = CType(AppHost.GetCurrent().GetMainForm().FolderTree.SelectedNode.Tag, FolderEntry)
+            folder = CType(AppHost.GetCurrent().GetMainForm().FolderTree.SelectedNode.Tag, FolderEntry)
         End If
 
         ' -1 marks a size bound that is not in use.
-        Dim long_l As Long = -1
-        Dim long_r As Long = -1
+        Dim minBytes As Long = -1
+        Dim maxBytes As Long = -1
 
         If MinCheck.Checked Then
-            long_l = MinSizeBox.GetBytes()
+            minBytes = MinSizeBox.GetBytes()
         Else
-            long_l = -1
+            minBytes = -1
         End If
 
         If MaxCheck.Checked Then
-            long_r = MaxSizeBox.GetBytes()
+            maxBytes = MaxSizeBox.GetBytes()
         Else
-            long_r = -1
+            maxBytes = -1
         End If
 
         ' Nothing for a Date is its default value, Date.MinValue, not a null, so an unchecked date
         ' filter is passed as that value.
-        Dim FileDateLastUsed_create As Date = Nothing
-        Dim FileDateLastUsed_mod As Date = Nothing
-        Dim lasactdate As Date = Nothing
+        Dim createdSince As Date = Nothing
+        Dim modifiedSince As Date = Nothing
+        Dim unusedSince As Date = Nothing
 
         If AfterCheck.Checked Then
-            FileDateLastUsed_create = AfterPicker.Value
+            createdSince = AfterPicker.Value
         End If
 
         If BeforeCheck.Checked Then
-            FileDateLastUsed_mod = BeforePicker.Value
+            modifiedSince = BeforePicker.Value
         End If
 
-        lasactdate = Get_LastActivityDate()
+        unusedSince = Get_LastActivityDate()
 
 
         ' The list indexes are cast straight to KindFilter and ScopeFilter, so the item order in
@@ -121,11 +121,11 @@ Friend NotInheritable Class SearchFilterForm
         Return New SearchQuery( _
          SearchBox.Text, _
          CType(CByte(KindBox.SelectedIndex), KindFilter), _
-         fp_temp, CType(CByte(ScopeBox.SelectedIndex), ScopeFilter), _
-         long_l, long_r, _
-         FileDateLastUsed_mod, _
-         FileDateLastUsed_create, _
-         lasactdate)
+         folder, CType(CByte(ScopeBox.SelectedIndex), ScopeFilter), _
+         minBytes, maxBytes, _
+         modifiedSince, _
+         createdSince, _
+         unusedSince)
     End Function
 
     Private Function Get_LastActivityDate() As Date
@@ -152,7 +152,7 @@ Friend NotInheritable Class SearchFilterForm
     Private Sub Ok_click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkBtn.Click
         If verify_NumbersValid() Then
 
-            _result = build_searchclass()
+            _result = BuildSearchQuery()
             Me._outcome = DialogOutcome.Search
 
             Me.Close()
@@ -160,27 +160,27 @@ Friend NotInheritable Class SearchFilterForm
     End Sub
 
     Private Function verify_NumbersValid() As Boolean
-        Dim l_temp As Long = 0
-        Dim r_temp As Long = 0
+        Dim minBytes As Long = 0
+        Dim maxBytes As Long = 0
 
         If MinCheck.Checked Then
-            l_temp = MinSizeBox.GetBytes()
+            minBytes = MinSizeBox.GetBytes()
         Else
-            l_temp = 0
+            minBytes = 0
         End If
         If MaxCheck.Checked Then
-            r_temp = MaxSizeBox.GetBytes()
+            maxBytes = MaxSizeBox.GetBytes()
         Else
-            r_temp = 0
+            maxBytes = 0
         End If
 
-        If r_temp < l_temp Then
+        If maxBytes < minBytes Then
             MaxSizeBox.ErrorProvider.SetError(MaxSizeBox.ValueTextBox, _
             "Second value must be Greater than first")
         Else
             MaxSizeBox.ErrorProvider.SetError(MaxSizeBox.ValueTextBox, String.Empty)
         End If
-        Return (r_temp >= l_temp) AndAlso _
+        Return (maxBytes >= minBytes) AndAlso _
         MaxSizeBox.ErrorProvider.GetError(MaxSizeBox) = String.Empty AndAlso _
         MinSizeBox.ErrorProvider.GetError(MinSizeBox) = String.Empty
     End Function
