@@ -31,10 +31,10 @@ Friend Module BoxedAppBridge
 #End Region
 #Region "Functions"
 
-    Friend Function ClassifyExtension(ByVal fe As String) As FileKind
+    Friend Function ClassifyExtension(ByVal extension As String) As FileKind
         ' Dots are trimmed from both ends, so ".PNG" and "png" match alike. A null argument
         ' throws.
-        Dim value As String = fe.ToLower().Trim("."c)
+        Dim value As String = extension.ToLower().Trim("."c)
 
         Select Case value
 

@@ -4,7 +4,7 @@ Imports System.Runtime.InteropServices
 Friend Module FileExporter
     Private checkFreeSpace As Boolean = True
 
-    Friend Function SaveFile(ByVal file As SaveFileDialog, ByVal disk As LayoutItem, ByVal p As System.Windows.Forms.Form) As Boolean
+    Friend Function SaveFile(ByVal file As SaveFileDialog, ByVal disk As LayoutItem, ByVal owner As System.Windows.Forms.Form) As Boolean
         Dim file_opener As FileInfo
         Dim file_handle As UInteger
         Dim buff_ptr As IntPtr
@@ -94,7 +94,7 @@ Friend Module FileExporter
 
 
             Catch ex As Exception
-                MessageBox.Show(p, "Error dumping file system data: " & ex.Message, "KaDet - All Drives", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(owner, "Error dumping file system data: " & ex.Message, "KaDet - All Drives", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
             Return CurrentSector >= disk.SectorCount

@@ -1,6 +1,6 @@
 Partial Public NotInheritable Class JoinPartsDialog
 
-    Private Sub xr_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub JoinPartsDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The dialog is filled only when asking is still on or the owner's control is visible;
         ' otherwise Load leaves it as the designer built it.
@@ -248,7 +248,7 @@ Partial Public NotInheritable Class JoinPartsDialog
         Close()
     End Sub
 
-    Private Sub xr_FormClosing(sender As System.Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub JoinPartsDialog_FormClosing(sender As System.Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
 
         ' Undoes the disabling done in Load.
         For Each openForm As System.Windows.Forms.Form In Application.OpenForms

@@ -182,8 +182,8 @@ Module PartitionScanner
         End Function
     End Class
 
-    Private Function FindTypeName(ByVal i As Guid) As String
-        Select Case i.ToString.ToUpper
+    Private Function FindTypeName(ByVal typeId As Guid) As String
+        Select Case typeId.ToString.ToUpper
             Case StringTable.dbz(-1496851168) : Return StringTable.dbz(-1496851594)
             Case StringTable.dbz(-1496851205) : Return StringTable.dbz(-1496851613)
             Case StringTable.dbz(-1496851306) : Return StringTable.dbz(-1496851689)
@@ -241,16 +241,16 @@ Module PartitionScanner
         End Select
     End Function
 
-    Friend Function IsKnownPartitionType(ByVal i As Guid) As Boolean
-        Return FindTypeName(i) <> String.Empty
+    Friend Function IsKnownPartitionType(ByVal typeId As Guid) As Boolean
+        Return FindTypeName(typeId) <> String.Empty
     End Function
 
     ''' <summary>
     ''' Falls back to the uppercase GUID text, so the label is never empty.
     ''' </summary>
-    Friend Function GetPartitionTypeLabel(ByVal i As Guid) As String
-        Dim name As String = FindTypeName(i)
-        If name = String.Empty Then Return i.ToString.ToUpper
+    Friend Function GetPartitionTypeLabel(ByVal typeId As Guid) As String
+        Dim name As String = FindTypeName(typeId)
+        If name = String.Empty Then Return typeId.ToString.ToUpper
         Return name
     End Function
 
@@ -569,8 +569,8 @@ Module PartitionScanner
     ''' <summary>
     ''' Unlisted bytes get a name formatted from the byte, so the result is never empty.
     ''' </summary>
-    Friend Function GetMbrTypeName(ByVal i As Byte) As String
-        Select Case i
+    Friend Function GetMbrTypeName(ByVal typeId As Byte) As String
+        Select Case typeId
             Case 4 : Return StringTable.dbz(-1496848824)
             Case 5 : Return StringTable.dbz(-1496848774)
             Case 6 : Return StringTable.dbz(-1496848871)
@@ -589,7 +589,7 @@ Module PartitionScanner
             Case &H42 : Return StringTable.dbz(-1496850093)
             Case 238 : Return StringTable.dbz(-1496850069)
             Case 251 : Return StringTable.dbz(-1496850166)
-            Case Else : Return String.Format(StringTable.dbz(-1496850116), i)
+            Case Else : Return String.Format(StringTable.dbz(-1496850116), typeId)
         End Select
     End Function
 

@@ -191,7 +191,7 @@ Friend NotInheritable Class SearchFilterForm
         MaxSizeBox.Enabled = MaxCheck.Checked
     End Sub
 
-    Private Sub File_Search_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
+    Private Sub SearchFilterForm_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
         'focus on first user control
         SearchBox.Focus()
     End Sub
