@@ -11,8 +11,6 @@ Partial Public NotInheritable Class JoinPartsDialog
             IconPictureBox.Image = System.Drawing.SystemIcons.Information.ToBitmap()
             IconPictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.CenterImage
 
-            IconPictureBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.CenterImage
-
             ' PartsLayout is looked up by control name through MainLayout, so these keys must
             ' match the Name values set in the designer.
             Dim partsTable As TableLayoutPanel = DirectCast(DirectCast(Me.Controls.Item(StringTable.dbz(-1496947636)), TableLayoutPanel).Controls.Item(StringTable.dbz(-1496946921)), TableLayoutPanel)
@@ -60,23 +58,20 @@ Partial Public NotInheritable Class JoinPartsDialog
                 partsTable.RowStyles.Add(New RowStyle(SizeType.Absolute))
                 partsTable.RowCount += 1
                 ' Groups are numbered from 1 in the order of SplitParts.FirstParts.
-                Dim newGroupBox As New GroupBox With {.Text = String.Concat(StringTable.dbz(-1496947034), CStr(rowIndex + 1), StringTable.dbz(-1496888215), EventPump.FormatBytes(groupSizes(group.Key))),
+                Dim groupBox As New GroupBox With {.Text = String.Concat(StringTable.dbz(-1496947034), CStr(rowIndex + 1), StringTable.dbz(-1496888215), EventPump.FormatBytes(groupSizes(group.Key))),
                     .Dock = DockStyle.Fill, .AutoSize = True
                 }
-                Dim groupBox As GroupBox = newGroupBox
                 partsTable.Controls.Add(groupBox, 0, partsTable.RowCount - 1)
                 ' The RowCount suffix keeps control names unique per row.
-                Dim newLabel As New Label With {
+                Dim groupLabel As New Label With {
                                         .Text = group.Value, .Name = String.Concat(StringTable.dbz(-1496947119), partsTable.RowCount),
                                                 .AutoSize = True, .Dock = DockStyle.Fill,
                                 .Padding = New Padding(15, 5, 5, 0)
                                     }
-                Dim groupLabel As Label = newLabel
                 groupBox.Controls.Add(groupLabel)
-                Dim newButton As New Button With {
+                Dim joinButton As New Button With {
                     .Text = StringTable.dbz(-1496947122), .Name = String.Concat(StringTable.dbz(-1496947081), partsTable.RowCount), .Anchor = AnchorStyles.None, .Width = 150, .Height = 30
                 }
-                Dim joinButton As Button = newButton
                 ' JoinButton_Click reads the group's entry back from Tag.
                 joinButton.Tag = group.Key
                 AddHandler joinButton.Click, AddressOf JoinButton_Click
@@ -208,7 +203,7 @@ Partial Public NotInheritable Class JoinPartsDialog
                 layout.SetLabel(StringTable.dbz(-1496880259))
                 For Each part As FileEntry In parts.Values
                     Dim chunk As New ud.DataChunk(part.SizeInBytes, VolumeContext.Volumes(part.VolumeIndex).ReadRange(part.DataOffset, part.SizeInBytes, False))
-                    Log.Info(StringTable.dbz(-1496948314), clickedEntry.Name(), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+                    Log.Info(StringTable.dbz(-1496948314), clickedEntry.Name, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
                     layout.AddItem(chunk)
                 Next
                 ' Named base name, separator, part count and extension; a bare name resolves
