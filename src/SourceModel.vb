@@ -65,8 +65,8 @@ Namespace e
             Return _label
         End Function
 
-        Friend Sub SetLabel(ByVal name As String)
-            _label = name
+        Friend Sub SetLabel(ByVal label As String)
+            _label = label
         End Sub
 
         Friend Sub AddFlag(ByVal flag As PartitionFlag)
